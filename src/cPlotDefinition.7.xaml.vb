@@ -1,0 +1,8 @@
+Imports System.Windows.Threading
+Imports Microsoft.Win32
+Imports System.Windows.Controls
+
+Partial Public Class cPlotDefinition
+    Inherits System.Windows.Controls.UserControl
+
+End Class

@@ -1,0 +1,74 @@
+Imports System.Windows
+Imports System.Windows.Controls
+
+''' <summary>
+''' Property panel for a factor_rev step; each edit is written straight into CurrentObject.
+''' </summary>
+Public Class prop_factor_rev
+    Public CurrentObject As DataProcClass.factor_rev
+    ''' <summary>
+    ''' Guards the change handlers while Loaded fills the controls from the step.
+    ''' </summary>
+    Dim firstLoad As Boolean = True
+
+    Private Sub txt_Data_KeyUp(sender As Object, e As Input.KeyEventArgs)
+        If e.Key = Input.Key.Return Then
+            CType(My.Application.MainWindow, MainWindow).myPlotDefinition.btn_RunPlot_Click(Nothing, Nothing)
+        End If
+    End Sub
+
+    Private Sub prop_factor_rev_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
+        If firstLoad Then
+
+            txt_col_name.Text = CurrentObject.colNAme
+
+
+            Dim lst As New List(Of String)
+            Dim edge As Integer = 0
+
+            edge = CurrentObject.parent.Objects.IndexOf(CurrentObject)
+            ' The first step, or one not in the list, gets no variables.
+            If edge > 0 Then
+                Dim ee As Integer
+                ' Uses the nearest earlier enabled step that has columns; otherwise ee stays 0.
+                For u As Integer = edge - 1 To 0 Step -1
+                    If CurrentObject.parent.Objects(u).IsEnabled And CurrentObject.parent.Objects(u).Info.Final_Columns.Count > 0 Then
+                        ee = u
+                        Exit For
+                    End If
+                Next
+
+                For u As Integer = 0 To CurrentObject.parent.Objects(ee).Info.Final_Columns.count - 1
+                    lst.Add(CurrentObject.parent.Objects(ee).Info.Final_Columns(u))
+                Next
+
+                cb_variable.ItemsSource = lst
+
+                ' An empty stored column is left as is; an unknown one is cleared.
+                If CurrentObject.col <> "" Then
+                    If lst.Contains(CurrentObject.col) Then
+                        cb_variable.SelectedItem = CurrentObject.col
+                    Else
+                        CurrentObject.col = ""
+                    End If
+                End If
+            End If
+
+
+            firstLoad = False
+        End If
+    End Sub
+
+    Private Sub cb_variable_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
+        If firstLoad = False Then
+            CurrentObject.col = cb_variable.SelectedItem
+        End If
+    End Sub
+
+    Private Sub txt_col_name_TextChanged(sender As Object, e As TextChangedEventArgs)
+        If firstLoad = False Then
+            CurrentObject.colNAme = txt_col_name.Text
+        End If
+    End Sub
+
+End Class

@@ -1,0 +1,69 @@
+''' <summary>
+''' Properties panel for a line-range layer; CurrentObject must be set before Loaded, since every
+''' handler dereferences it.
+''' </summary>
+Public Class prop_geom_linerange
+   Public Property CurrentObject As DataClass.geom_linerange
+   Dim FirstLoad As Boolean = True
+   Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+       dataAES.RefreshGUI()
+   End Sub
+   Private Sub prop_geom_linerange_Loaded(sender As Object, e As Windows.RoutedEventArgs) Handles Me.Loaded
+       ' Loaded can fire more than once, so controls are filled from CurrentObject only on the
+       ' first load.
+       If (FirstLoad) Then
+           txt_StatPos.objs = CurrentObject
+           txt_StatPos.RefreshGUI()
+           dataAES.m_geom = CurrentObject.aes
+           dataAES.RefreshGUI()
+           ' Assigning IsChecked triggers the Checked handler, which stores the same value again.
+           If CurrentObject.na_rm Then
+               chb_na_rm.IsChecked = True
+           Else
+               chb_na_rm.IsChecked = False
+           End If
+           If CurrentObject.inherit_aes Then
+               chb_inheritAes.IsChecked = True
+           Else
+               chb_inheritAes.IsChecked = False
+           End If
+           ' Any show_legend other than NA, FALSE or TRUE leaves the combo box with no selection
+           ' and the value as it was.
+           If CurrentObject.show_legend = "NA" Then
+               cb_ShowLegend.SelectedIndex = 0
+           ElseIf CurrentObject.show_legend = "FALSE" Then
+               cb_ShowLegend.SelectedIndex = 1
+           ElseIf CurrentObject.show_legend = "TRUE" Then
+               cb_ShowLegend.SelectedIndex = 2
+           End If
+           FirstLoad = False
+       End If
+   End Sub
+   Private Sub chb_na_rm_Checked(sender As Object, e As Windows.RoutedEventArgs)
+       CurrentObject.na_rm = True
+   End Sub
+   Private Sub chb_na_rm_Unchecked(sender As Object, e As Windows.RoutedEventArgs)
+       CurrentObject.na_rm = False
+   End Sub
+   Private Sub cb_ShowLegend_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
+       ' These indexes must match the ComboBoxItem order in the XAML: NA, FALSE, TRUE.
+       If cb_ShowLegend.SelectedIndex = 0 Then
+           CurrentObject.show_legend = "NA"
+       ElseIf cb_ShowLegend.SelectedIndex = 1 Then
+           CurrentObject.show_legend = "FALSE"
+       ElseIf cb_ShowLegend.SelectedIndex = 2 Then
+           CurrentObject.show_legend = "TRUE"
+       End If
+   End Sub
+   Private Sub chb_inheritAes_Checked(sender As Object, e As Windows.RoutedEventArgs)
+       CurrentObject.inherit_aes = True
+   End Sub
+   Private Sub chb_inheritAes_Unchecked(sender As Object, e As Windows.RoutedEventArgs)
+       CurrentObject.inherit_aes = False
+   End Sub
+   Private Sub txt_Data_KeyUp(sender As Object, e As Input.KeyEventArgs)
+       If e.Key = Input.Key.Return Then
+           CType(My.Application.MainWindow, MainWindow).myPlotDefinition.btn_RunPlot_Click(Nothing, Nothing)
+       End If
+   End Sub
+End Class

@@ -1,0 +1,2 @@
+Partial Public Class prop_guide_legend
+End Class

@@ -1,0 +1,40 @@
+Imports System.Windows
+
+Public Class win_DataSetFromShapefile
+
+  Private Sub btn_OpenFile_Click(sender As Object, e As RoutedEventArgs)
+
+    Try
+      Dim ofd As New Forms.OpenFileDialog
+      ofd.Filter = ""
+      ofd.DefaultExt = ".shp"
+      ' This filter replaces the empty one set above, so only .shp files are offered.
+      ofd.Filter = "ESRI ShapeFile (.shp)|*.shp"
+      ofd.Multiselect = False
+      ofd.CheckFileExists = True
+      If ofd.ShowDialog = Forms.DialogResult.OK Then
+        ' The dataset name is the file name without extension, with only spaces turned into
+        ' underscores: "road map.shp" becomes "road_map".
+        Dim tempDsName As String = System.IO.Path.GetFileNameWithoutExtension(ofd.FileName.ToString).Replace(" ", "_")
+        Dim fName As String = ofd.FileName.ToString
+        txt_FileName.Text = fName
+        txt_DatasetName.Text = tempDsName
+      End If
+    Catch ex As Exception
+    End Try
+
+  End Sub
+
+  Private Sub Button_Click(sender As Object, e As RoutedEventArgs)
+    DisplayDataSets()
+    Me.Close()
+  End Sub
+
+  Private Sub win_DataSetFromShapefile_Closed(sender As Object, e As EventArgs) Handles Me.Closed
+    DisplayDataSets()
+  End Sub
+
+  Private Sub Button_Click_1(sender As Object, e As RoutedEventArgs)
+
+  End Sub
+End Class
