@@ -29,7 +29,7 @@ Partial Public Class Application
     Private Sub Application_Startup(ByVal sender As Object, ByVal e As System.Windows.StartupEventArgs) Handles Me.Startup
         Try
             'Check whether the application is licensed or not
-            run.CheckLicense()
+            Norvetix.run.CheckLicense()
             'First check whether there are previous settings created
             If IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "app.set") Then
                 'this exists, we should try to load it
@@ -149,11 +149,11 @@ Partial Public Class Application
             End If
 
             '--Create the default set of settings of the editor
-            Faster_Settings.Document_Syntax_ForeColor = Windows.Media.Colors.Black.ToString
-            Faster_Settings.Document_Syntax_BackColor = Windows.Media.Colors.White.ToString
+            Faster_Settings.Document_Syntax_ForeColor = System.Windows.Media.Colors.Black.ToString
+            Faster_Settings.Document_Syntax_BackColor = System.Windows.Media.Colors.White.ToString
             '----
-            Faster_Settings.Console_Syntax_ForeColor = Windows.Media.Colors.Black.ToString
-            Faster_Settings.Console_Syntax_BackColor = Windows.Media.Color.FromArgb(255, 254, 254, 254).ToString
+            Faster_Settings.Console_Syntax_ForeColor = System.Windows.Media.Colors.Black.ToString
+            Faster_Settings.Console_Syntax_BackColor = System.Windows.Media.Color.FromArgb(255, 254, 254, 254).ToString
             '--
             Faster_Settings.Document_Intelisence_IsUsed = True
             Faster_Settings.Document_AutoCompletion_IsUsed = True
@@ -178,65 +178,65 @@ Partial Public Class Application
             Faster_Settings.Console_Syntax_Output_IsUsed = True
             '----
             '----------
-            Faster_Settings.Document_Syntax_Arguments_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Document_Syntax_Arguments_ForeColor = Windows.Media.Color.FromArgb(255, 92, 92, 92).ToString
+            Faster_Settings.Document_Syntax_Arguments_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Document_Syntax_Arguments_ForeColor = System.Windows.Media.Color.FromArgb(255, 92, 92, 92).ToString
             Faster_Settings.Document_Syntax_Arguments_FontStyle = "System.Windows.Controls.ComboBoxItem: Regular"
             '---
-            Faster_Settings.Console_Syntax_Arguments_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Console_Syntax_Arguments_ForeColor = Windows.Media.Color.FromArgb(255, 92, 92, 92).ToString
+            Faster_Settings.Console_Syntax_Arguments_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Console_Syntax_Arguments_ForeColor = System.Windows.Media.Color.FromArgb(255, 92, 92, 92).ToString
             Faster_Settings.Console_Syntax_Arguments_FontStyle = "System.Windows.Controls.ComboBoxItem: Regular"
             '-----
             '----
-            Faster_Settings.Document_Syntax_Basic_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Document_Syntax_Basic_ForeColor = Windows.Media.Colors.Blue.ToString
+            Faster_Settings.Document_Syntax_Basic_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Document_Syntax_Basic_ForeColor = System.Windows.Media.Colors.Blue.ToString
             Faster_Settings.Document_Syntax_Basic_FontStyle = "System.Windows.Controls.ComboBoxItem: Bold"
             '--
-            Faster_Settings.Console_Syntax_Basic_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Console_Syntax_Basic_ForeColor = Windows.Media.Colors.Blue.ToString
+            Faster_Settings.Console_Syntax_Basic_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Console_Syntax_Basic_ForeColor = System.Windows.Media.Colors.Blue.ToString
             Faster_Settings.Console_Syntax_Basic_FontStyle = "System.Windows.Controls.ComboBoxItem: Bold"
             '-----
             '----
-            Faster_Settings.Document_Syntax_Comments_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Document_Syntax_Comments_ForeColor = Windows.Media.Colors.Green.ToString
+            Faster_Settings.Document_Syntax_Comments_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Document_Syntax_Comments_ForeColor = System.Windows.Media.Colors.Green.ToString
             Faster_Settings.Document_Syntax_Comments_FontStyle = "System.Windows.Controls.ComboBoxItem: Regular"
             '--
-            Faster_Settings.Console_Syntax_Comments_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Console_Syntax_Comments_ForeColor = Windows.Media.Colors.Green.ToString
+            Faster_Settings.Console_Syntax_Comments_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Console_Syntax_Comments_ForeColor = System.Windows.Media.Colors.Green.ToString
             Faster_Settings.Console_Syntax_Comments_FontStyle = "System.Windows.Controls.ComboBoxItem: Regular"
             '-----
             '----
-            Faster_Settings.Document_Syntax_KnownFunctions_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Document_Syntax_KnownFunctions_ForeColor = Windows.Media.Color.FromArgb(255, 43, 145, 175).ToString
+            Faster_Settings.Document_Syntax_KnownFunctions_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Document_Syntax_KnownFunctions_ForeColor = System.Windows.Media.Color.FromArgb(255, 43, 145, 175).ToString
             Faster_Settings.Document_Syntax_KnownFunctions_FontStyle = "System.Windows.Controls.ComboBoxItem: Bold"
             '--
-            Faster_Settings.Console_Syntax_KnownFunctions_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Console_Syntax_KnownFunctions_ForeColor = Windows.Media.Color.FromArgb(255, 43, 145, 175).ToString
+            Faster_Settings.Console_Syntax_KnownFunctions_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Console_Syntax_KnownFunctions_ForeColor = System.Windows.Media.Color.FromArgb(255, 43, 145, 175).ToString
             Faster_Settings.Console_Syntax_KnownFunctions_FontStyle = "System.Windows.Controls.ComboBoxItem: Bold"
             '-----
             '----
-            Faster_Settings.Document_Syntax_UnKnownFunctions_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Document_Syntax_UnKnownFunctions_ForeColor = Windows.Media.Color.FromArgb(255, 43, 145, 175).ToString
+            Faster_Settings.Document_Syntax_UnKnownFunctions_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Document_Syntax_UnKnownFunctions_ForeColor = System.Windows.Media.Color.FromArgb(255, 43, 145, 175).ToString
             Faster_Settings.Document_Syntax_UnKnownFunctions_FontStyle = "System.Windows.Controls.ComboBoxItem: Regular"
             '--
-            Faster_Settings.Console_Syntax_UnKnownFunctions_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Console_Syntax_UnKnownFunctions_ForeColor = Windows.Media.Color.FromArgb(255, 43, 145, 175).ToString
+            Faster_Settings.Console_Syntax_UnKnownFunctions_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Console_Syntax_UnKnownFunctions_ForeColor = System.Windows.Media.Color.FromArgb(255, 43, 145, 175).ToString
             Faster_Settings.Console_Syntax_UnKnownFunctions_FontStyle = "System.Windows.Controls.ComboBoxItem: Regular"
             '-----
             '----
-            Faster_Settings.Document_Syntax_Strings_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Document_Syntax_Strings_ForeColor = Windows.Media.Colors.Brown.ToString
+            Faster_Settings.Document_Syntax_Strings_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Document_Syntax_Strings_ForeColor = System.Windows.Media.Colors.Brown.ToString
             Faster_Settings.Document_Syntax_Strings_FontStyle = "System.Windows.Controls.ComboBoxItem: Regular"
             '--
-            Faster_Settings.Console_Syntax_Strings_BackColor = Windows.Media.Colors.Transparent.ToString
-            Faster_Settings.Console_Syntax_Strings_ForeColor = Windows.Media.Colors.Brown.ToString
+            Faster_Settings.Console_Syntax_Strings_BackColor = System.Windows.Media.Colors.Transparent.ToString
+            Faster_Settings.Console_Syntax_Strings_ForeColor = System.Windows.Media.Colors.Brown.ToString
             Faster_Settings.Console_Syntax_Strings_FontStyle = "System.Windows.Controls.ComboBoxItem: Regular"
             '-----
             '----
-            Faster_Settings.Console_Syntax_Output_BackColor = Windows.Media.Color.FromArgb(255, 255, 247, 200).ToString
-            Faster_Settings.Console_Syntax_Output_ForeColor = Windows.Media.Colors.Red.ToString
+            Faster_Settings.Console_Syntax_Output_BackColor = System.Windows.Media.Color.FromArgb(255, 255, 247, 200).ToString
+            Faster_Settings.Console_Syntax_Output_ForeColor = System.Windows.Media.Colors.Red.ToString
             Faster_Settings.Console_Syntax_Output_FontStyle = "System.Windows.Controls.ComboBoxItem: Regular"
             If e.Args.Count > 0 AndAlso IO.File.Exists(e.Args(0).ToString()) Then
-                run.FileToOpen = e.Args(0).ToString()
+                Norvetix.run.FileToOpen = e.Args(0).ToString()
             End If
         Catch ex As Exception
 

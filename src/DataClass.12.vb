@@ -608,7 +608,7 @@ Partial Public Class DataClass
 
         Public ReadOnly Property Text As String
             Get
-                Return "geom_arc"
+                Return "geom_arc_bar"
             End Get
         End Property
 

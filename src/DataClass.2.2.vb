@@ -6,7 +6,7 @@ Partial Public Class DataClass
 #Region "Plot Layers"
 
     ''' <summary>
-    ''' Settings for one ggforce::geom_mark_ellipsis layer. String options hold R source text that
+    ''' Settings for one ggforce::geom_mark_ellipse layer. String options hold R source text that
     ''' is inserted verbatim. An empty string leaves the argument out, so the R default applies.
     ''' </summary>
     <Serializable()>
@@ -158,7 +158,7 @@ Partial Public Class DataClass
                 Dim R As String
                 '------------------------------------------ Determine geom
                 R = ""
-                R &= "ggforce::geom_mark_ellipsis("
+                R &= "ggforce::geom_mark_ellipse("
                 '------------------------------------------ Aes
                 If aes.Data <> "" Then R &= "data=" & aes.DataFinal & ", "
                 Dim AESProp As String = aes.GetAESProperties
@@ -199,7 +199,7 @@ Partial Public Class DataClass
                     R &= "inherit.aes=FALSE, "
                 End If
                 ' With no aes or position text and all defaults, this gives
-                ' ggforce::geom_mark_ellipsis(stat="identity", tol=0.01, n=100, expand=unit(5,
+                ' ggforce::geom_mark_ellipse(stat="identity", tol=0.01, n=100, expand=unit(5,
                 ' "mm"), radius=0, na.rm=FALSE, inherit.aes=TRUE) + followed by a newline.
                 If R.EndsWith(", ") Then R = R.Substring(0, R.Length - 2)
                 R &= ") + " & vbNewLine

@@ -878,8 +878,8 @@ Partial Public Class DataClass
 
         ''' <summary>
         ''' The smoothing layer call puts method and formula right after the position. The smoother
-        ''' options follow, then method.args wrapped in list(), and then the legend and inherit
-        ''' settings.
+        ''' options follow, then method.args wrapped in list(), and then the na.rm, legend and
+        ''' inherit settings.
         ''' </summary>
         Public ReadOnly Property RCode As String
             Get
@@ -955,6 +955,12 @@ Partial Public Class DataClass
 
                 If (method_args <> "") Then
                     str &= "method.args=list(" & method_args & "), "
+                End If
+
+                If (na_rm = True) Then
+                    str &= "na.rm=TRUE, "
+                Else
+                    str &= "na.rm=FALSE, "
                 End If
 
                 If (show_legend <> "") Then

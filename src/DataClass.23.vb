@@ -1008,7 +1008,7 @@ Partial Public Class DataClass
 
 
         Public Sub New()
-            m_geom = New stat_geom("joy")
+            m_geom = New stat_geom("path")
 
             m_geom.is_X_Applied = True
             m_geom.is_Y_Applied = True
@@ -1029,7 +1029,7 @@ Partial Public Class DataClass
                 R = ""
 
                 'data
-                R = R & "ggpubR::stat_chull("
+                R = R & "ggpubr::stat_chull("
                 If Data <> "" Then
                     R = R & "data=" & DataFinal & ", "
                 End If
@@ -1061,18 +1061,7 @@ Partial Public Class DataClass
                 R = R & "geom=""" & m_geom.Name & """, "
                 R = R & position.RCode
 
-                ' bandwidth, from and to are written bare when non-empty, so each must be a valid
-                ' R expression.
-                If bandwidth <> "" Then
-                    R = R & "bandwidth=" & bandwidth & ", "
-                End If
-                If from <> "" Then
-                    R = R & "from=" & from & ", "
-                End If
-
-                If _to <> "" Then
-                    R = R & "to=" & _to & ", "
-                End If
+                ' stat_chull takes no bandwidth, from or to, so those fields are not written.
 
                 If na_rm = True Then
                     R = R & "na.rm=TRUE, "

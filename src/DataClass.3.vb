@@ -522,7 +522,6 @@ Partial Public Class DataClass
 
         Public ReadOnly Property RCode As String
             Get
-                Dim is_sequence As Boolean = False
                 Dim R_Code As String = ""
 
                 R_Code = "suppressMessages(require(ggpubr))" & vbCrLf
@@ -549,9 +548,6 @@ Partial Public Class DataClass
                             Select Case class_type
                                 Case "Plot"
                                     call_name = arg_str
-                                    ' A Plot target is the only case that sets is_sequence, which
-                                    ' appends dev.off() after the annotate_figure call.
-                                    is_sequence = True
                                 Case "Table"
                                     call_name = "as_ggplot(" & arg_str & ")"
                                 Case "Image"
@@ -571,11 +567,12 @@ Partial Public Class DataClass
                             ' A type tag that matches none of the cases still passes the bare
                             ' name, so an unknown kind of object is never dropped.
                             If call_name = "" Then call_name = arg_str
+                            found = True
                             Exit For
 
                         End If
                     Next
-                    If found = False Then
+                    If found = True Then
                         R_Code &= call_name & ", "
                     End If
                 End If
@@ -598,12 +595,6 @@ Partial Public Class DataClass
                 ' Name<-annotate_figure().
                 If R_Code.EndsWith(", ") Then R_Code = R_Code.Substring(0, R_Code.Length - 2)
                 R_Code &= ") "
-
-                ' device off
-                If is_sequence = True Then
-                    R_Code &= vbCrLf & "dev.off()"
-
-                End If
                 Return R_Code
             End Get
         End Property
@@ -679,7 +670,7 @@ Partial Public Class DataClass
         Public m_IsUpper_Continuous_Plot As New Plot("pairs_panel")
         Public m_IsUpper_Combo_Plot As New Plot("pairs_panel")
         Public m_IsUpper_Discrete_Plot As New Plot("pairs_panel")
-        Public m_IsUpper_NA_Plot As New Plot("xx")
+        Public m_IsUpper_NA_Plot As New Plot("pairs_panel")
         Public m_IsDiag_Continuous_Plot As New Plot("pairs_panel")
         Public m_IsDiag_Discrete_Plot As New Plot("pairs_panel")
         Public m_IsDiag_NA_Plot As New Plot("pairs_panel")
@@ -950,6 +941,81 @@ Partial Public Class DataClass
                 m_Theme = value
             End Set
         End Property
+
+        ''' <summary>
+        ''' Assigns the pairs plot to Name: Name &lt;- GGally::ggpairs(...), plus the theme when
+        ''' IsThemeApplied. The settings are pasted raw (the defaults above already are R text),
+        ''' and empty ones are left out. upper, lower and diag list only the parts whose m_Is flag
+        ''' is set. Nothing is printed; RenderPlot writes Name on its own line for that.
+        ''' </summary>
+        Public ReadOnly Property RCode As String
+            Get
+                Dim c As String = Name & " <- GGally::ggpairs("
+                If Data <> "" Then c &= "data=" & DataFinal & ", "
+
+                Dim m As String = ""
+                If Colour <> "" Then m &= "colour=" & Colour & ", "
+                If Fill <> "" Then m &= "fill=" & Fill & ", "
+                If Alpha <> "" Then m &= "alpha=" & Alpha & ", "
+                If Size <> "" Then m &= "size=" & Size & ", "
+                If Group <> "" Then m &= "group=" & Group & ", "
+                If m <> "" Then c &= "mapping=aes(" & m.Substring(0, m.Length - 2) & "), "
+
+                If columns <> "" Then c &= "columns=" & columns & ", "
+                If title <> "" Then c &= "title=" & title & ", "
+
+                Dim upper As String = PanelArg("continuous", m_IsUpper_Continuous, m_IsUpper_Continuous_Mode, m_IsUpper_Continuous_Plot) &
+                    PanelArg("combo", m_IsUpper_Combo, m_IsUpper_Combo_Mode, m_IsUpper_Combo_Plot) &
+                    PanelArg("discrete", m_IsUpper_Discrete, m_IsUpper_Discrete_Mode, m_IsUpper_Discrete_Plot) &
+                    PanelArg("na", m_IsUpper_NA, m_IsUpper_NA_Mode, m_IsUpper_NA_Plot)
+                If upper <> "" Then c &= "upper=list(" & upper.Substring(0, upper.Length - 2) & "), "
+                Dim lower As String = PanelArg("continuous", m_IsLower_Continuous, m_IsLower_Continuous_Mode, m_IsLower_Continuous_Plot) &
+                    PanelArg("combo", m_IsLower_Combo, m_IsLower_Combo_Mode, m_IsLower_Combo_Plot) &
+                    PanelArg("discrete", m_IsLower_Discrete, m_IsLower_Discrete_Mode, m_IsLower_Discrete_Plot) &
+                    PanelArg("na", m_IsLower_NA, m_IsLower_NA_Mode, m_IsLower_NA_Plot)
+                If lower <> "" Then c &= "lower=list(" & lower.Substring(0, lower.Length - 2) & "), "
+                Dim diag As String = PanelArg("continuous", m_IsDiag_Continuous, m_IsDiag_Continuous_Mode, m_IsDiag_Continuous_Plot) &
+                    PanelArg("discrete", m_IsDiag_Discrete, m_IsDiag_Discrete_Mode, m_IsDiag_Discrete_Plot) &
+                    PanelArg("na", m_IsDiag_NA, m_IsDiag_NA_Mode, m_IsDiag_NA_Plot)
+                If diag <> "" Then c &= "diag=list(" & diag.Substring(0, diag.Length - 2) & "), "
+
+                If xlab <> "" Then c &= "xlab=" & xlab & ", "
+                If ylab <> "" Then c &= "ylab=" & ylab & ", "
+                If axisLabels <> "" Then c &= "axisLabels=" & axisLabels & ", "
+                If columnLabels <> "" Then c &= "columnLabels=" & columnLabels & ", "
+                If labeller <> "" Then c &= "labeller=" & labeller & ", "
+                If switch <> "" Then c &= "switch=" & switch & ", "
+                If showStrips <> "" Then c &= "showStrips=" & showStrips & ", "
+                If legend <> "" Then c &= "legend=" & legend & ", "
+                If cardinality_threshold <> "" Then c &= "cardinality_threshold=" & cardinality_threshold & ", "
+                If c.EndsWith(", ") Then c = c.Substring(0, c.Length - 2)
+                c &= ")"
+
+                ' CustomTheme.RCode ends in " + " and a line break, which is cut again.
+                If IsThemeApplied Then c &= " + " & Theme.RCode
+                c = c.TrimEnd()
+                If c.EndsWith("+") Then c = c.Substring(0, c.Length - 1).TrimEnd()
+                Return c
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' One entry of an upper, lower or diag list, "kind=value, ", or "" when the part is not
+        ''' set. The value is the quoted mode, e.g. continuous="points", or for "Custom Plot" a
+        ''' function drawing the enabled layers of the part's plot on the panel's data and
+        ''' mapping.
+        ''' </summary>
+        Private Function PanelArg(kind As String, isSet As Boolean, mode As String, panel As Plot) As String
+            If Not isSet Then Return ""
+            If mode <> "Custom Plot" Then Return kind & "=""" & mode & """, "
+            Dim f As String = "function(data, mapping, ...) ggplot(data=data, mapping=mapping) + " & vbCrLf
+            For Each obj In panel.Objects
+                If obj.IsEnabled Then f &= obj.RCode
+            Next
+            f = f.TrimEnd()
+            If f.EndsWith("+") Then f = f.Substring(0, f.Length - 1).TrimEnd()
+            Return kind & "=" & f & ", "
+        End Function
 
     End Class
 

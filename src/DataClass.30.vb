@@ -212,9 +212,9 @@ Partial Public Class DataClass
 			Dim c As String = ""
 			' facets follows "~" directly to form a one-sided formula, so facets="a + b" gives
 			' "facet_wrap(~a + b, ...". The formula must stay first because it is the only unnamed
-			' argument.
+			' argument. With facets empty it is "~.", one panel.
 			c &= "facet_wrap(~"
-			If facets<>"" Then c &= facets & ", "
+			If facets<>"" Then c &= facets & ", " Else c &= "., "
 			' nRow and nCol are inserted as raw text, so they must be R numbers or expressions.
 			' nRow="2" gives "nrow=2".
 			If nRow<>"" Then c &= "nrow=" & nRow & ", "
@@ -605,7 +605,7 @@ Partial Public Class DataClass
 			' The call has the same shape as facet_wrap plus page and switch, and it is
 			' namespace-qualified like the other ggforce calls.
 			c &= "ggforce::facet_wrap_paginate(~"
-			If facets<>"" Then c &= facets & ", "
+			If facets<>"" Then c &= facets & ", " Else c &= "., "
 			If nRow<>"" Then c &= "nrow=" & nRow & ", "
 			If nCol<>"" Then c &= "ncol=" & nCol & ", "
 			If scales<>"" Then c &= "scales =" &Chr(34) & scales & Chr(34) & ", "
@@ -926,7 +926,7 @@ Partial Public Class DataClass
 			Dim c As String = ""
 			' The call is namespace-qualified, so geofacet only needs to be installed.
 			c &= "geofacet::facet_geo(~"
-			If facets<>"" Then c &= facets & ", "
+			If facets<>"" Then c &= facets & ", " Else c &= "., "
 			' Unlike scales and strip_position, grid and label are copied in without quotes, so
 			' their text must already be valid R.
 			If grid<>"" Then c &= "grid=" & grid & ", "

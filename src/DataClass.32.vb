@@ -169,9 +169,6 @@ Partial Public Class DataClass
             End Set
         End Property
 
-        ''' <summary>
-        ''' nomargin is not written by RCode, so changing it has no effect on the generated call.
-        ''' </summary>
         Private m_nomargin As Boolean = True
         Public Property nomargin() As Boolean
             Get
@@ -292,6 +289,7 @@ Partial Public Class DataClass
                 ' base_family gets its quotes here, so the property must hold the bare family
                 ' name. A value typed with quotes would end up double-quoted.
                 If base_family <> "" Then c = c & "base_family=""" & base_family & """, "
+                If nomargin Then c = c & "nomargin=TRUE, " Else c = c & "nomargin=FALSE, "
                 ' fc, gc, gl, bc, pc and lp are pasted without added quotes, so each must hold a
                 ' complete R literal with its own quotes, as the defaults do. """black""" is the
                 ' text "black" including the quotes. A bare black would reach R as a variable
@@ -309,9 +307,9 @@ Partial Public Class DataClass
                 If lp <> "" Then c = c & "lp=" & lp & ", "
                 If axis <> "" Then c = c & "axis=" & axis & ", "
                 ' With the defaults this yields ggthemes::theme_pander(base_size=12,
-                ' base_family="sans", fc="black", gM=TRUE, gm=TRUE, gc="grey", gl="dashed",
-                ' boxes=FALSE, bc="white", pc="transparent", lp="right", axis=1) followed by " + "
-                ' and a line break.
+                ' base_family="sans", nomargin=TRUE, fc="black", gM=TRUE, gm=TRUE, gc="grey",
+                ' gl="dashed", boxes=FALSE, bc="white", pc="transparent", lp="right", axis=1)
+                ' followed by " + " and a line break.
                 If c.EndsWith(", ") Then c = c.Substring(0, c.Length - 2)
                 c = c & ") + " & vbNewLine
 

@@ -1460,6 +1460,86 @@ Partial Public Class DataClass
                 m_start = value
             End Set
         End Property
+        ''' <summary>
+        ''' R's argument is end, a reserved word in VB, hence the underscore.
+        ''' </summary>
+        Public Property _end As String
+            Get
+                Return m_end
+            End Get
+            Set(value As String)
+                m_end = value
+            End Set
+        End Property
+        Public Property na_value As String
+            Get
+                Return m_na_value
+            End Get
+            Set(value As String)
+                m_na_value = value
+            End Set
+        End Property
+        Public Property name As String
+            Get
+                Return m_name
+            End Get
+            Set(value As String)
+                m_name = value
+            End Set
+        End Property
+        Public Property breaks As String
+            Get
+                Return m_breaks
+            End Get
+            Set(value As String)
+                m_breaks = value
+            End Set
+        End Property
+        Public Property labels As String
+            Get
+                Return m_labels
+            End Get
+            Set(value As String)
+                m_labels = value
+            End Set
+        End Property
+        Public Property limits As String
+            Get
+                Return m_limits
+            End Get
+            Set(value As String)
+                m_limits = value
+            End Set
+        End Property
+        Public Property expand As String
+            Get
+                Return m_expand
+            End Get
+            Set(value As String)
+                m_expand = value
+            End Set
+        End Property
+        ''' <summary>
+        ''' Same pattern as the other colour scales. The defaults give
+        ''' scale_colour_grey(start=0.2, end=0.8, na.value="red") + and CRLF.
+        ''' </summary>
+        Public ReadOnly Property RCode As String
+            Get
+                Dim Res As String = ""
+                Res &= "scale_colour_grey("
+                If start <> "" Then Res &= "start=" & start & ", "
+                If _end <> "" Then Res &= "end=" & _end & ", "
+                If na_value <> "" Then Res &= "na.value=" & na_value & ", "
+                If name <> "" Then Res &= "name=""" & name & """, "
+                If breaks <> "" Then Res &= "breaks=" & breaks & ", "
+                If labels <> "" Then Res &= "labels=" & labels & ", "
+                If limits <> "" Then Res &= "limits=" & limits & ", "
+                If expand <> "" Then Res &= "expand=" & expand & ", "
+                If Res.EndsWith(", ") Then Res = Res.Substring(0, Res.Length - 2)
+                Res &= ") + " & vbCrLf
+                Return Res
+            End Get
+        End Property
 
     End Class
 

@@ -111,7 +111,7 @@ Partial Public Class DataClass
 
         Public ReadOnly Property Text As String
             Get
-                Return "scale_colour_manual"
+                Return "scale_shape_manual"
             End Get
         End Property
 
@@ -814,14 +814,14 @@ Partial Public Class DataClass
         End Property
 
         ''' <summary>
-        ''' With only the defaults the output is scale_alpha_manual(range=c(0.1, 1), na.value=0) +
-        ''' and CRLF.
+        ''' The range field holds the manual values. With only the defaults the output is
+        ''' scale_alpha_manual(values=c(0.1, 1), na.value=0) + and CRLF.
         ''' </summary>
         Public ReadOnly Property RCode As String
             Get
                 Dim Result As String = ""
                 Result &= "scale_alpha_manual("
-                If range <> "" Then Result &= "range=" & range & ", "
+                If range <> "" Then Result &= "values=" & range & ", "
                 If na_value <> "" Then Result &= "na.value=" & na_value & ", "
                 If name <> "" Then Result &= "name=""" & name & """, "
                 If breaks <> "" Then Result &= "breaks=" & breaks & ", "

@@ -111,10 +111,11 @@ Partial Public Class DataClass
                 r += "guides("
 
                 ' guide_obj is an untyped field, so RCode is resolved at run time. Any guide class
-                ' here works (guide_legend, guide_colourbar, guide_none). It must not be Nothing
-                ' whenever AES is set. For example, AES="colour" with a guide_none gives
-                ' "guides(colour="none") + ".
-                If AES <> "" Then r = r + AES + "=" & guide_obj.RCode & ") + " & vbCrLf
+                ' here works (guide_legend, guide_colourbar, guide_none). With no AES or no guide
+                ' the call stays empty, "guides() + ". For example, AES="colour" with a guide_none
+                ' gives "guides(colour="none") + ".
+                If AES <> "" AndAlso guide_obj IsNot Nothing Then r = r + AES + "=" & guide_obj.RCode
+                r += ") + " & vbCrLf
 
                 Return r
             End Get
@@ -187,23 +188,23 @@ Partial Public Class DataClass
                 If title <> "" Then r += "title=" & """" & title & """" & ", "
                 If title_position <> "" Then r += "title.position=" & """" & title_position & """" & ", "
                 If title_theme.IsDefined Then r += "title.theme=" & title_theme.RCode & ", "
-                If title_hjust <> "" Then r += "title.hjust=" & """" & title_hjust & """" & ", "
-                If title_vjust <> "" Then r += "title.vjust=" & """" & title_vjust & """" & ", "
+                If title_hjust <> "" Then r += "title.hjust=" & title_hjust & ", "
+                If title_vjust <> "" Then r += "title.vjust=" & title_vjust & ", "
                 ' label, byrow and reverse are always written. The argument list is therefore
                 ' never empty, and the trailing ", " is always trimmed. With all defaults this
-                ' gives "guide_legend(label=TRUE, Default.unit="line", override.aes=list(),
+                ' gives "guide_legend(label=TRUE, default.unit="line", override.aes=list(),
                 ' byrow=FALSE, reverse=FALSE)".
                 If label = True Then r += "label=TRUE, " Else r += "label=FALSE, "
                 If label_position <> "" Then r += "label.position=" & """" & label_position & """" & ", "
                 If label_theme.IsDefined Then r += "label.theme=" & label_theme.RCode & ", "
-                If label_hjust <> "" Then r += "label.hjust=" & """" & label_hjust & """" & ", "
-                If label_vjust <> "" Then r += "label.vjust=" & """" & label_vjust & """" & ", "
+                If label_hjust <> "" Then r += "label.hjust=" & label_hjust & ", "
+                If label_vjust <> "" Then r += "label.vjust=" & label_vjust & ", "
                 ' Sizes and counts are inserted raw, so they must be R numbers or expressions such
                 ' as unit(2, "cm").
                 If keywidth <> "" Then r += "keywidth=" & keywidth & ", "
                 If keyheight <> "" Then r += "keyheight=" & keyheight & ", "
                 If direction <> "" Then r += "direction=" & """" & direction & """" & ", "
-                If default_unit <> "" Then r += "Default.unit=" & default_unit & ", "
+                If default_unit <> "" Then r += "default.unit=" & default_unit & ", "
                 If override_aes <> "" Then r += "override.aes=" & override_aes & ", "
                 If nrow <> "" Then r += "nrow=" & nrow & ", "
                 If ncol <> "" Then r += "ncol=" & ncol & ", "
@@ -274,15 +275,15 @@ Partial Public Class DataClass
                 If title <> "" Then r += "title=" & """" & title & """" & ", "
                 If title_position <> "" Then r += "title.position=" & """" & title_position & """" & ", "
                 If title_theme.IsDefined Then r += "title.theme=" & title_theme.RCode & ", "
-                If title_hjust <> "" Then r += "title.hjust=" & """" & title_hjust & """" & ", "
-                If title_vjust <> "" Then r += "title.vjust=" & """" & title_vjust & """" & ", "
+                If title_hjust <> "" Then r += "title.hjust=" & title_hjust & ", "
+                If title_vjust <> "" Then r += "title.vjust=" & title_vjust & ", "
                 ' The Boolean options are always written, as in guide_legend. The call therefore
                 ' always has arguments and the trailing ", " is always trimmed.
                 If label = True Then r += "label=TRUE, " Else r += "label=FALSE, "
                 If label_position <> "" Then r += "label.position=" & """" & label_position & """" & ", "
                 If label_theme.IsDefined Then r += "label.theme=" & label_theme.RCode & ", "
-                If label_hjust <> "" Then r += "label.hjust=" & """" & label_hjust & """" & ", "
-                If label_vjust <> "" Then r += "label.vjust=" & """" & label_vjust & """" & ", "
+                If label_hjust <> "" Then r += "label.hjust=" & label_hjust & ", "
+                If label_vjust <> "" Then r += "label.vjust=" & label_vjust & ", "
                 If barwidth <> "" Then r += "barwidth=" & barwidth & ", "
                 If barheight <> "" Then r += "barheight=" & barheight & ", "
                 If nbin <> "" Then r += "nbin=" & nbin & ", "
@@ -291,7 +292,7 @@ Partial Public Class DataClass
                 If draw_ulim = True Then r += "draw.ulim=TRUE, " Else r += "draw.ulim=FALSE, "
                 If draw_llim = True Then r += "draw.llim=TRUE, " Else r += "draw.llim=FALSE, "
                 If direction <> "" Then r += "direction=" & """" & direction & """" & ", "
-                If default_unit <> "" Then r += "Default.unit=" & default_unit & ", "
+                If default_unit <> "" Then r += "default.unit=" & default_unit & ", "
                 If reverse = True Then r += "reverse=TRUE, " Else r += "reverse=FALSE, "
                 If order <> "" Then r += "order=" & order & ", "
 

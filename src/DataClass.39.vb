@@ -305,7 +305,7 @@ Partial Public Class DataClass
         Private m_alpha As String = "1"
         ''' <summary>
         ''' If no field in this block is changed, RCode returns
-        ''' viridis::scale_colour_viridis(alpha=1, begin=0, end=1, direction=-1, discrete=FALSE,
+        ''' viridis::scale_colour_viridis(alpha=1, begin=0, end=1, direction=1, discrete=FALSE,
         ''' option="D", na.value="grey50", guide="colourbar") + followed by a line break. Setting a
         ''' text field to an empty string drops that argument, so R's own default applies to it.
         ''' </summary>
@@ -484,14 +484,14 @@ Partial Public Class DataClass
                     str = str & "end=" & _end & ", "
                 End If
 
-                ' CBool turns the "True"/"False" text from the getter back into a Boolean. True is
-                ' written as direction=1 and False as direction=-1, so with the default of False
-                ' the call carries direction=-1. Unlike the text options, this argument is never
-                ' left out.
+                ' CBool turns the "True"/"False" text from the getter back into a Boolean. True
+                ' means reversed, as the panel's "reversed" box shows it, and is written as
+                ' direction=-1; False, the default, as direction=1. Unlike the text options, this
+                ' argument is never left out.
                 If (CBool(direction)) Then
-                    str = str & "direction=1, "
-                Else
                     str = str & "direction=-1, "
+                Else
+                    str = str & "direction=1, "
                 End If
 
                 ' discrete is written on every call as the R logical literal TRUE or FALSE. It has
@@ -748,12 +748,12 @@ Partial Public Class DataClass
                     str = str & "end=" & _end & ", "
                 End If
 
-                ' True is written as direction=1 and False as direction=-1, the same mapping as in
-                ' scale_colour_viridis. The argument is always present.
+                ' True (reversed) is written as direction=-1 and False as direction=1, the same
+                ' mapping as in scale_colour_viridis. The argument is always present.
                 If (CBool(direction)) Then
-                    str = str & "direction=1, "
-                Else
                     str = str & "direction=-1, "
+                Else
+                    str = str & "direction=1, "
                 End If
 
                 If (discrete) Then

@@ -1361,8 +1361,9 @@ Partial Public Class DataClass
         Private m_IsEnabled As Boolean = True
         Public ReadOnly Property Text As String
             Get
-                ' Fixed display name for the list, not an R function name.
-                Return "custom"
+                ' The name the plot is built with, not an R function name; loading a project
+                ' looks for it.
+                Return "gg_custom"
             End Get
         End Property
 

@@ -73,7 +73,7 @@ Partial Public Class DataClass
         ''' </summary>
         Public ReadOnly Property Text() As String
             Get
-                Return "geom_text_repel"
+                Return "geom_label_repel"
             End Get
         End Property
         Public ReadOnly Property Image() As String
@@ -1120,9 +1120,9 @@ Partial Public Class DataClass
         Private m_aes As geom_aes
         Private m_position As New ggPosition("identity")
         ''' <summary>
-        ''' This starts as joy and is written as stat="joy" unless changed or cleared.
+        ''' This starts as identity and is written as stat="identity" unless changed or cleared.
         ''' </summary>
-        Private m_stat As String = "joy"
+        Private m_stat As String = "identity"
         ''' <summary>
         ''' Starts non-empty, so gradient_lwd=0.5 is written unless the field is cleared.
         ''' </summary>

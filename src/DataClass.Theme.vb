@@ -3,6 +3,21 @@ Partial Public Class DataClass
     Partial Public Class CustomTheme
         ' Custom GG Theme for Plot object
 
+        ' Backing fields of the properties below. OptionalField lets a theme saved without them
+        ' load; the element objects start as New because RCode reads IsDefined on them.
+        <System.Runtime.Serialization.OptionalField> Private m_plot_title As New ggText
+        <System.Runtime.Serialization.OptionalField> Private m_plot_subtitle As New ggText
+        <System.Runtime.Serialization.OptionalField> Private m_plot_caption As New ggText
+        <System.Runtime.Serialization.OptionalField> Private m_plot_margin As String = ""
+        <System.Runtime.Serialization.OptionalField> Private m_strip_background As New ggRect
+        <System.Runtime.Serialization.OptionalField> Private m_strip_placement As String = ""
+        <System.Runtime.Serialization.OptionalField> Private m_strip_text As New ggText
+        <System.Runtime.Serialization.OptionalField> Private m_strip_text_x As New ggText
+        <System.Runtime.Serialization.OptionalField> Private m_strip_text_y As New ggText
+        <System.Runtime.Serialization.OptionalField> Private m_strip_switch_pad_grid As String = ""
+        <System.Runtime.Serialization.OptionalField> Private m_strip_switch_pad_wrap As String = ""
+        <System.Runtime.Serialization.OptionalField> Private m_complete As Boolean = False
+
         Public Property plot_title As ggText
             Get
                 Return m_plot_title
@@ -158,6 +173,7 @@ Partial Public Class DataClass
                 If axis_line_y.IsDefined Then c += "axis.line.y=" & axis_line_y.RCode & ", " & vbCrLf
 
                 If legend_background.IsDefined Then c += "legend.background=" & legend_background.RCode & ", " & vbCrLf
+                If legend_margin <> "" Then c += "legend.margin=" & legend_margin & ", " & vbCrLf
 
                 If legend_spacing <> "" Then c += "legend.spacing=" & legend_spacing & ", " & vbCrLf
                 If legend_spacing_x <> "" Then c += "legend.spacing.x=" & legend_spacing_x & ", " & vbCrLf
@@ -208,7 +224,7 @@ Partial Public Class DataClass
                 If panel_grid_minor_y.IsDefined Then c += "panel.grid.minor.y=" & panel_grid_minor_y.RCode & ", " & vbCrLf
 
                 ' Written without quotes, so the stored text must be an R logical such as TRUE.
-                If m_panel_ontop <> "" Then c += "panel.ontop=" & m_panel_ontop & ", " & vbCrLf
+                If panel_ontop <> "" Then c += "panel.ontop=" & panel_ontop & ", " & vbCrLf
 
                 If plot_background.IsDefined Then c += "plot.background=" & plot_background.RCode & ", " & vbCrLf
                 If plot_title.IsDefined Then c += "plot.title=" & plot_title.RCode & ", " & vbCrLf

@@ -1253,6 +1253,91 @@ Partial Public Class DataClass
 
 #End Region
 
+        ''' <summary>
+        ''' The plot's R code: Name assigned a ggplot of DataFinal with the plot-level aesthetics,
+        ''' then the RCode of every enabled object in list order. Each object's code ends in " + "
+        ''' and a line break; the last one is cut, so the text is one complete assignment and
+        ''' nothing is printed (the callers print, or pass Name to ggplotly). Example: Name "p1",
+        ''' Data "d", x "wt", y "mpg" and one point layer give
+        ''' p1 &lt;- ggplot(data=d, aes(x=wt, y=mpg)) + CRLF geom_point(...).
+        ''' With IsBackgroundMap the plot is drawn on a map fetched once into bg_&lt;Name&gt;_Map;
+        ''' the map setters above remove that variable, so the next run fetches it anew.
+        ''' </summary>
+        Public ReadOnly Property RCode As String
+            Get
+                Dim aesStr As String = ""
+                If x <> "" Then aesStr &= "x=" & x & ", "
+                If y <> "" Then aesStr &= "y=" & y & ", "
+                If Alpha <> "" Then aesStr &= "alpha=" & Alpha & ", "
+                If Colour <> "" Then aesStr &= "colour=" & Colour & ", "
+                If Fill <> "" Then aesStr &= "fill=" & Fill & ", "
+                If Size <> "" Then aesStr &= "size=" & Size & ", "
+                If Group <> "" Then aesStr &= "group=" & Group & ", "
+                ' text, frame and ids are read only by plotly, so they are written only for an
+                ' interactive plot.
+                If IsInteractive Then
+                    If iText <> "" Then aesStr &= "text=" & iText & ", "
+                    If iFrame <> "" Then aesStr &= "frame=" & iFrame & ", "
+                    If iIds <> "" Then aesStr &= "ids=" & iIds & ", "
+                End If
+                If aesStr.EndsWith(", ") Then aesStr = aesStr.Substring(0, aesStr.Length - 2)
+
+                Dim base As String = "ggplot("
+                If Data <> "" Then base &= "data=" & DataFinal & ", "
+                base &= "aes(" & aesStr & "))"
+
+                Dim code As String = ""
+                If IsBackgroundMap Then
+                    Dim mapName As String = "bg_" & Name & "_Map"
+                    code &= "if(!exists(""" & mapName & """)) " & mapName & " <- ggmap::get_map(" & MapArguments() & ")" & vbCrLf
+                    ' ggmap draws the map; base_layer keeps the plot's data and aesthetics for
+                    ' the layers.
+                    If Data <> "" Then
+                        code &= Name & " <- ggmap::ggmap(" & mapName & ", base_layer=" & base & ") + " & vbCrLf
+                    Else
+                        code &= Name & " <- ggmap::ggmap(" & mapName & ") + " & vbCrLf
+                    End If
+                Else
+                    code &= Name & " <- " & base & " + " & vbCrLf
+                End If
+
+                For Each obj In Objects
+                    If obj.IsEnabled Then code &= obj.RCode
+                Next
+
+                ' Cuts the " + " and line break after the last piece.
+                code = code.TrimEnd()
+                If code.EndsWith("+") Then code = code.Substring(0, code.Length - 1).TrimEnd()
+                Return code
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' Arguments of ggmap::get_map. LocationDefinition picks the location: an address, a
+        ''' centre c(lon, lat), or a box whose corners are (Lon, Lat) bottom left and (Lon2, Lat2)
+        ''' top right, as win_OnlineMap returns them. MapType is "source maptype", e.g. "stamen
+        ''' toner", or "open street map". Zoom is written only when AutoZoom is off.
+        ''' </summary>
+        Private Function MapArguments() As String
+            Dim a As String = ""
+            If LocationDefinition = "Lat / Long" Then
+                a &= "location=c(lon=" & Lon.ToString.Replace(",", ".") & ", lat=" & Lat.ToString.Replace(",", ".") & "), "
+            ElseIf LocationDefinition = "Bounding Box" Then
+                a &= "location=c(left=" & Lon.ToString.Replace(",", ".") & ", bottom=" & Lat.ToString.Replace(",", ".") &
+                    ", right=" & Lon2.ToString.Replace(",", ".") & ", top=" & Lat2.ToString.Replace(",", ".") & "), "
+            Else
+                a &= "location=""" & LocationAdress & """, "
+            End If
+            If Not AutoZoom Then a &= "zoom=" & Zoom & ", "
+            If MapType = "open street map" Then
+                a &= "source=""osm"", "
+            ElseIf MapType.Contains(" ") Then
+                a &= "source=""" & MapType.Substring(0, MapType.IndexOf(" ")) & """, maptype=""" & MapType.Substring(MapType.IndexOf(" ") + 1) & """, "
+            End If
+            If bwColor Then a &= "color=""bw"", "
+            If a.EndsWith(", ") Then a = a.Substring(0, a.Length - 2)
+            Return a
+        End Function
 
     End Class
 

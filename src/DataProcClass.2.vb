@@ -99,8 +99,8 @@ Partial Public Class DataProcClass
 
                     cmd = cmd & "if (is_ok_stgr==TRUE) {" & vbCrLf
                     ' Runs only after every step succeeded.
-                    cmd = cmd & "if(exists("" stgr_x"")==T) rm(stgr_x)  " & vbCrLf
-                    cmd = cmd & "if(exists("" out_x"")==T)  rm(out_x)" & vbCrLf
+                    cmd = cmd & "if(exists(""stgr_x"")==T) rm(stgr_x)  " & vbCrLf
+                    cmd = cmd & "if(exists(""out_x"")==T)  rm(out_x)" & vbCrLf
                     cmd = cmd & "if(exists(""" & m_Name & """)==T) print(paste( ""Norvetix:DT:OK:"", deparse(substitute(" & m_Name & "))))" & vbCrLf
                     cmd = cmd & "}" & vbCrLf
 
@@ -574,8 +574,8 @@ Partial Public Class DataProcClass
 
                 If Not (Me._Text = "") Then
                     ' _Text is wrapped in double quotes here, so unlike the other string fields it
-                    ' holds raw text rather than an R literal.
-                    cmd = cmd & "text= """ & Me._Text & """, "
+                    ' holds raw text rather than an R literal; its backslashes and quotes are escaped.
+                    cmd = cmd & "text= """ & Me._Text.Replace("\", "\\").Replace("""", "\""") & """, "
                 End If
 
                 ' Several arguments are always emitted, so the call always ends in ", ", which is
@@ -741,13 +741,15 @@ Partial Public Class DataProcClass
             Get
                 Dim cmd As String = ""
                 ' Double quotes become single quotes so the connection string can't close the
-                ' surrounding R string literal.
-                cmd = cmd & "ch <- RODBC::odbcDriverConnect(""" & connectionString.Replace("""", "'") & """)" & vbCrLf
+                ' surrounding R string literal, and backslashes (server\instance, paths) are doubled.
+                cmd = cmd & "ch <- RODBC::odbcDriverConnect(""" & connectionString.Replace("\", "\\").Replace("""", "'") & """)" & vbCrLf
                 ' The SQL is flattened to one line: CRLF becomes a space and runs of whitespace
                 ' shrink to one. Example: "SELECT *" CRLF "   FROM t" -> "SELECT * FROM t". Runs
                 ' of spaces inside SQL string literals are collapsed as well.
                 Dim txt As String = System.Text.RegularExpressions.Regex.Replace(SQLcommand.Replace(vbCrLf, " ").ToString(), "\s{2,}", " ")
-                txt = txt.Trim
+                ' Backslashes and double quotes are escaped for the R literal only; the database
+                ' receives the SQL unchanged.
+                txt = txt.Trim.Replace("\", "\\").Replace("""", "\""")
                 cmd = cmd & parent.Name & " <- RODBC::sqlQuery(ch, paste(""" & txt & """))" & vbCrLf
                 cmd = cmd & "RODBC::odbcClose(ch)" & vbCrLf
                 Return cmd

@@ -62,10 +62,10 @@ Partial Public Class DataProcClass
                 ' and returns FALSE instead of stopping, so the error shows up at the sqldf call.
                 Dim cmd = "suppressMessages(require(sqldf))" & vbNewLine
                 If sql <> "" Then
-                    ' The query goes between R double quotes with no escaping. It must not contain
-                    ' a double quote, or a backslash that R would read as an escape. An empty
-                    ' query emits only the package line and leaves the dataset unchanged.
-                    cmd &= parent.Name & " <- sqldf(""" & sql & """)" & vbNewLine
+                    ' The query goes between R double quotes with its backslashes and double quotes
+                    ' escaped, so sqldf receives it unchanged. An empty query emits only the
+                    ' package line and leaves the dataset unchanged.
+                    cmd &= parent.Name & " <- sqldf(""" & sql.Replace("\", "\\").Replace("""", "\""") & """)" & vbNewLine
                 End If
                 Return cmd
             End Get
@@ -1363,21 +1363,8 @@ Partial Public Class DataProcClass
         Public ReadOnly Property RCode As String
             Get
                 Dim cmd As String
-                ' Rejects a step where the same column Name is in both cols and nest_cols. A
-                ' message box is shown and Nothing is returned instead of a script line, so every
-                ' caller of RCode has to accept Nothing. The check compares every pair, which is
-                ' cols.Count times nest_cols.Count comparisons.
-                For Each col In cols
-                    For Each ncol In nest_cols
-                        If ncol.Name = col.Name Then
-                            'имя столбца не может быть и в nest и в cols
-                            MessageBox.Show("Error in data_complete function definition.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
-                            Return Nothing
-                        End If
-                    Next
-                Next
-
-
+                ' A column Name in both cols and nest_cols is left for R to reject ("Names must
+                ' be unique"), so the step fails like any other.
                 cmd = ""
 
                 cmd = parent.Name & " <- tidyr::complete(" & parent.Name & ", "

@@ -700,13 +700,13 @@ Partial Public Class DataProcClass
 
                 Dim tstr As String = ""
 
-                tstr = parent.Name & " <- head(" & parent.Name & ", "
+                tstr = parent.Name & " <- head(" & parent.Name
 
                 ' n is the second positional argument of head. The default "12" keeps the first 12
                 ' rows, and a negative value such as "-2" keeps all but the last two.
-                If n <> "" Then
-                    tstr &= n & ")" & vbNewLine
-                End If
+                ' An empty n leaves R's default of 6 rows.
+                If n <> "" Then tstr &= ", " & n
+                tstr &= ")" & vbNewLine
 
                 Return tstr
 
@@ -770,13 +770,13 @@ Partial Public Class DataProcClass
 
                 Dim tstr As String = ""
 
-                tstr = parent.Name & " <- tail(" & parent.Name & ", "
+                tstr = parent.Name & " <- tail(" & parent.Name
 
                 ' n is the second positional argument of tail. The default "12" keeps the last 12
                 ' rows, and a negative value such as "-2" keeps all but the first two.
-                If n <> "" Then
-                    tstr &= n & ")" & vbNewLine
-                End If
+                ' An empty n leaves R's default of 6 rows.
+                If n <> "" Then tstr &= ", " & n
+                tstr &= ")" & vbNewLine
 
                 Return tstr
 
@@ -1172,8 +1172,8 @@ Partial Public Class DataProcClass
         End Property
         ''' <summary>
         ''' Builds one summarize_at call. With columns a and b, funs "mean" and args "na.rm=TRUE"
-        ''' the result is "ds &lt;- dplyr::summarize_at(ds, vars(a, b), ", a line break, then
-        ''' "funs(mean), na.rm=TRUE)".
+        ''' the result is "ds &lt;- dplyr::summarize_at(ds, vars(a, b), list(mean), na.rm=TRUE)".
+        ''' funs() is not written: dplyr deprecates it, and the step wrapper fails on the warning.
         ''' </summary>
         Public ReadOnly Property RCode As String
             Get
@@ -1192,16 +1192,13 @@ Partial Public Class DataProcClass
                     If tstr.EndsWith(", ") Then
                         tstr = tstr.Substring(0, tstr.Length - 2)
                     End If
-                    ' The vars() group is closed with a comma and a line break, so funs() starts
-                    ' on its own line. The text now ends in the line break rather than ", ", so
-                    ' the trim below only removes a separator added after this point.
-                    tstr &= "), " & vbNewLine
+                    tstr &= "), "
                 End If
 
 
-                ' An empty funs is omitted entirely rather than written as an empty funs().
+                ' An empty funs is omitted entirely rather than written as an empty list().
                 If funs <> "" Then
-                    tstr &= "funs(" & funs & "), "
+                    tstr &= "list(" & funs & "), "
 
                 End If
 

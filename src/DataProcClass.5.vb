@@ -446,8 +446,9 @@ Partial Public Class DataProcClass
                 ElseIf Mode = "yx" Then
                     ' In "yx" mode the operands swap: the result is the rows of y not found in the
                     ' current dataset, and it still replaces the current dataset.
-                    Out = parent.Name & " <- dplyr::setdiff(" & y & ", "
-                    If y <> "" Then Out &= parent.Name & ", "
+                    Out = parent.Name & " <- dplyr::setdiff("
+                    If y <> "" Then Out &= y & ", "
+                    Out &= parent.Name & ", "
                 End If
 
                 If Out.EndsWith(", ") Then Out = Out.Substring(0, Out.Length - 2)
@@ -1163,15 +1164,15 @@ Partial Public Class DataProcClass
 
                 ' With no colNAme, the updated values overwrite col.
                 If colNAme = "" Then
-                    ' update() is written without the lubridate:: prefix used elsewhere, so it
-                    ' resolves through R's generic update; lubridate's date-time method must be
-                    ' available in the session when the script runs.
                     Out = parent.Name & "$" & col & " <- update(" & parent.Name & "$" & col & ", "
                 Else
                     ' Unlike the other date steps, colNAme goes in unquoted here, so it must be a
                     ' syntactic R name. The source is still col, so the original column is kept.
                     Out = parent.Name & "$" & colNAme & " <- update(" & parent.Name & "$" & col & ", "
                 End If
+                ' lubridate exports no update(); R's generic update reaches lubridate's Date and
+                ' POSIXt methods only once its namespace is loaded, so the step loads it first.
+                Out = "invisible(loadNamespace(""lubridate""))" & vbCrLf & Out
 
                 If year <> "" Then Out &= "year=" & year & ", "
                 If month <> "" Then Out &= "month=" & month & ", "

@@ -455,7 +455,7 @@ Partial Public Class DataProcClass
                 ' order: years, months, days, hours, minutes, seconds. Reordering these lines
                 ' changes the order in which they are applied.
                 If year <> "" Then line = line + "lubridate::years(" + Me.year + ")+ "
-                If month <> "" Then line = line + "months(" + Me.month + ")+ "
+                If month <> "" Then line = line + "lubridate::period(month=" + Me.month + ")+ "
                 If day <> "" Then line = line + "lubridate::days(" + Me.day + ")+ "
                 If hour <> "" Then line = line + "lubridate::hours(" + Me.hour + ")+ "
                 If min <> "" Then line = line + "lubridate::minutes(" + Me.min + ")+ "

@@ -447,9 +447,9 @@ Partial Public Class DataProcClass
                     Dim str As String = ""
                     ' str_locate returns a matrix with a start and an end column. rowwise() makes
                     ' each row's call return a one-row matrix that [[mode]] can reduce to one
-                    ' number per row. The data frame stays rowwise after this step, and later
-                    ' steps built on it inherit that grouping.
-                    str = parent.Name & " <- " & parent.Name & " %>% rowwise() %>% dplyr::mutate("
+                    ' number per row. The result is ungrouped again, so later steps see no
+                    ' row-wise grouping.
+                    str = parent.Name & " <- " & parent.Name & " %>% dplyr::rowwise() %>% dplyr::mutate("
                     str = str & colNAme & "=stringr::str_locate("
 
                     If col <> "" Then
@@ -466,10 +466,10 @@ Partial Public Class DataProcClass
 
                     ' The first parenthesis closes str_locate before indexing, and the last closes
                     ' mutate. For example, Name "df", colNAme "pos", col "x", pattern "a" stored
-                    ' with its quotes and mode "2" give df <- df %>% rowwise() %>%
-                    ' dplyr::mutate(pos=stringr::str_locate(x, pattern="a")[[2]]), which is the
-                    ' end position of the first match.
-                    str = str & ")[[" & mode & "]])" & vbCrLf
+                    ' with its quotes and mode "2" give df <- df %>% dplyr::rowwise() %>%
+                    ' dplyr::mutate(pos=stringr::str_locate(x, pattern="a")[[2]]) %>%
+                    ' dplyr::ungroup(), where pos is the end position of the first match.
+                    str = str & ")[[" & mode & "]]) %>% dplyr::ungroup()" & vbCrLf
 
                     Return str
                 Else

@@ -20,6 +20,10 @@ Partial Public Class DataProcClass
                 isValid = False
             Case "data_excel"
                 isValid = False
+            Case "data_dbf"
+                isValid = False
+            Case "data_custom"
+                isValid = False
             Case "data_us_cities"
                 isValid = False
             Case "data_world_cities"

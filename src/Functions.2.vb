@@ -18,6 +18,9 @@ Partial Module Functions
                 Do While s.Length >= 0
                     If Not IsNothing(s) Then
                         If s.Length > 0 Then
+                            ' A failure while handling one line is swallowed, so reading continues
+                            ' with the next line.
+                            Try
                             If s.Contains("Norvetix:DT:OK") Then
                                 ' R prints markers as, for example, [1] "Norvetix:DT:OK:sales".
                                 ' Stripping spaces, quotes and prompt characters gives
@@ -74,7 +77,8 @@ Partial Module Functions
                                     Dim pkg_s As String = split_s(2)
                                     Dim ans As MessageBoxResult = MessageBox.Show("In used R Runtime are following packages missing:" & vbNewLine & vbNewLine & split_s(2).ToString.Replace(",", ", ") & vbNewLine & vbNewLine & "Can you install missing packages now? (This process can be time-consuming).", "Warning", MessageBoxButton.YesNo, MessageBoxImage.Exclamation)
                                     If ans = MessageBoxResult.Yes Then
-                                        InstallRequiredPackages()
+                                        ' Its clipboard branch needs the STA UI thread.
+                                        Application.Current.Dispatcher.Invoke(Sub() InstallRequiredPackages())
                                     End If
                                 End If
                             Else
@@ -87,6 +91,9 @@ Partial Module Functions
                                 End If
 
                             End If
+                            Catch ex As Exception
+
+                            End Try
                         End If
                     End If
                     s = m_Process.StandardOutput.ReadLine()

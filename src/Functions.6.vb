@@ -10,17 +10,9 @@ Partial Module Functions
             Dim Result As String = ""
             For i As Integer = 0 To Input.Length - 1
                 If Input.Substring(i, 1) = "\" Then
-                    ' True when another character follows; a trailing backslash is always doubled,
-                    ' so "a\b" and "a\" become "a\\b" and "a\\".
-                    If i + 2 <= Input.Length Then
-                        If Input.Substring(i + 1, 1) <> "\" Then
-                            Result &= "\\"
-                        Else
-                            Result &= "\"
-                        End If
-                    Else
-                        Result &= "\\"
-                    End If
+                    ' Every backslash is doubled for the R string, so "a\b" and "a\\" become
+                    ' "a\\b" and "a\\\\".
+                    Result &= "\\"
                 Else
                     Result &= Input.Substring(i, 1)
                 End If

@@ -103,7 +103,7 @@ Partial Module Functions
                 Next i
 
 
-                If nvname.Length > 0 Then
+                If nvname2.Length > 0 Then
                     Dim objr As New DataClass.Plot(nvname2)
                     My.Application.lst_Plot.Add(objr)
                     DisplayPlots()
@@ -146,7 +146,7 @@ Partial Module Functions
                     End If
                 Next i
 
-                If newName.Length > 0 Then
+                If newName2.Length > 0 Then
                     Dim r As New DataClass.Table(newName2)
                     My.Application.lst_Plot.Add(r)
                     DisplayPlots()
@@ -187,7 +187,7 @@ Partial Module Functions
                     End If
                 Next i
 
-                If newName.Length > 0 Then
+                If newName2.Length > 0 Then
                     Dim r2 As New DataClass._Image(newName2)
                     My.Application.lst_Plot.Add(r2)
                     DisplayPlots()
@@ -228,7 +228,7 @@ Partial Module Functions
                     End If
                 Next i
 
-                If newName.Length > 0 Then
+                If newName2.Length > 0 Then
                     Dim r2 As New DataClass._Text(newName2)
                     My.Application.lst_Plot.Add(r2)
                     DisplayPlots()
@@ -270,7 +270,7 @@ Partial Module Functions
                     End If
                 Next i
 
-                If newName.Length > 0 Then
+                If newName2.Length > 0 Then
                     Dim annotation As New DataClass._Pairs(newName2)
                     My.Application.lst_Plot.Add(annotation)
                     DisplayPlots()
@@ -313,7 +313,7 @@ Partial Module Functions
                 Next i
 
 
-                If newName.Length > 0 Then
+                If newName2.Length > 0 Then
                     Dim annotation As New DataClass._TextParagraph(newName2)
                     My.Application.lst_Plot.Add(annotation)
                     DisplayPlots()
@@ -356,7 +356,7 @@ Partial Module Functions
                 Next i
 
 
-                If newName.Length > 0 Then
+                If newName2.Length > 0 Then
                     Dim annotation As New DataClass._grid_layout(newName2)
                     My.Application.lst_Plot.Add(annotation)
                     DisplayPlots()
@@ -399,7 +399,7 @@ Partial Module Functions
                 Next i
 
 
-                If newName.Length > 0 Then
+                If newName2.Length > 0 Then
                     Dim annotation As New DataClass._Annotation(newName2)
                     My.Application.lst_Plot.Add(annotation)
                     DisplayPlots()
@@ -434,8 +434,11 @@ Partial Module Functions
 
     Public Sub RefreshPlotDefinition()
         Try
-            Dim mainwindow = CType(Application.Current.MainWindow, MainWindow)
-            mainwindow.myPlotDefinition.RefreshPanel()
+            ' Also called from R's output thread, so the work runs on the UI thread.
+            Application.Current.Dispatcher.Invoke(Sub()
+                                                      Dim mainwindow = CType(Application.Current.MainWindow, MainWindow)
+                                                      mainwindow.myPlotDefinition.RefreshPanel()
+                                                  End Sub)
         Catch ex As Exception
         End Try
     End Sub

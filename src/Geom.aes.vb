@@ -153,7 +153,7 @@ Partial Public Class DataClass
             ' The field mapId is written as the argument map_id.
             If Not mapId = "" And g_isUsed_mapId Then res += "map_id=" & mapId & ", "
 
-            If Not sample = "" And g_isUsed_sample Then res += "x=" & x & ", "
+            If Not sample = "" And g_isUsed_sample Then res += "sample=" & sample & ", "
             ' From here on each property is also gated by its g_isAES_ flag, and
             ' GetNonAESProperties gates it by the negation, so a used, non-empty value lands in
             ' exactly one of the two lists.
@@ -274,6 +274,137 @@ Partial Public Class DataClass
 
             Return res
         End Function
+
+        ''' <summary>
+        ''' Sets every g_isUsed flag from Name, the way the stat_geom Name setter does for stats:
+        ''' each flag is cleared, then the case for this geometry switches on the aesthetics it
+        ''' takes. frame, text and ids follow the plot's IsInteractive. Called by the constructor
+        ''' and again whenever the plot's IsInteractive is set. g_isAES flags are left alone, so a
+        ''' user's choice between mapping and fixed value survives.
+        ''' </summary>
+        Public Sub SetAESVisibility()
+            g_isUsed_group = False : g_isUsed_x = False : g_isUsed_x0 = False : g_isUsed_y0 = False
+            g_isUsed_r = False : g_isUsed_explode = False : g_isUsed_r0 = False : g_isUsed_start = False
+            g_isUsed_end = False : g_isUsed_sample = False : g_isUsed_xend = False : g_isUsed_xmax = False
+            g_isUsed_xmin = False : g_isUsed_xintercept = False : g_isUsed_yintercept = False : g_isUsed_slope = False
+            g_isUsed_intercept = False : g_isUsed_y = False : g_isUsed_yend = False : g_isUsed_ymax = False
+            g_isUsed_ymin = False : g_isUsed_z = False : g_isUsed_map = False : g_isUsed_mapId = False
+            g_isUsed_lower = False : g_isUsed_middle = False : g_isUsed_upper = False : g_isUsed_alpha = False
+            g_isUsed_color = False : g_isUsed_fill = False : g_isUsed_size = False : g_isUsed_stroke = False
+            g_isUsed_lineheight = False : g_isUsed_shape = False : g_isUsed_linetype = False : g_isUsed_label = False
+            g_isUsed_family = False : g_isUsed_fontface = False : g_isUsed_hjust = False : g_isUsed_vjust = False
+            g_isUsed_angle = False : g_isUsed_weigth = False : g_isUsed_width = False : g_isUsed_height = False
+            g_isUsed_radius = False : g_isUsed_scale = False : g_isUsed_min_height = False : g_isUSed_min_width = False
+            g_isUsed_rel_min_height = False : g_isUsed_area = False : g_isUsed_subgroup = False : g_isUsed_conds = False
+
+            ' Same table as stat_geom.Name (src/DataClass.18.vb), with heigth read as height. The
+            ' cases marked "geom" are names only geom layers pass.
+            Select Case Name
+                Case "voronoi_tile", "delaunay_tile"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_alpha = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "mark_rect", "mark_ellipsis", "mark_circle", "mark_hull"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_group = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
+                Case "sina"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_size = True : g_isUsed_alpha = True : g_isUsed_shape = True : g_isUsed_stroke = True
+                Case "circle"
+                    g_isUsed_x0 = True : g_isUsed_y0 = True : g_isUsed_r = True : g_isUsed_group = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
+                Case "bezier", "link2", "bspline"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_color = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
+                Case "link"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_xend = True : g_isUsed_yend = True : g_isUsed_group = True : g_isUsed_color = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
+                Case "bspline_closed"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
+                Case "arc"
+                    g_isUsed_x0 = True : g_isUsed_y0 = True : g_isUsed_r = True : g_isUsed_start = True : g_isUsed_end = True : g_isUsed_color = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
+                Case "arc_bar"
+                    g_isUsed_x0 = True : g_isUsed_y0 = True : g_isUsed_r = True : g_isUsed_explode = True : g_isUsed_r0 = True : g_isUsed_start = True : g_isUsed_end = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
+                Case "blank"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True
+                Case "horizon", "bkde2d", "bkde", "encircle", "area", "polygon", "raster"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "point", "count", "lollipop", "beeswarm", "quasirandom" ' beeswarm, quasirandom: geom
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_shape = True : g_isUsed_size = True : g_isUsed_stroke = True
+                Case "xspline", "line", "path", "step", "rug", "density_2d", "rangeframe" ' rangeframe: geom
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "stepribbon"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_ymin = True : g_isUsed_ymax = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_group = True
+                Case "ash"
+                    g_isUsed_x = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_group = True
+                Case "dumbbell"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_xend = True : g_isUsed_yend = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_group = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "mosaic" ' geom: ggmosaic takes x=product(...), conds, fill and weight
+                    g_isUsed_x = True : g_isUsed_conds = True : g_isUsed_fill = True : g_isUsed_weigth = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "treemap"
+                    g_isUsed_area = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_subgroup = True
+                Case "treemap_subgroup_border"
+                    g_isUsed_area = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_subgroup = True
+                Case "treemap_subgroup_text", "treemap_text"
+                    g_isUsed_area = True : g_isUsed_label = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_size = True : g_isUsed_family = True : g_isUsed_fontface = True : g_isUsed_angle = True : g_isUsed_subgroup = True
+                Case "fit_text"
+                    g_isUsed_label = True : g_isUsed_x = True : g_isUsed_xmin = True : g_isUsed_xmax = True : g_isUsed_width = True : g_isUsed_y = True : g_isUsed_ymin = True : g_isUsed_ymax = True : g_isUsed_height = True : g_isUsed_alpha = True : g_isUsed_angle = True : g_isUsed_color = True : g_isUsed_family = True : g_isUsed_fontface = True : g_isUsed_lineheight = True : g_isUsed_size = True
+                Case "density_ridges", "density_ridges_gradient", "density_ridges2"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_scale = True : g_isUsed_rel_min_height = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "ridgeline", "ridgeline_gradient"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_height = True : g_isUsed_scale = True : g_isUsed_min_height = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "vridgeline"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_width = True : g_isUsed_scale = True : g_isUSed_min_width = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "bar", "histogram", "freqpoly"
+                    g_isUsed_x = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_weigth = True
+                Case "col" ' geom: a bar drawn from given y values
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "text", "text_repel"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_label = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_angle = True : g_isUsed_family = True : g_isUsed_fontface = True : g_isUsed_hjust = True : g_isUsed_vjust = True : g_isUsed_lineheight = True : g_isUsed_size = True
+                Case "label", "label_repel"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_label = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_angle = True : g_isUsed_family = True : g_isUsed_fontface = True : g_isUsed_hjust = True : g_isUsed_vjust = True : g_isUsed_lineheight = True : g_isUsed_size = True
+                Case "abline"
+                    g_isUsed_slope = True : g_isUsed_intercept = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "bin_2d", "bind2d", "density", "smooth", "violin" ' bind2d: the name geom_bin2d passes
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_weigth = True
+                Case "boxplot", "tufteboxplot" ' geom: y added, the value the box is computed from
+                    g_isUsed_ymax = True : g_isUsed_ymin = True : g_isUsed_lower = True : g_isUsed_middle = True : g_isUsed_upper = True : g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_shape = True : g_isUsed_size = True : g_isUsed_weigth = True
+                Case "contour"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_z = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_weigth = True
+                Case "crossbar"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_ymax = True : g_isUsed_ymin = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_width = True
+                Case "dotplot"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True
+                Case "errorbar"
+                    g_isUsed_x = True : g_isUsed_ymax = True : g_isUsed_ymin = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_width = True
+                Case "errorbarh"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_xmax = True : g_isUsed_xmin = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_height = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "hex"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_size = True
+                Case "hline"
+                    g_isUsed_yintercept = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "vline"
+                    g_isUsed_xintercept = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "linerange"
+                    g_isUsed_x = True : g_isUsed_ymax = True : g_isUsed_ymin = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "map" ' geom: map and map_id, which geom_map needs, are added
+                    g_isUsed_map = True : g_isUsed_mapId = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_group = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "pointrange"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_ymax = True : g_isUsed_ymin = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "quantile"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_weigth = True
+                Case "rect"
+                    g_isUsed_xmin = True : g_isUsed_xmax = True : g_isUsed_ymin = True : g_isUsed_ymax = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "ribbon"
+                    g_isUsed_x = True : g_isUsed_ymin = True : g_isUsed_ymax = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "segment", "curve"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_xend = True : g_isUsed_yend = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "tile"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_width = True : g_isUsed_height = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
+                Case "spoke"
+                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_angle = True : g_isUsed_radius = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
+            End Select
+
+            ' frame, text and ids exist only for plotly output. parent is the layer and
+            ' parent.parent its Plot; either can be missing when the layer is built on its own,
+            ' and then the three stay off.
+            Dim isInteractive As Boolean = False
+            If Not IsNothing(parent) AndAlso Not IsNothing(parent.parent) Then isInteractive = parent.parent.IsInteractive
+            g_isUsed_frame = isInteractive : g_isUsed_text = isInteractive : g_isUsed_ids = isInteractive
+        End Sub
 
     End Class
 End Class

@@ -246,9 +246,6 @@ Class MainWindow
 
 
     Private Sub rb_Shape_File_Click(sender As Object, e As RoutedEventArgs)
-
-        MessageBox.Show("This feature is not finished now and is only in experimental phase. Shapefiles import will be finished in the next version.", "Import Shapefiles", MessageBoxButton.OK, MessageBoxImage.Exclamation)
-
         Dim win As New win_DataSetFromShapefile
         win.Show()
     End Sub

@@ -104,7 +104,7 @@ Class prop_geom_pointrange
     ''' </summary>
     Private Sub txt_Data_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Input.KeyEventArgs)
         If e.Key = Windows.Input.Key.Enter Then
-            CType(App.Current.MainWindow, MainWindow).myPlotDefinition.btn_RunPlot_Click(Nothing, Nothing)
+            CType(Application.Current.MainWindow, MainWindow).myPlotDefinition.btn_RunPlot_Click(Nothing, Nothing)
         End If
     End Sub
 

@@ -22,14 +22,14 @@ Public Class RConsole
     Public IsTooltip As Boolean = True
     Public IsSyntaxHighlithing As Boolean = True
 
-    Dim blueStyle As TextStyle = New TextStyle(Brushes.Blue, Brushes.Transparent, FontStyle.Underline)
-    Dim CommentStyle As TextStyle = New TextStyle(Brushes.Green, Brushes.Transparent, FontStyle.Regular)
-    Dim OutPutStyle As TextStyle = New TextStyle(Brushes.Red, Brushes.Transparent, FontStyle.Regular)
-    Dim StringStyle As TextStyle = New TextStyle(Brushes.Brown, Brushes.Transparent, FontStyle.Regular)
-    Dim FunctionStyle As TextStyle = New TextStyle(New SolidBrush(Color.Aquamarine), Brushes.Transparent, FontStyle.Italic)
-    Dim FunctionStyle2 As TextStyle = New TextStyle(Brushes.Blue, Brushes.Transparent, FontStyle.Bold)
-    Dim ArgumentStyle As TextStyle = New TextStyle(New SolidBrush(Color.FromArgb(255, 92, 92, 92)), Brushes.Transparent, FontStyle.Regular)
-    Dim UnknownFunctionStyle As TextStyle = New TextStyle(New SolidBrush(Color.FromArgb(255, 80, 156, 167)), Brushes.Transparent, FontStyle.Bold)
+    Dim blueStyle As TextStyle = New TextStyle(Brushes.Blue, Brushes.Transparent, System.Drawing.FontStyle.Underline)
+    Dim CommentStyle As TextStyle = New TextStyle(Brushes.Green, Brushes.Transparent, System.Drawing.FontStyle.Regular)
+    Dim OutPutStyle As TextStyle = New TextStyle(Brushes.Red, Brushes.Transparent, System.Drawing.FontStyle.Regular)
+    Dim StringStyle As TextStyle = New TextStyle(Brushes.Brown, Brushes.Transparent, System.Drawing.FontStyle.Regular)
+    Dim FunctionStyle As TextStyle = New TextStyle(New SolidBrush(Color.Aquamarine), Brushes.Transparent, System.Drawing.FontStyle.Italic)
+    Dim FunctionStyle2 As TextStyle = New TextStyle(Brushes.Blue, Brushes.Transparent, System.Drawing.FontStyle.Bold)
+    Dim ArgumentStyle As TextStyle = New TextStyle(New SolidBrush(Color.FromArgb(255, 92, 92, 92)), Brushes.Transparent, System.Drawing.FontStyle.Regular)
+    Dim UnknownFunctionStyle As TextStyle = New TextStyle(New SolidBrush(Color.FromArgb(255, 80, 156, 167)), Brushes.Transparent, System.Drawing.FontStyle.Bold)
 
 #Region " Main Console Commands "
 
@@ -155,15 +155,15 @@ Public Class RConsole
             ' rather than a plain word. Any other value keeps the current font style.
             Select Case My.Application.Faster_Settings.Console_Syntax_Arguments_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    ArgumentStyle.FontStyle = FontStyle.Bold
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    ArgumentStyle.FontStyle = FontStyle.Italic
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    ArgumentStyle.FontStyle = FontStyle.Regular
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    ArgumentStyle.FontStyle = FontStyle.Strikeout
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    ArgumentStyle.FontStyle = FontStyle.Underline
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             _colormedia = Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_KnownFunctions_ForeColor)
@@ -175,15 +175,15 @@ Public Class RConsole
 
             Select Case My.Application.Faster_Settings.Console_Syntax_KnownFunctions_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    FunctionStyle.FontStyle = FontStyle.Bold
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    FunctionStyle.FontStyle = FontStyle.Italic
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    FunctionStyle.FontStyle = FontStyle.Regular
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    FunctionStyle.FontStyle = FontStyle.Strikeout
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    FunctionStyle.FontStyle = FontStyle.Underline
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             _colormedia = Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_UnKnownFunctions_ForeColor)
@@ -194,15 +194,15 @@ Public Class RConsole
 
             Select Case My.Application.Faster_Settings.Console_Syntax_UnKnownFunctions_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    UnknownFunctionStyle.FontStyle = FontStyle.Bold
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    UnknownFunctionStyle.FontStyle = FontStyle.Italic
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    UnknownFunctionStyle.FontStyle = FontStyle.Regular
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    UnknownFunctionStyle.FontStyle = FontStyle.Strikeout
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    UnknownFunctionStyle.FontStyle = FontStyle.Underline
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             _colormedia = Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Basic_ForeColor)
@@ -213,15 +213,15 @@ Public Class RConsole
 
             Select Case My.Application.Faster_Settings.Console_Syntax_Basic_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    FunctionStyle2.FontStyle = FontStyle.Bold
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    FunctionStyle2.FontStyle = FontStyle.Italic
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    FunctionStyle2.FontStyle = FontStyle.Regular
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    FunctionStyle2.FontStyle = FontStyle.Strikeout
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    FunctionStyle2.FontStyle = FontStyle.Underline
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
 
@@ -233,15 +233,15 @@ Public Class RConsole
 
             Select Case My.Application.Faster_Settings.Console_Syntax_Strings_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    StringStyle.FontStyle = FontStyle.Bold
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    StringStyle.FontStyle = FontStyle.Italic
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    StringStyle.FontStyle = FontStyle.Regular
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    StringStyle.FontStyle = FontStyle.Strikeout
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    StringStyle.FontStyle = FontStyle.Underline
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             _colormedia = Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Comments_ForeColor)
@@ -252,15 +252,15 @@ Public Class RConsole
 
             Select Case My.Application.Faster_Settings.Console_Syntax_Comments_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    CommentStyle.FontStyle = FontStyle.Bold
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    CommentStyle.FontStyle = FontStyle.Italic
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    CommentStyle.FontStyle = FontStyle.Regular
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    CommentStyle.FontStyle = FontStyle.Strikeout
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    CommentStyle.FontStyle = FontStyle.Underline
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             _colormedia = Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Output_ForeColor)
@@ -271,15 +271,15 @@ Public Class RConsole
 
             Select Case My.Application.Faster_Settings.Console_Syntax_Output_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    OutPutStyle.FontStyle = FontStyle.Bold
+                    OutPutStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    OutPutStyle.FontStyle = FontStyle.Italic
+                    OutPutStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    OutPutStyle.FontStyle = FontStyle.Regular
+                    OutPutStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    OutPutStyle.FontStyle = FontStyle.Strikeout
+                    OutPutStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    OutPutStyle.FontStyle = FontStyle.Underline
+                    OutPutStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
 

@@ -60,6 +60,17 @@ Partial Public Class cPlotDefinition
         End Try
     End Sub
 
+    ' The move and remove icons above lst_PlotObjects.
+    Private Sub img_MovePlotObjectUp_MouseDown(sender As Object, e As Input.MouseButtonEventArgs)
+        MovePlotObjectUp()
+    End Sub
+    Private Sub img_MovePlotObjectDown_MouseDown(sender As Object, e As Input.MouseButtonEventArgs)
+        MovePlotObjectDown()
+    End Sub
+    Private Sub img_DeletePlotObjects_MouseDown(sender As Object, e As Input.MouseButtonEventArgs)
+        DeletePlotObjects()
+    End Sub
+
     Private Sub Image_MouseUp(sender As Object, e As Input.MouseButtonEventArgs)
         Try
             ' Clear the layer selection so the panel shows whole-plot properties.

@@ -337,7 +337,7 @@ Partial Public Class cPlotDefinition
             lst_PlotObjects.SelectedIndex = -1
             Dim fm As New prop_Table
             fm.CurrentTable = CurrentTable
-            cProperties.Child = fm
+            cTableProperties.Child = fm
         Catch ex As Exception
 
         End Try
@@ -351,7 +351,7 @@ Partial Public Class cPlotDefinition
             Dim fm As New prop_Image
             fm.CurrentImage = CurrentImage
 
-            cProperties.Child = fm
+            cImageProperties.Child = fm
         Catch ex As Exception
 
         End Try
@@ -364,7 +364,7 @@ Partial Public Class cPlotDefinition
             lst_PlotObjects.SelectedIndex = -1
             Dim fm As New prop_text
             fm.currentText = CurrentText
-            cProperties.Child = fm
+            cTextProperties.Child = fm
         Catch ex As Exception
 
         End Try

@@ -5,11 +5,6 @@ Imports System.Windows.Input
 Partial Public Class cPlotDefinition
     Inherits System.Windows.Controls.UserControl
 
-    ''' <summary>
-    ''' Makes InitializeComponent load the XAML only once.
-    ''' </summary>
-    Private _contentLoaded As Boolean
-
 #Region "Plots menu"
     Private Sub MenuItem_Click_4(sender As Object, e As RoutedEventArgs)
         Try
@@ -181,15 +176,5 @@ Partial Public Class cPlotDefinition
         Functions.AddProcToDataset(CStr(tmp_sender.Tag))
     End Sub
 #End Region
-
-    <System.Diagnostics.DebuggerNonUserCodeAttribute(),
-     System.CodeDom.Compiler.GeneratedCodeAttribute("PresentationBuildTasks", "4.0.0.0")>
-    Public Sub InitializeComponent() Implements System.Windows.Markup.IComponentConnector.InitializeComponent
-        If Not _contentLoaded Then
-            _contentLoaded = True
-            Dim resourceLocater As System.Uri = New System.Uri("/Norvetix;component/controls/cplotdefinition.xaml", System.UriKind.Relative)
-            System.Windows.Application.LoadComponent(Me, resourceLocater)
-        End If
-    End Sub
 
 End Class

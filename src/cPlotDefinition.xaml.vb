@@ -18,7 +18,7 @@ Partial Public Class cPlotDefinition
     ''' Nothing to learn the element kind.
     ''' </summary>
     Public CurrentPlot As Plot
-    Public CurrentTable As Table
+    Public CurrentTable As DataClass.Table
     Public CurrentImage As _Image
     Public CurrentText As _Text
     Public CurrentPairs As _Pairs
@@ -26,49 +26,6 @@ Partial Public Class cPlotDefinition
     Public currentGridPanel As _grid_layout
     Public currentAnnotation As _Annotation
     Public currentDataSet As DataProcClass.DataSet2
-
-    ''' <summary>
-    ''' The controls come in groups of a Grid, a name Label, a ContextMenu and a properties Border,
-    ''' one group per element kind. The plot and data set groups also have a ListView.
-    ''' </summary>
-    Friend WithEvents myGrd As System.Windows.Controls.Grid
-    Friend WithEvents lbl_PlotName As System.Windows.Controls.Label
-    Friend WithEvents plt_context As System.Windows.Controls.ContextMenu
-    Friend WithEvents lst_PlotObjects As System.Windows.Controls.ListView
-    Friend WithEvents cProperties As System.Windows.Controls.Border
-    Friend WithEvents DataGrd As System.Windows.Controls.Grid
-    Friend WithEvents plt_datacontext As System.Windows.Controls.ContextMenu
-    Friend WithEvents lbl_DataSetName As System.Windows.Controls.Label
-    Friend WithEvents lst_DataObjects As System.Windows.Controls.ListView
-    Friend WithEvents cDataProperties As System.Windows.Controls.Border
-    Friend WithEvents TabeGRD As System.Windows.Controls.Grid
-    Friend WithEvents lbl_TableName As System.Windows.Controls.Label
-    Friend WithEvents plt_context2 As System.Windows.Controls.ContextMenu
-    Friend WithEvents cTableProperties As System.Windows.Controls.Border
-    Friend WithEvents ImageGRD As System.Windows.Controls.Grid
-    Friend WithEvents lbl_ImageName As System.Windows.Controls.Label
-    Friend WithEvents plt_context3 As System.Windows.Controls.ContextMenu
-    Friend WithEvents cImageProperties As System.Windows.Controls.Border
-    Friend WithEvents TextGRD As System.Windows.Controls.Grid
-    Friend WithEvents lbl_TextName As System.Windows.Controls.Label
-    Friend WithEvents plt_context4 As System.Windows.Controls.ContextMenu
-    Friend WithEvents cTextProperties As System.Windows.Controls.Border
-    Friend WithEvents PairsGRD As System.Windows.Controls.Grid
-    Friend WithEvents lbl_PairsName As System.Windows.Controls.Label
-    Friend WithEvents plt_context5 As System.Windows.Controls.ContextMenu
-    Friend WithEvents cPairsProperties As System.Windows.Controls.Border
-    Friend WithEvents TextParagraphGRD As System.Windows.Controls.Grid
-    Friend WithEvents lbl_TextParagraphName As System.Windows.Controls.Label
-    Friend WithEvents plt_context6 As System.Windows.Controls.ContextMenu
-    Friend WithEvents cTextParagraphProperties As System.Windows.Controls.Border
-    Friend WithEvents GridPanelGRD As System.Windows.Controls.Grid
-    Friend WithEvents lbl_GridPanelName As System.Windows.Controls.Label
-    Friend WithEvents plt_context7 As System.Windows.Controls.ContextMenu
-    Friend WithEvents cGridPanelProperties As System.Windows.Controls.Border
-    Friend WithEvents AnnotationGRD As System.Windows.Controls.Grid
-    Friend WithEvents lbl_AnnotationName As System.Windows.Controls.Label
-    Friend WithEvents plt_context8 As System.Windows.Controls.ContextMenu
-    Friend WithEvents cAnnotationlProperties As System.Windows.Controls.Border
 
     Public Sub New()
         InitializeComponent()

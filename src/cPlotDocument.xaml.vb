@@ -147,7 +147,7 @@ Public Class cPlotDocument
                                   ' which is what lets File.Delete below remove it while the
                                   ' picture stays on screen.
                                   bitmap.CacheOption = BitmapCacheOption.OnLoad
-                                  bitmap.UriSource = New Uri(FileName, UriKind.Relative)
+                                  bitmap.UriSource = New Uri(FileName, UriKind.Absolute)
                                   bitmap.EndInit()
                                   Dim img As ImageSource = bitmap
                                   Dim NewImage As New System.Windows.Controls.Image
@@ -251,6 +251,10 @@ Public Class cPlotDocument
                 InputStr = InputStr & "qplot(1: 10, 1:10, geom = ""blank"") + theme_void() + theme(line = element_blank(), text = element_blank()) +annotation_custom(" & Plot.Name & ", xmin=0, xmax=10,ymin=0,ymax=10)" & vbCrLf
             ElseIf Plot.Text = "Text" Then
                 InputStr = InputStr & "qplot(1: 10, 1:10, geom = ""blank"") + theme_void() + theme(line = element_blank(), text = element_blank()) +annotation_custom(" & Plot.Name & ", xmin=0, xmax=10,ymin=0,ymax=10)" & vbCrLf
+            ElseIf Plot.Text = "Pairs" Or Plot.Text = "Annotation" Then
+                InputStr = InputStr & Plot.Name & vbCrLf
+            ElseIf Plot.Text = "GridPanel" Or Plot.Text = "TextParagraph" Then
+                InputStr = InputStr & ("print(" & Plot.Name & ")" & vbCrLf)
             End If
             InputStr += "dev.off()" & vbCrLf
             InputStr += "print(""Norvetix:PLT:OK:" & ImageID & """)"

@@ -491,10 +491,10 @@ Public Class cProject
                         DisplayPlots()
                     End If
                 ElseIf myPlotsList.SelectedItem.Text = "Table" Then
-                    Dim ntbl As Table = CType(myPlotsList.SelectedItem, Table)
+                    Dim ntbl As DataClass.Table = CType(myPlotsList.SelectedItem, DataClass.Table)
                     Dim nnam As String = InputBox("New plot name", "Copy Plot", "Copy_" & ntbl.Name)
                     If nnam <> "" Then
-                        Dim ntbr As Table
+                        Dim ntbr As DataClass.Table
                         For i = 0 To My.Application.lst_Plot.Count - 1
                             If nnam = My.Application.lst_Plot(i).Name Then
                                 MessageBox.Show("New name must be in project unique.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
@@ -507,7 +507,7 @@ Public Class cProject
                                 Return
                             End If
                         Next
-                        ntbr = New Table(nnam)
+                        ntbr = New DataClass.Table(nnam)
                         ntbr = DeepClone(ntbl)
                         ntbr.Name = nnam
                         My.Application.lst_Plot.Add(ntbr)
@@ -774,7 +774,7 @@ Public Class cProject
                     End If
                 Next
                 If nnam.Length > 0 Then
-                    My.Application.lst_Plot.Add(New Table(rf2))
+                    My.Application.lst_Plot.Add(New DataClass.Table(rf2))
                     DisplayPlots()
                 End If
             End If

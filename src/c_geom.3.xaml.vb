@@ -38,7 +38,7 @@ Partial Public Class c_geom
     ''' </summary>
     Private Sub lbl_shape_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_shape = True
+            m_geom.g_isAES_shape = True
             ' Every Checked handler uses this same tint, and every Unchecked handler resets to
             ' white. A change to the colour has to be made in all of them to keep the fields
             ' consistent.
@@ -68,7 +68,7 @@ Partial Public Class c_geom
     ''' </summary>
     Private Sub lbl_shape_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_shape = False
+            m_geom.g_isAES_shape = False
             txt_shape.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_shape.Visibility = Windows.Visibility.Collapsed
         End If
@@ -76,7 +76,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_linetype_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_linetype = True
+            m_geom.g_isAES_linetype = True
             txt_linetype.txt_T.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_linetype.Visibility = Windows.Visibility.Visible
         End If
@@ -84,7 +84,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_linetype_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_linetype = False
+            m_geom.g_isAES_linetype = False
             txt_linetype.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_linetype.Visibility = Windows.Visibility.Collapsed
         End If
@@ -104,7 +104,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_label_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_label = True
+            m_geom.g_isAES_label = True
             txt_label.txt_T.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_label.Visibility = Windows.Visibility.Visible
         End If
@@ -112,7 +112,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_label_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_label = False
+            m_geom.g_isAES_label = False
             txt_label.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_label.Visibility = Windows.Visibility.Collapsed
         End If
@@ -132,7 +132,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_family_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_family = True
+            m_geom.g_isAES_family = True
             txt_family.txt_T.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_family.Visibility = Windows.Visibility.Visible
         End If
@@ -140,7 +140,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_family_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_family = False
+            m_geom.g_isAES_family = False
             txt_family.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_family.Visibility = Windows.Visibility.Collapsed
         End If
@@ -160,7 +160,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_fontface_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_fontface = True
+            m_geom.g_isAES_fontface = True
             txt_fontface.txt_T.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_fontface.Visibility = Windows.Visibility.Visible
         End If
@@ -168,7 +168,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_fontface_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_fontface = False
+            m_geom.g_isAES_fontface = False
             txt_fontface.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_fontface.Visibility = Windows.Visibility.Collapsed
         End If
@@ -188,7 +188,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_hjust_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_hjust = True
+            m_geom.g_isAES_hjust = True
             txt_hjust.txt_T.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_hjust.Visibility = Windows.Visibility.Visible
         End If
@@ -196,7 +196,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_hjust_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_hjust = False
+            m_geom.g_isAES_hjust = False
             txt_hjust.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_hjust.Visibility = Windows.Visibility.Collapsed
         End If
@@ -216,7 +216,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_vjust_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_vjust = True
+            m_geom.g_isAES_vjust = True
             txt_vjust.txt_T.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_vjust.Visibility = Windows.Visibility.Visible
         End If
@@ -224,7 +224,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_vjust_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_vjust = False
+            m_geom.g_isAES_vjust = False
             txt_vjust.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_vjust.Visibility = Windows.Visibility.Collapsed
         End If
@@ -248,7 +248,7 @@ Partial Public Class c_geom
     ''' </summary>
     Private Sub lbl_angle_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_angle = True
+            m_geom.g_isAES_angle = True
             ' This uses the same mapped tint as the other Checked handlers.
             txt_angle.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_angle.Visibility = Windows.Visibility.Visible
@@ -257,7 +257,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_angle_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_angle = False
+            m_geom.g_isAES_angle = False
             txt_angle.Background = New SolidColorBrush(Colors.White)
             cb_angle.Visibility = Windows.Visibility.Collapsed
         End If
@@ -270,7 +270,7 @@ Partial Public Class c_geom
     Private Sub txt_angle_TextChanged(sender As Object, e As TextChangedEventArgs)
         If (Me.FirstLoad = False) Then
             ' The text is assigned as typed. This handler does no parsing or range check.
-            angle = txt_angle.Text
+            m_geom.angle = txt_angle.Text
         End If
     End Sub
 
@@ -292,7 +292,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_weigth_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_weigth = True
+            m_geom.g_isAES_weigth = True
             txt_weigth.txt_T.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_weigth.Visibility = Windows.Visibility.Visible
         End If
@@ -300,7 +300,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_weigth_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_weigth = False
+            m_geom.g_isAES_weigth = False
             txt_weigth.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_weigth.Visibility = Windows.Visibility.Collapsed
         End If
@@ -320,7 +320,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_width_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_width = True
+            m_geom.g_isAES_width = True
             txt_width.txt_T.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_width.Visibility = Windows.Visibility.Visible
         End If
@@ -328,7 +328,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_width_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_width = False
+            m_geom.g_isAES_width = False
             txt_width.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_width.Visibility = Windows.Visibility.Collapsed
         End If
@@ -348,7 +348,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_heigth_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_heigth = True
+            m_geom.g_isAES_heigth = True
             txt_heigth.txt_T.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_heigth.Visibility = Windows.Visibility.Visible
         End If
@@ -356,7 +356,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_heigth_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_heigth = False
+            m_geom.g_isAES_heigth = False
             txt_heigth.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_heigth.Visibility = Windows.Visibility.Collapsed
         End If
@@ -380,7 +380,7 @@ Partial Public Class c_geom
     ''' </summary>
     Private Sub lbl_radius_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_radius = True
+            m_geom.g_isAES_radius = True
             txt_radius.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_radius.Visibility = Windows.Visibility.Visible
         End If
@@ -388,7 +388,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_radius_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_radius = False
+            m_geom.g_isAES_radius = False
             txt_radius.Background = New SolidColorBrush(Colors.White)
             cb_radius.Visibility = Windows.Visibility.Collapsed
         End If
@@ -400,7 +400,7 @@ Partial Public Class c_geom
     ''' </summary>
     Private Sub txt_radius_TextChanged(sender As Object, e As TextChangedEventArgs)
         If (Me.FirstLoad = False) Then
-            radius = txt_radius.Text
+            m_geom.radius = txt_radius.Text
         End If
     End Sub
 
@@ -422,7 +422,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_size_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_size = True
+            m_geom.g_isAES_size = True
             txt_size.txt_T.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_size.Visibility = Windows.Visibility.Visible
         End If
@@ -430,7 +430,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_size_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_size = False
+            m_geom.g_isAES_size = False
             txt_size.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_size.Visibility = Windows.Visibility.Collapsed
         End If
@@ -450,7 +450,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_stroke_Checked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_stroke = True
+            m_geom.g_isAES_stroke = True
             txt_stroke.txt_T.Background = New SolidColorBrush(ColorConverter.ConvertFromString("#FFE5EDFD"))
             cb_stroke.Visibility = Windows.Visibility.Visible
         End If
@@ -458,7 +458,7 @@ Partial Public Class c_geom
 
     Private Sub lbl_stroke_Unchecked(sender As Object, e As RoutedEventArgs)
         If Me.FirstLoad = False Then
-            g_isAES_stroke = False
+            m_geom.g_isAES_stroke = False
             txt_stroke.txt_T.Background = New SolidColorBrush(Colors.White)
             cb_stroke.Visibility = Windows.Visibility.Collapsed
         End If
@@ -482,7 +482,7 @@ Partial Public Class c_geom
     ''' </summary>
     Private Sub txt_scale_TextChanged(sender As Object, e As TextChangedEventArgs)
         If (Me.FirstLoad = False) Then
-            scale = txt_scale.Text
+            m_geom.scale = txt_scale.Text
         End If
     End Sub
 
@@ -507,7 +507,7 @@ Partial Public Class c_geom
     ''' </summary>
     Private Sub txt_rel_min_height_TextChanged(sender As Object, e As TextChangedEventArgs)
         If (Me.FirstLoad = False) Then
-            rel_min_height = txt_rel_min_height.Text
+            m_geom.rel_min_height = txt_rel_min_height.Text
         End If
     End Sub
 
@@ -531,7 +531,7 @@ Partial Public Class c_geom
     ''' </summary>
     Private Sub txt_min_height_TextChanged(sender As Object, e As TextChangedEventArgs)
         If (Me.FirstLoad = False) Then
-            min_height = txt_min_height.Text
+            m_geom.min_height = txt_min_height.Text
         End If
     End Sub
 
@@ -555,7 +555,7 @@ Partial Public Class c_geom
     ''' </summary>
     Private Sub txt_area_TextChanged(sender As Object, e As TextChangedEventArgs)
         If (Me.FirstLoad = False) Then
-            area = txt_area.Text
+            m_geom.area = txt_area.Text
         End If
     End Sub
 End Class

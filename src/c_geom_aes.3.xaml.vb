@@ -9,7 +9,6 @@ Imports System.Windows.Controls
 
 Partial Public Class c_geom_aes 
     Inherits UserControl
-    Implements Markup.IComponentConnector
 
 
     ''' <summary>

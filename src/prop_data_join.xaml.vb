@@ -213,10 +213,10 @@ Public Class prop_data_join
         If firstLoad Then
         Else
             If cb_x_id.SelectedIndex > -1 Then
-                ' Holding Right Shift appends the column name to the key text with no separator.
+                ' Holding Right Shift appends the column name to the key text after a comma.
                 ' Otherwise the name replaces the text. Either way TextChanged then writes xid.
                 If Keyboard.IsKeyDown(Key.RightShift) Then
-                    txt_x_id.Text &= cb_x_id.SelectedItem
+                    txt_x_id.Text &= If(txt_x_id.Text = "", "", ",") & cb_x_id.SelectedItem
                 Else
                     txt_x_id.Text = cb_x_id.SelectedItem
                 End If
@@ -231,7 +231,7 @@ Public Class prop_data_join
         Else
             If cb_y_id.SelectedIndex > -1 Then
                 If Keyboard.IsKeyDown(Key.RightShift) Then
-                    txt_y_id.Text &= cb_y_id.SelectedItem
+                    txt_y_id.Text &= If(txt_y_id.Text = "", "", ",") & cb_y_id.SelectedItem
                 Else
                     txt_y_id.Text = cb_y_id.SelectedItem
                 End If

@@ -26,14 +26,14 @@ Public Class prop_data_summarize
     Public tx_obj As String
     Public tx_hlp As String
     'Color definitions for Syntax
-    Private blueStyle As TextStyle = New TextStyle(Brushes.Blue, Brushes.Transparent, FontStyle.Underline) 'Color for Web Links/URLs
-    Private CommentStyle As TextStyle = New TextStyle(Brushes.Green, Brushes.Transparent, FontStyle.Regular) 'Color for Coments
-    Private OutPutStyle As TextStyle = New TextStyle(Brushes.Red, Brushes.Transparent, FontStyle.Regular) 'Color for Output
-    Private StringStyle As TextStyle = New TextStyle(Brushes.Brown, Brushes.Transparent, FontStyle.Regular) 'Color for Strings & Chars
-    Private FunctionStyle As TextStyle = New TextStyle(New SolidBrush(System.Drawing.Color.FromArgb(255, 43, 145, 175)), Brushes.Transparent, FontStyle.Bold) 'Color for Known Functions
-    Private FunctionStyle2 As TextStyle = New TextStyle(Brushes.Blue, Brushes.Transparent, FontStyle.Bold) 'Color for Mathematical Sympols/Parenthesis/Brackets 
-    Private ArgumentStyle As TextStyle = New TextStyle(New SolidBrush(System.Drawing.Color.FromArgb(255, 92, 92, 92)), Brushes.Transparent, FontStyle.Regular) 'Color for Argument
-    Private UnknownFunctionStyle As TextStyle = New TextStyle(New SolidBrush(System.Drawing.Color.FromArgb(255, 80, 156, 167)), Brushes.Transparent, FontStyle.Regular) 'Color for Unknown Function
+    Private blueStyle As TextStyle = New TextStyle(Brushes.Blue, Brushes.Transparent, System.Drawing.FontStyle.Underline) 'Color for Web Links/URLs
+    Private CommentStyle As TextStyle = New TextStyle(Brushes.Green, Brushes.Transparent, System.Drawing.FontStyle.Regular) 'Color for Coments
+    Private OutPutStyle As TextStyle = New TextStyle(Brushes.Red, Brushes.Transparent, System.Drawing.FontStyle.Regular) 'Color for Output
+    Private StringStyle As TextStyle = New TextStyle(Brushes.Brown, Brushes.Transparent, System.Drawing.FontStyle.Regular) 'Color for Strings & Chars
+    Private FunctionStyle As TextStyle = New TextStyle(New SolidBrush(System.Drawing.Color.FromArgb(255, 43, 145, 175)), Brushes.Transparent, System.Drawing.FontStyle.Bold) 'Color for Known Functions
+    Private FunctionStyle2 As TextStyle = New TextStyle(Brushes.Blue, Brushes.Transparent, System.Drawing.FontStyle.Bold) 'Color for Mathematical Sympols/Parenthesis/Brackets 
+    Private ArgumentStyle As TextStyle = New TextStyle(New SolidBrush(System.Drawing.Color.FromArgb(255, 92, 92, 92)), Brushes.Transparent, System.Drawing.FontStyle.Regular) 'Color for Argument
+    Private UnknownFunctionStyle As TextStyle = New TextStyle(New SolidBrush(System.Drawing.Color.FromArgb(255, 80, 156, 167)), Brushes.Transparent, System.Drawing.FontStyle.Regular) 'Color for Unknown Function
 
     Private Sub prop_data_summarize_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
         If firstLoad = True Then
@@ -284,15 +284,15 @@ Public Class prop_data_summarize
             ' current FontStyle unchanged.
             Select Case My.Application.Faster_Settings.Console_Syntax_Arguments_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    ArgumentStyle.FontStyle = FontStyle.Bold
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    ArgumentStyle.FontStyle = FontStyle.Italic
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    ArgumentStyle.FontStyle = FontStyle.Regular
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    ArgumentStyle.FontStyle = FontStyle.Strikeout
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    ArgumentStyle.FontStyle = FontStyle.Underline
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             myColor = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_KnownFunctions_ForeColor)
@@ -301,15 +301,15 @@ Public Class prop_data_summarize
             FunctionStyle.BackgroundBrush = New SolidBrush(System.Drawing.Color.FromArgb(myColor.A, myColor.R, myColor.G, myColor.B))
             Select Case My.Application.Faster_Settings.Console_Syntax_KnownFunctions_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    FunctionStyle.FontStyle = FontStyle.Bold
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    FunctionStyle.FontStyle = FontStyle.Italic
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    FunctionStyle.FontStyle = FontStyle.Regular
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    FunctionStyle.FontStyle = FontStyle.Strikeout
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    FunctionStyle.FontStyle = FontStyle.Underline
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             myColor = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_UnKnownFunctions_ForeColor)
@@ -318,15 +318,15 @@ Public Class prop_data_summarize
             UnknownFunctionStyle.BackgroundBrush = New SolidBrush(System.Drawing.Color.FromArgb(myColor.A, myColor.R, myColor.G, myColor.B))
             Select Case My.Application.Faster_Settings.Console_Syntax_UnKnownFunctions_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    UnknownFunctionStyle.FontStyle = FontStyle.Bold
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    UnknownFunctionStyle.FontStyle = FontStyle.Italic
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    UnknownFunctionStyle.FontStyle = FontStyle.Regular
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    UnknownFunctionStyle.FontStyle = FontStyle.Strikeout
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    UnknownFunctionStyle.FontStyle = FontStyle.Underline
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             myColor = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Basic_ForeColor)
@@ -335,15 +335,15 @@ Public Class prop_data_summarize
             FunctionStyle2.BackgroundBrush = New SolidBrush(System.Drawing.Color.FromArgb(myColor.A, myColor.R, myColor.G, myColor.B))
             Select Case My.Application.Faster_Settings.Console_Syntax_Basic_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    FunctionStyle2.FontStyle = FontStyle.Bold
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    FunctionStyle2.FontStyle = FontStyle.Italic
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    FunctionStyle2.FontStyle = FontStyle.Regular
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    FunctionStyle2.FontStyle = FontStyle.Strikeout
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    FunctionStyle2.FontStyle = FontStyle.Underline
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             myColor = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Strings_ForeColor)
@@ -352,15 +352,15 @@ Public Class prop_data_summarize
             StringStyle.BackgroundBrush = New SolidBrush(System.Drawing.Color.FromArgb(myColor.A, myColor.R, myColor.G, myColor.B))
             Select Case My.Application.Faster_Settings.Console_Syntax_Strings_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    StringStyle.FontStyle = FontStyle.Bold
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    StringStyle.FontStyle = FontStyle.Italic
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    StringStyle.FontStyle = FontStyle.Regular
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    StringStyle.FontStyle = FontStyle.Strikeout
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    StringStyle.FontStyle = FontStyle.Underline
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             myColor = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Comments_ForeColor)
@@ -369,15 +369,15 @@ Public Class prop_data_summarize
             CommentStyle.BackgroundBrush = New SolidBrush(System.Drawing.Color.FromArgb(myColor.A, myColor.R, myColor.G, myColor.B))
             Select Case My.Application.Faster_Settings.Console_Syntax_Comments_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    CommentStyle.FontStyle = FontStyle.Bold
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    CommentStyle.FontStyle = FontStyle.Italic
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    CommentStyle.FontStyle = FontStyle.Regular
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    CommentStyle.FontStyle = FontStyle.Strikeout
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    CommentStyle.FontStyle = FontStyle.Underline
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             myColor = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Output_ForeColor)
@@ -385,11 +385,11 @@ Public Class prop_data_summarize
             myColor = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Output_BackColor)
             OutPutStyle.BackgroundBrush = New SolidBrush(System.Drawing.Color.FromArgb(myColor.A, myColor.R, myColor.G, myColor.B))
             Select Case My.Application.Faster_Settings.Console_Syntax_Output_FontStyle.ToString
-                Case "System.Windows.Controls.ComboBoxItem: Bold" : OutPutStyle.FontStyle = FontStyle.Bold
-                Case "System.Windows.Controls.ComboBoxItem: Italic" : OutPutStyle.FontStyle = FontStyle.Italic
-                Case "System.Windows.Controls.ComboBoxItem: Regular" : OutPutStyle.FontStyle = FontStyle.Regular
-                Case "System.Windows.Controls.ComboBoxItem: Strikeout" : OutPutStyle.FontStyle = FontStyle.Strikeout
-                Case "System.Windows.Controls.ComboBoxItem: Underline" : OutPutStyle.FontStyle = FontStyle.Underline
+                Case "System.Windows.Controls.ComboBoxItem: Bold" : OutPutStyle.FontStyle = System.Drawing.FontStyle.Bold
+                Case "System.Windows.Controls.ComboBoxItem: Italic" : OutPutStyle.FontStyle = System.Drawing.FontStyle.Italic
+                Case "System.Windows.Controls.ComboBoxItem: Regular" : OutPutStyle.FontStyle = System.Drawing.FontStyle.Regular
+                Case "System.Windows.Controls.ComboBoxItem: Strikeout" : OutPutStyle.FontStyle = System.Drawing.FontStyle.Strikeout
+                Case "System.Windows.Controls.ComboBoxItem: Underline" : OutPutStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             ' The editor's own background and text colours come from the same settings.

@@ -86,7 +86,7 @@ Partial Public Class prop_geom_area
     Private Sub txt_Data_KeyUp(sender As Object, e As KeyEventArgs)
         If e.Key = Key.Enter Then
 
-            CType(Application.MainWindow, MainWindow).myPlotDefinition.btn_RunPlot_Click(Nothing, Nothing)
+            CType(Application.Current.MainWindow, MainWindow).myPlotDefinition.btn_RunPlot_Click(Nothing, Nothing)
         End If
     End Sub
 End Class

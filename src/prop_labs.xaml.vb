@@ -121,7 +121,7 @@ Public Class prop_labs
     ''' </summary>
     Private Sub txt_Data_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Input.KeyEventArgs)
         If e.Key = Key.Enter Then
-            CType(Application.MainWindow, Norvetix.MainWindow).myPlotDefinition.btn_RunPlot_Click(Nothing, Nothing)
+            CType(Application.Current.MainWindow, Norvetix.MainWindow).myPlotDefinition.btn_RunPlot_Click(Nothing, Nothing)
         End If
     End Sub
 

@@ -27,7 +27,7 @@ Public Class prop_scale_alpha_continuous
 
     Private Sub txt_T_KeyUp(sender As Object, e As Input.KeyEventArgs)
         If e.Key = Input.Key.Enter Then
-            CType(Application.MainWindow, Norvetix.MainWindow).myPlotDefinition.btn_RunPlot_Click(Nothing, Nothing)
+            CType(Application.Current.MainWindow, Norvetix.MainWindow).myPlotDefinition.btn_RunPlot_Click(Nothing, Nothing)
         End If
     End Sub
 

@@ -7,8 +7,6 @@ Partial Public Class prop_scale_colour_canva
     Public CurrentObject As Object
     Dim firstLoad As Boolean = True
     Dim Itms As New List(Of Itm)
-    Friend WithEvents txt_palette As ComboBox
-    Friend WithEvents scale_prop As c_scale
 #End Region
 
 #Region "Init"

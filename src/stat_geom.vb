@@ -66,9 +66,9 @@ Partial Public Class DataClass
             If hjust <> "" And g_isUsed_hjust = True And g_isAES_hjust = True Then ResStr += "hjust=" & hjust & ", "
             If vjust <> "" And g_isUsed_vjust = True And g_isAES_vjust = True Then ResStr += "vjust=" & vjust & ", "
             If angle <> "" And g_isUsed_angle = True And g_isAES_angle = True Then ResStr += "angle=" & angle & ", "
-            If weigth <> "" And g_isUsed_weigth = True And g_isAES_weigth = True Then ResStr += "weigth=" & weigth & ", "
+            If weigth <> "" And g_isUsed_weigth = True And g_isAES_weigth = True Then ResStr += "weight=" & weigth & ", "
             If width <> "" And g_isUsed_width = True And g_isAES_width = True Then ResStr += "width=" & width & ", "
-            If heigth <> "" And g_isUsed_heigth = True And g_isAES_heigth = True Then ResStr += "heigth=" & heigth & ", "
+            If heigth <> "" And g_isUsed_heigth = True And g_isAES_heigth = True Then ResStr += "height=" & heigth & ", "
             If radius <> "" And g_isUsed_radius = True And g_isAES_radius = True Then ResStr += "radius=" & radius & ", "
 
             Return ResStr
@@ -119,9 +119,9 @@ Partial Public Class DataClass
             If hjust <> "" And g_isUsed_hjust = True And g_isAES_hjust = False Then ResStr += "hjust=" & hjust & ", "
             If vjust <> "" And g_isUsed_vjust = True And g_isAES_vjust = False Then ResStr += "vjust=" & vjust & ", "
             If angle <> "" And g_isUsed_angle = True And g_isAES_angle = False Then ResStr += "angle=" & angle & ", "
-            If weigth <> "" And g_isUsed_weigth = True And g_isAES_weigth = False Then ResStr += "weigth=" & weigth & ", "
+            If weigth <> "" And g_isUsed_weigth = True And g_isAES_weigth = False Then ResStr += "weight=" & weigth & ", "
             If width <> "" And g_isUsed_width = True And g_isAES_width = False Then ResStr += "width=" & width & ", "
-            If heigth <> "" And g_isUsed_heigth = True And g_isAES_heigth = False Then ResStr += "heigth=" & heigth & ", "
+            If heigth <> "" And g_isUsed_heigth = True And g_isAES_heigth = False Then ResStr += "height=" & heigth & ", "
             If radius <> "" And g_isUsed_radius = True And g_isAES_radius = False Then ResStr += "radius=" & radius & ", "
 
             Return ResStr
@@ -184,9 +184,9 @@ Partial Public Class DataClass
             If hjust <> "" And g_isUsed_hjust = True Then ResStr += "hjust=" & hjust & ", "
             If vjust <> "" And g_isUsed_vjust = True Then ResStr += "vjust=" & vjust & ", "
             If angle <> "" And g_isUsed_angle = True Then ResStr += "angle=" & angle & ", "
-            If weigth <> "" And g_isUsed_weigth = True Then ResStr += "weigth=" & weigth & ", "
+            If weigth <> "" And g_isUsed_weigth = True Then ResStr += "weight=" & weigth & ", "
             If width <> "" And g_isUsed_width = True Then ResStr += "width=" & width & ", "
-            If heigth <> "" And g_isUsed_heigth = True Then ResStr += "heigth=" & heigth & ", "
+            If heigth <> "" And g_isUsed_heigth = True Then ResStr += "height=" & heigth & ", "
             If radius <> "" And g_isUsed_radius = True Then ResStr += "radius=" & radius & ", "
 
             Return ResStr

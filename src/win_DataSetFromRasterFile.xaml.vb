@@ -49,6 +49,48 @@ Public Class win_DataSetFromRasterFile
 
     End Sub
 
+    ''' <summary>
+    ''' Import: makes a new data set whose first step reads the raster file, and runs it in R.
+    ''' </summary>
     Private Sub Button_Click_1(sender As Object, e As RoutedEventArgs)
+        Try
+            Dim newName As String = txt_DatasetName.Text.ToString()
+
+            ' Data sets and plots share one name space.
+            For Each item In My.Application.lst_DataSets
+                If item.Name = newName Then
+                    MessageBox.Show("Your new dataset must have unique name.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+                    txt_DatasetName.Focus()
+                    txt_DatasetName.SelectAll()
+                    Return
+                End If
+            Next
+            For Each item In My.Application.lst_Plot
+                If item.Name = newName Then
+                    MessageBox.Show("Your new dataset must have unique name.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+                    txt_DatasetName.Focus()
+                    txt_DatasetName.SelectAll()
+                    Return
+                End If
+            Next
+
+            Dim ds As New DataProcClass.DataSet2(newName)
+            My.Application.lst_DataSets.Add(ds)
+
+            Dim rasterFile As New DataProcClass.raster_file(ds)
+            ds.Objects.Add(rasterFile)
+
+            ' Forward slashes let the path sit in a quoted R string.
+            rasterFile.FileName = """" & txt_FileName.Text.Replace("\", "/") & """"
+            If chb_ConvertCoord.IsChecked Then
+                rasterFile.ConvertCoord = True
+            Else
+                rasterFile.ConvertCoord = False
+            End If
+
+            ds.ExecuteInR(True)
+            Me.Close()
+        Catch ex As Exception
+        End Try
     End Sub
 End Class

@@ -142,7 +142,7 @@ Public Class win_DatasetFromRCode
         myacmenu.AppearInterval = 5
 
         myacmenu.AutoSize = True
-        myacmenu.HoveredColor = Drawing.Color.Yellow
+        myacmenu.HoveredColor = System.Drawing.Color.Yellow
 
         ' In milliseconds, so an item tooltip stays about 50 seconds. AppearInterval 5 opens the
         ' menu almost at once after the first typed character.

@@ -11,12 +11,6 @@ Partial Public Class win_Map_World
     Public CreationMode As String = "New"
     Public currentMapObj As DataProcClass.maps
 
-    Friend WithEvents lbl_datasetName As Label
-    Friend WithEvents txt_DatasetNAme As TextBox
-    Friend WithEvents txt_Filter As TextBox
-    Friend WithEvents lst_Regions As ListView
-    Friend WithEvents txt_selectedRegions As TextBox
-
     Public Sub New()
         InitializeComponent()
     End Sub

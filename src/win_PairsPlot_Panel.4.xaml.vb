@@ -7,10 +7,7 @@ Imports Microsoft.VisualBasic.CompilerServices
 
 Partial Public Class win_PairsPlot_Panel
     Inherits System.Windows.Window
-    Implements System.Windows.Markup.IComponentConnector, System.Windows.Markup.IStyleConnector
 
-
-    Private _contentLoaded As Boolean
 
     Private Sub MenuItem_Click_2(sender As Object, e As RoutedEventArgs)
 
@@ -202,17 +199,6 @@ Partial Public Class win_PairsPlot_Panel
 
         RefreshPanel()
 
-    End Sub
-
-    <System.Diagnostics.DebuggerNonUserCodeAttribute(),
-     System.CodeDom.Compiler.GeneratedCodeAttribute("PresentationBuildTasks", "4.0.0.0")>
-    Public Sub InitializeComponent() Implements System.Windows.Markup.IComponentConnector.InitializeComponent
-        If _contentLoaded Then
-            Return
-        End If
-        _contentLoaded = True
-        Dim resourceLocater As System.Uri = New System.Uri("/Norvetix;component/win/win_pairsplot_panel.xaml", System.UriKind.Relative)
-        System.Windows.Application.LoadComponent(Me, resourceLocater)
     End Sub
 
 End Class

@@ -10,12 +10,6 @@ Partial Public Class win_PairsPlot_Panel
     Public ObjParent As DataClass._Pairs
     Public Mode As String
 
-    Friend WithEvents lbl_name As System.Windows.Controls.Label
-    Friend WithEvents cb_IsBlank As System.Windows.Controls.ComboBox
-    Friend WithEvents lst_PlotObjects As System.Windows.Controls.ListView
-    Friend WithEvents grd_splitter As System.Windows.Controls.GridSplitter
-    Friend WithEvents cProperties As System.Windows.Controls.Border
-
     Public Sub New()
         InitializeComponent()
     End Sub

@@ -115,7 +115,7 @@ Public Class win_TextExtender
             AutoCompleteMenu1.MinFragmentLength = 1
             AutoCompleteMenu1.AppearInterval = 5
             AutoCompleteMenu1.AutoSize = True
-            AutoCompleteMenu1.HoveredColor = Drawing.Color.Yellow
+            AutoCompleteMenu1.HoveredColor = System.Drawing.Color.Yellow
             AutoCompleteMenu1.ToolTipDuration = 50000
 
 
@@ -131,33 +131,33 @@ Public Class win_TextExtender
             ' exact strings match. Any other value keeps the default font style.
             Select Case My.Application.Faster_Settings.Console_Syntax_Arguments_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    ArgumentStyle.FontStyle = Drawing.FontStyle.Bold
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    ArgumentStyle.FontStyle = Drawing.FontStyle.Italic
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    ArgumentStyle.FontStyle = Drawing.FontStyle.Regular
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    ArgumentStyle.FontStyle = Drawing.FontStyle.Strikeout
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    ArgumentStyle.FontStyle = Drawing.FontStyle.Underline
+                    ArgumentStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_KnownFunctions_ForeColor)
-            FunctionStyle.ForeBrush = (New System.Drawing.SolidBrush(Drawing.Color.Coral))
+            FunctionStyle.ForeBrush = (New System.Drawing.SolidBrush(System.Drawing.Color.Coral))
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_KnownFunctions_BackColor)
             FunctionStyle.BackgroundBrush = (New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(Col.A, Col.R, Col.G, Col.B)))
 
             Select Case My.Application.Faster_Settings.Console_Syntax_KnownFunctions_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    FunctionStyle.FontStyle = Drawing.FontStyle.Bold
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    FunctionStyle.FontStyle = Drawing.FontStyle.Italic
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    FunctionStyle.FontStyle = Drawing.FontStyle.Regular
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    FunctionStyle.FontStyle = Drawing.FontStyle.Strikeout
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    FunctionStyle.FontStyle = Drawing.FontStyle.Underline
+                    FunctionStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_UnKnownFunctions_ForeColor)
@@ -166,15 +166,15 @@ Public Class win_TextExtender
             UnknownFunctionStyle.BackgroundBrush = (New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(Col.A, Col.R, Col.G, Col.B)))
             Select Case My.Application.Faster_Settings.Console_Syntax_UnKnownFunctions_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    UnknownFunctionStyle.FontStyle = Drawing.FontStyle.Bold
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    UnknownFunctionStyle.FontStyle = Drawing.FontStyle.Italic
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    UnknownFunctionStyle.FontStyle = Drawing.FontStyle.Regular
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    UnknownFunctionStyle.FontStyle = Drawing.FontStyle.Strikeout
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    UnknownFunctionStyle.FontStyle = Drawing.FontStyle.Underline
+                    UnknownFunctionStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Basic_ForeColor)
@@ -184,15 +184,15 @@ Public Class win_TextExtender
 
             Select Case My.Application.Faster_Settings.Console_Syntax_Basic_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    FunctionStyle2.FontStyle = Drawing.FontStyle.Bold
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    FunctionStyle2.FontStyle = Drawing.FontStyle.Italic
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    FunctionStyle2.FontStyle = Drawing.FontStyle.Regular
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    FunctionStyle2.FontStyle = Drawing.FontStyle.Strikeout
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    FunctionStyle2.FontStyle = Drawing.FontStyle.Underline
+                    FunctionStyle2.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Strings_ForeColor)
@@ -202,15 +202,15 @@ Public Class win_TextExtender
 
             Select Case My.Application.Faster_Settings.Console_Syntax_Strings_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    StringStyle.FontStyle = Drawing.FontStyle.Bold
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    StringStyle.FontStyle = Drawing.FontStyle.Italic
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    StringStyle.FontStyle = Drawing.FontStyle.Regular
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    StringStyle.FontStyle = Drawing.FontStyle.Strikeout
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    StringStyle.FontStyle = Drawing.FontStyle.Underline
+                    StringStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Comments_ForeColor)
@@ -221,15 +221,15 @@ Public Class win_TextExtender
 
             Select Case My.Application.Faster_Settings.Console_Syntax_Comments_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    CommentStyle.FontStyle = Drawing.FontStyle.Bold
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    CommentStyle.FontStyle = Drawing.FontStyle.Italic
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    CommentStyle.FontStyle = Drawing.FontStyle.Regular
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    CommentStyle.FontStyle = Drawing.FontStyle.Strikeout
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    CommentStyle.FontStyle = Drawing.FontStyle.Underline
+                    CommentStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Output_ForeColor)
@@ -240,21 +240,21 @@ Public Class win_TextExtender
 
             Select Case My.Application.Faster_Settings.Console_Syntax_Output_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
-                    OutPutStyle.FontStyle = Drawing.FontStyle.Bold
+                    OutPutStyle.FontStyle = System.Drawing.FontStyle.Bold
                 Case "System.Windows.Controls.ComboBoxItem: Italic"
-                    OutPutStyle.FontStyle = Drawing.FontStyle.Italic
+                    OutPutStyle.FontStyle = System.Drawing.FontStyle.Italic
                 Case "System.Windows.Controls.ComboBoxItem: Regular"
-                    OutPutStyle.FontStyle = Drawing.FontStyle.Regular
+                    OutPutStyle.FontStyle = System.Drawing.FontStyle.Regular
                 Case "System.Windows.Controls.ComboBoxItem: Strikeout"
-                    OutPutStyle.FontStyle = Drawing.FontStyle.Strikeout
+                    OutPutStyle.FontStyle = System.Drawing.FontStyle.Strikeout
                 Case "System.Windows.Controls.ComboBoxItem: Underline"
-                    OutPutStyle.FontStyle = Drawing.FontStyle.Underline
+                    OutPutStyle.FontStyle = System.Drawing.FontStyle.Underline
             End Select
 
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_BackColor)
-            myEditor2.BackColor = Drawing.Color.FromArgb(Col.A, Col.R, Col.G, Col.B)
+            myEditor2.BackColor = System.Drawing.Color.FromArgb(Col.A, Col.R, Col.G, Col.B)
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_ForeColor)
-            myEditor2.ForeColor = Drawing.Color.FromArgb(Col.A, Col.R, Col.G, Col.B)
+            myEditor2.ForeColor = System.Drawing.Color.FromArgb(Col.A, Col.R, Col.G, Col.B)
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_BackColor)
 
         Catch ex As Exception
@@ -266,14 +266,14 @@ Public Class win_TextExtender
     ''' Field defaults. They remain in effect for any style whose settings were not applied in
     ''' Load_Editor.
     ''' </summary>
-    Private blueStyle As TextStyle = New TextStyle(Drawing.Brushes.Blue, Drawing.Brushes.Transparent, Drawing.FontStyle.Underline)
-    Private CommentStyle As TextStyle = New TextStyle(Drawing.Brushes.Green, Drawing.Brushes.Transparent, System.Drawing.FontStyle.Regular)
-    Private OutPutStyle As TextStyle = New TextStyle(Drawing.Brushes.Red, Drawing.Brushes.Transparent, System.Drawing.FontStyle.Regular)
-    Private StringStyle As TextStyle = New TextStyle(Drawing.Brushes.Brown, Drawing.Brushes.Transparent, System.Drawing.FontStyle.Regular)
-    Private FunctionStyle As TextStyle = New TextStyle(New Drawing.SolidBrush(System.Drawing.Color.Aquamarine), Drawing.Brushes.Transparent, System.Drawing.FontStyle.Italic)
-    Private FunctionStyle2 As TextStyle = New TextStyle(Drawing.Brushes.Blue, Drawing.Brushes.Transparent, System.Drawing.FontStyle.Bold)
-    Private ArgumentStyle As TextStyle = New TextStyle((New Drawing.SolidBrush(System.Drawing.Color.FromArgb(255, 92, 92, 92))), Drawing.Brushes.Transparent, System.Drawing.FontStyle.Regular)
-    Private UnknownFunctionStyle As TextStyle = New TextStyle((New Drawing.SolidBrush(System.Drawing.Color.FromArgb(255, 80, 156, 167))), Drawing.Brushes.Transparent, System.Drawing.FontStyle.Bold)
+    Private blueStyle As TextStyle = New TextStyle(System.Drawing.Brushes.Blue, System.Drawing.Brushes.Transparent, System.Drawing.FontStyle.Underline)
+    Private CommentStyle As TextStyle = New TextStyle(System.Drawing.Brushes.Green, System.Drawing.Brushes.Transparent, System.Drawing.FontStyle.Regular)
+    Private OutPutStyle As TextStyle = New TextStyle(System.Drawing.Brushes.Red, System.Drawing.Brushes.Transparent, System.Drawing.FontStyle.Regular)
+    Private StringStyle As TextStyle = New TextStyle(System.Drawing.Brushes.Brown, System.Drawing.Brushes.Transparent, System.Drawing.FontStyle.Regular)
+    Private FunctionStyle As TextStyle = New TextStyle(New System.Drawing.SolidBrush(System.Drawing.Color.Aquamarine), System.Drawing.Brushes.Transparent, System.Drawing.FontStyle.Italic)
+    Private FunctionStyle2 As TextStyle = New TextStyle(System.Drawing.Brushes.Blue, System.Drawing.Brushes.Transparent, System.Drawing.FontStyle.Bold)
+    Private ArgumentStyle As TextStyle = New TextStyle((New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(255, 92, 92, 92))), System.Drawing.Brushes.Transparent, System.Drawing.FontStyle.Regular)
+    Private UnknownFunctionStyle As TextStyle = New TextStyle((New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(255, 80, 156, 167))), System.Drawing.Brushes.Transparent, System.Drawing.FontStyle.Bold)
 
     ''' <summary>
     ''' Restyles only the changed range on each edit.

@@ -92,9 +92,9 @@ Public Class win_DataSetFromXL
             ds1.Objects.Add(exc)
 
             ' FileName gets the path wrapped in double quotes, while txt_FileName keeps it
-            ' unquoted.
+            ' unquoted. A sheet index stays a bare number; a sheet name is quoted the same way.
             exc.FileName = """" + txt_FileName.Text + """"
-            exc.Sheet = txt_Sheet.Text
+            exc.Sheet = If(IsNumeric(txt_Sheet.Text), txt_Sheet.Text, """" & txt_Sheet.Text & """")
             ' IsChecked is Nullable(Of Boolean), so Nothing takes the Else branch.
             If chb_Colnames.IsChecked Then
                 exc.ColNames = True

@@ -7,9 +7,6 @@ Imports System.Windows.Controls.Primitives
 
 Partial Public Class win_Map_World
     Inherits System.Windows.Window
-    Implements System.Windows.Markup.IComponentConnector
-
-    Private _contentLoaded As Boolean
 
 #Region "Load data"
 
@@ -606,53 +603,5 @@ Partial Public Class win_Map_World
         Catch ex As Exception
 
         End Try
-    End Sub
-
-    Public Sub InitializeComponent() Implements System.Windows.Markup.IComponentConnector.InitializeComponent
-        If _contentLoaded Then
-            Return
-        End If
-        _contentLoaded = True
-        Dim resourceLocater As System.Uri = New System.Uri("/Norvetix;component/win/win_map_world.xaml", System.UriKind.Relative)
-        System.Windows.Application.LoadComponent(Me, resourceLocater)
-    End Sub
-
-    ''' <summary>
-    ''' Connection ids follow the order of named and handled elements in the XAML. Id 6 is the
-    ''' confirm button and id 7 is cancel; reordering the XAML changes these ids.
-    ''' </summary>
-    Public Sub Connect(ByVal connectionId As Integer, ByVal target As Object) Implements System.Windows.Markup.IComponentConnector.Connect
-        If (connectionId = 1) Then
-            Me.lbl_datasetName = CType(target, System.Windows.Controls.Label)
-            Return
-        End If
-        If (connectionId = 2) Then
-            Me.txt_DatasetNAme = CType(target, System.Windows.Controls.TextBox)
-            Return
-        End If
-        If (connectionId = 3) Then
-            Me.txt_Filter = CType(target, System.Windows.Controls.TextBox)
-            AddHandler Me.txt_Filter.TextChanged, New System.Windows.Controls.TextChangedEventHandler(AddressOf Me.txt_Filter_TextChanged)
-            Return
-        End If
-        If (connectionId = 4) Then
-            Me.lst_Regions = CType(target, System.Windows.Controls.ListView)
-            AddHandler Me.lst_Regions.MouseDoubleClick, New System.Windows.Input.MouseButtonEventHandler(AddressOf Me.lst_Regions_MouseDoubleClick)
-            Return
-        End If
-        If (connectionId = 5) Then
-            Me.txt_selectedRegions = CType(target, System.Windows.Controls.TextBox)
-            Return
-        End If
-        If (connectionId = 6) Then
-            AddHandler CType(target, System.Windows.Controls.Button).Click, New System.Windows.RoutedEventHandler(AddressOf Me.Button_Click_1)
-            Return
-        End If
-        If (connectionId = 7) Then
-            AddHandler CType(target, System.Windows.Controls.Button).Click, New System.Windows.RoutedEventHandler(AddressOf Me.Button_Click)
-            Return
-        End If
-        ' Reached only for an id not handled above, and it marks the content as loaded.
-        Me._contentLoaded = True
     End Sub
 End Class

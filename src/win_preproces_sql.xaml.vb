@@ -274,7 +274,7 @@ Class win_Preproces_SQL
                 ServerData.MinFragmentLength = 1
                 ServerData.AppearInterval = 5
                 ServerData.AutoSize = True
-                ServerData.HoveredColor = Drawing.Color.Yellow
+                ServerData.HoveredColor = System.Drawing.Color.Yellow
                 ' The value is in milliseconds, so 50000 keeps an item's tooltip visible for 50
                 ' seconds.
                 ServerData.ToolTipDuration = 50000
