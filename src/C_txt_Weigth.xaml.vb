@@ -7,7 +7,8 @@ Public Class c_txt_Weigth
     Private Sub txt_T_TextChanged(ByVal sender As System.Object, ByVal e As System.Windows.Controls.TextChangedEventArgs)
         ' Menu edits pass through here too; until Obj is set, the text reaches no layer.
         If Not IsNothing(Obj) Then
-            Obj.weight = txt_T.Text
+            ' A stat_geom spells the member weigth; a geom_aes spells it weight.
+            If TypeOf Obj Is DataClass.stat_geom Then Obj.weigth = txt_T.Text Else Obj.weight = txt_T.Text
         End If
     End Sub
     Private Sub txt_T_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Input.KeyEventArgs)

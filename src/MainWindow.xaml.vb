@@ -307,10 +307,11 @@ Class MainWindow
     Private Sub rb_RestartConsole_Click(sender As Object, e As RoutedEventArgs)
         Try
             If MessageBox.Show("Can you really restart R backgroud process? Within this process you lost all data loaded into R.", "R Terminal", MessageBoxButton.YesNo, MessageBoxImage.Question) = MessageBoxResult.Yes Then
+                R_Process_Kill()
                 R_Process_Restart()
 
                 For Each myDS In My.Application.lst_DataSets
-                    myDS.Columns = New List(Of String)
+                    myDS.Columns.Clear()
                 Next
                 DisplayDataSets()
             End If
@@ -495,6 +496,8 @@ Class MainWindow
                 My.Application.lst_DataSets.Clear()
                 Dim cWind = CType(System.Windows.Application.Current.MainWindow, MainWindow)
                 cWind.documentArea.Children.Clear()
+                ' Clear raises no DocumentClosing, so the closed panes are let go here.
+                ActivePlot = Nothing : ActiveConsole = Nothing : ActiveDataTable = Nothing
 
                 cWind.myPlotDefinition.ClearPanel()
                 cWind.myLog.txt.Text = ""
@@ -587,8 +590,11 @@ Class MainWindow
                 cWind.myLog.txt.Text = ""
 
                 cWind.documentArea.Children.Clear()
+                ' Clear raises no DocumentClosing, so the closed panes are let go here.
+                ActivePlot = Nothing : ActiveConsole = Nothing : ActiveDataTable = Nothing
                 cWind.myPlotDefinition.ClearPanel()
 
+                R_Process_Kill()
                 R_Process_Restart()
                 DisplayDataSets()
                 DisplayPlots()
@@ -702,6 +708,8 @@ Class MainWindow
                 My.Application.lst_DataSets.Clear()
                 Dim cWind = CType(System.Windows.Application.Current.MainWindow, MainWindow)
                 cWind.documentArea.Children.Clear()
+                ' Clear raises no DocumentClosing, so the closed panes are let go here.
+                ActivePlot = Nothing : ActiveConsole = Nothing : ActiveDataTable = Nothing
                 cWind.myLog.txt.Text = ""
                 cWind.myPlotDefinition.ClearPanel()
 
@@ -942,7 +950,6 @@ Class MainWindow
                 .Filter = "Norvetix Project (.stgr)|*.stgr"
 
                 If (.ShowDialog() <> Forms.DialogResult.OK) Then Return
-                If File.Exists(.FileName) Then File.Delete(.FileName)
 
                 Dim jjx As New win_PartialSave
                 With jjx

@@ -117,9 +117,8 @@ Partial Public Class DataClass
                 ' If no argument is set, the text ends in "(" rather than ", ". Nothing is
                 ' trimmed, and the result is "annotation_custom()".
                 If Dim_RCode.EndsWith(", ") Then Dim_RCode = Dim_RCode.Substring(0, Dim_RCode.Length - 2)
-                ' This fragment ends with a line break only; unlike the other layers, it does not
-                ' append " + ".
-                Dim_RCode &= ")" & vbCrLf
+                ' Like the other layers it ends in " + " and a line break.
+                Dim_RCode &= ") + " & vbCrLf
 
                 Return Dim_RCode
             End Get

@@ -352,6 +352,10 @@ Public Class cProject
     End Sub
 
     Private Sub btn_ReloadAllData_Click(sender As Object, e As RoutedEventArgs)
+        ' Runs every dataset again in R, as the Run icon does for one.
+        For Each nld As DataProcClass.DataSet2 In My.Application.lst_DataSets
+            nld.ExecuteInR(False)
+        Next
         LoadDataSetsToPanel()
     End Sub
 
@@ -404,9 +408,9 @@ Public Class cProject
         Try
             If e.Key = Key.Delete Then
                 If MessageBox.Show("Can you really remove selected dataset?", "Remove Dataset", MessageBoxButton.YesNo, MessageBoxImage.Question) = MessageBoxResult.Yes Then
-                    ' Delete removes only SelectedItem, the first selected dataset, and sends no
-                    ' rm command, so the R object stays. CloseDocument handles every selected item
-                    ' and removes their R objects too.
+                    ' Delete removes only SelectedItem, the first selected dataset, and its R
+                    ' object; CloseDocument handles every selected item.
+                    StreamInput("if(exists(as.character(substitute(" & myDataSetList.SelectedItem.Name & ")))){" & "rm(" & myDataSetList.SelectedItem.Name & ")}")
                     My.Application.lst_DataSets.Remove(myDataSetList.SelectedItem)
                     LoadDataSetsToPanel()
                 End If
@@ -420,8 +424,9 @@ Public Class cProject
         Try
             If e.Key = Key.Delete Then
                 If MessageBox.Show("Can you really remove selected plot?", "Remove Plot", MessageBoxButton.YesNo, MessageBoxImage.Question) = MessageBoxResult.Yes Then
-                    ' Only SelectedItem is removed, with no rm command sent. The definition panel
+                    ' Only SelectedItem is removed, with its R object. The definition panel
                     ' is then cleared.
+                    StreamInput("if(exists(as.character(substitute(" & myPlotsList.SelectedItem.Name & ")))){" & "rm(" & myPlotsList.SelectedItem.Name & ")}")
                     My.Application.lst_Plot.Remove(myPlotsList.SelectedItem)
                     LoadPlotsToPanel()
                     With CType(My.Application.MainWindow, MainWindow)
@@ -659,8 +664,26 @@ Public Class cProject
     End Sub
 
 
+    ''' <summary>
+    ''' Opens the selected dataset's R script, built as CopyScript_Click builds it, in a new
+    ''' console's editor.
+    ''' </summary>
     Private Sub EditScript_Click(sender As Object, e As RoutedEventArgs)
+        Try
+            If Not run.isRegistered Then
+                MessageBox.Show("Available only in the Professional version.", "Demo version", MessageBoxButton.OK, MessageBoxImage.Asterisk)
+                Return
+            End If
+            Dim nld As DataProcClass.DataSet2 = CType(myDataSetList.SelectedItem, DataProcClass.DataSet2)
+            Dim rds As String = ""
+            For i = 0 To nld.Objects.Count - 1
+                rds = rds & Regex.Replace(nld.Objects(i).RCode, "[\r\n]+", vbCrLf).TrimEnd() & vbCrLf
+            Next
+            CType(Application.Current.MainWindow, MainWindow).rb_ShowConsole_Click(Nothing, Nothing)
+            ActiveConsole.myEditor2.Text = rds
+        Catch ex As Exception
 
+        End Try
     End Sub
 
     Private Sub new_plot_Click(sender As Object, e As RoutedEventArgs)
@@ -690,7 +713,7 @@ Public Class cProject
                         Return
                     End If
                 Next
-                If nnam.Length > 0 Then
+                If rf2.Length > 0 Then
                     ' Stores rf2, the cleaned name.
                     My.Application.lst_Plot.Add(New Plot(rf2))
                     DisplayPlots()
@@ -773,7 +796,7 @@ Public Class cProject
                         Return
                     End If
                 Next
-                If nnam.Length > 0 Then
+                If rf2.Length > 0 Then
                     My.Application.lst_Plot.Add(New DataClass.Table(rf2))
                     DisplayPlots()
                 End If
@@ -920,7 +943,7 @@ Public Class cProject
                             Return
                         End If
                     Next
-                    If nnam.Length > 0 Then
+                    If rf2.Length > 0 Then
 
                         ' The new dataset gets one from_console step whose source is the selected
                         ' dataset's name.

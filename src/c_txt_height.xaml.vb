@@ -6,8 +6,8 @@ Public Class c_txt_height
     Public Obj As Object
     Private Sub txt_T_TextChanged(sender As Object, e As TextChangedEventArgs)
         If IsNothing(Obj) = False Then
-            ' Obj is late-bound and must expose height, or this throws on every keystroke.
-            Obj.height = txt_T.Text
+            ' A stat_geom spells the member heigth; a geom_aes spells it height.
+            If TypeOf Obj Is DataClass.stat_geom Then Obj.heigth = txt_T.Text Else Obj.height = txt_T.Text
         End If
     End Sub
     Private Sub txt_T_KeyUp(sender As Object, e As KeyEventArgs)

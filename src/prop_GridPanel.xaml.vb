@@ -250,6 +250,15 @@ Partial Public Class prop_GridPanel
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Writes the legend position back in the index order used when the panel loaded.
+    ''' </summary>
+    Private Sub cb_legend_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
+        If Not firstLoad Then
+            CurrentGridPanel.legend = {"none", "top", "bottom", "left", "right"}(cb_legend.SelectedIndex)
+        End If
+    End Sub
+
     Private Sub txt_labels_TextChanged(sender As Object, e As TextChangedEventArgs)
         If Not firstLoad Then
             CurrentGridPanel.labels = txt_labels.Text

@@ -23,6 +23,7 @@ Public Class prop_factor
             ' written back to CurrentObject.
             Me.txt_col_name.Text = CurrentObject.colNAme
             Me.txt_exclude.Text = CurrentObject.exclude
+            Me.txt_levels.Text = CurrentObject.levels
             Me.txt_labels.Text = CurrentObject.labels
 
             Dim FinalColumns As New List(Of String)
@@ -80,6 +81,12 @@ Public Class prop_factor
             CurrentObject.labels = Me.txt_labels.Text
         End If
 
+    End Sub
+
+    Private Sub txt_levels_TextChanged(sender As Object, e As TextChangedEventArgs)
+        If firstLoad = False Then
+            CurrentObject.levels = Me.txt_levels.Text
+        End If
     End Sub
 
     Private Sub txt_exclude_TextChanged(sender As Object, e As TextChangedEventArgs)

@@ -49,11 +49,11 @@ Public Class prop_geom_arc
 
             ' CONTROLE DE LA feuille de style  lineend
             ' ************************************************************
-            If CurrentObject.lineend = "round"
+            If CurrentObject.lineend = """round"""
                 cb_lineend.SelectedIndex = 0
-            ElseIf CurrentObject.lineend = "butt" Then
+            ElseIf CurrentObject.lineend = """butt""" Then
                 cb_lineend.SelectedIndex = 1
-            ElseIf CurrentObject.lineend = "square" Then
+            ElseIf CurrentObject.lineend = """square""" Then
                 cb_lineend.SelectedIndex = 2
             End If
 
@@ -80,11 +80,11 @@ Public Class prop_geom_arc
     ''' </summary>
     Private Sub cb_lineend_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
         If cb_lineend.SelectedIndex = 0
-            CurrentObject.lineend = "round"
+            CurrentObject.lineend = """round"""
         ElseIf cb_lineend.SelectedIndex = 1
-            CurrentObject.lineend = "butt"
+            CurrentObject.lineend = """butt"""
         ElseIf cb_lineend.SelectedIndex = 2
-            CurrentObject.lineend = "square"
+            CurrentObject.lineend = """square"""
         End If
     End Sub
 

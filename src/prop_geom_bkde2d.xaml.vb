@@ -41,19 +41,19 @@ Class prop_geom_bkde2d
 
             ' A value outside the three listed leaves the selection unchanged, so the object keeps
             ' its current value.
-            If CurrentObject.lineend = "round" Then
+            If CurrentObject.lineend = """round""" Then
                 Me.cb_lineend.SelectedIndex = 0
-            ElseIf CurrentObject.lineend = "butt" Then
+            ElseIf CurrentObject.lineend = """butt""" Then
                 Me.cb_lineend.SelectedIndex = 1
-            ElseIf CurrentObject.lineend = "square" Then
+            ElseIf CurrentObject.lineend = """square""" Then
                 Me.cb_lineend.SelectedIndex = 2
             End If
 
-            If CurrentObject.linejoin = "round" Then
+            If CurrentObject.linejoin = """round""" Then
                 Me.cb_linejoin.SelectedIndex = 0
-            ElseIf CurrentObject.linejoin = "mitre" Then
+            ElseIf CurrentObject.linejoin = """mitre""" Then
                 Me.cb_linejoin.SelectedIndex = 1
-            ElseIf CurrentObject.linejoin = "bevel" Then
+            ElseIf CurrentObject.linejoin = """bevel""" Then
                 Me.cb_linejoin.SelectedIndex = 2
             End If
 
@@ -99,22 +99,22 @@ Class prop_geom_bkde2d
     Private Sub cb_lineend_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
         ' Indexes must follow the item order in the XAML: round, butt, square.
         If Me.cb_lineend.SelectedIndex = 0 Then
-            CurrentObject.lineend = "round"
+            CurrentObject.lineend = """round"""
         ElseIf Me.cb_lineend.SelectedIndex = 1 Then
-            CurrentObject.lineend = "butt"
+            CurrentObject.lineend = """butt"""
         ElseIf Me.cb_lineend.SelectedIndex = 2 Then
-            CurrentObject.lineend = "square"
+            CurrentObject.lineend = """square"""
         End If
     End Sub
 
     Private Sub cb_linejoin_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
         ' Indexes must follow the item order in the XAML: round, mitre, bevel.
         If Me.cb_linejoin.SelectedIndex = 0 Then
-            CurrentObject.linejoin = "round"
+            CurrentObject.linejoin = """round"""
         ElseIf Me.cb_linejoin.SelectedIndex = 1 Then
-            CurrentObject.linejoin = "mitre"
+            CurrentObject.linejoin = """mitre"""
         ElseIf Me.cb_linejoin.SelectedIndex = 2 Then
-            CurrentObject.linejoin = "bevel"
+            CurrentObject.linejoin = """bevel"""
         End If
     End Sub
 

@@ -343,7 +343,7 @@ Public Class prop_theme
                     itms.Content = ggtmp
                     ggtmp.Load()
                 Case "axis.ticks.length"
-                    Dim ggtmp As New prop_aspect_ratio
+                    Dim ggtmp As New prop_axis_ticks_length
                     ggtmp.CurrentObject = CurrentObject
                     ggtmp.type = "axis.ticks.length"
                     ggtmp.lbl_family.Content = "axis.ticks.length"

@@ -34,7 +34,7 @@ Public Class win_PartialSave
                     Dim myProject As New DataClass.App_Project()
                     myProject.DataSets.AddRange(myDataSetList.SelectedItems)
                     myProject.Plots.AddRange(myPlotsList.SelectedItems)
-                    Dim Str_Save As New IO.FileStream(SaveFile, IO.FileMode.CreateNew)
+                    Dim Str_Save As New IO.FileStream(SaveFile, IO.FileMode.Create)
                     Dim Writer As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
                     Writer.Serialize(Str_Save, myProject)
                     Str_Save.Close()

@@ -367,6 +367,7 @@ Namespace FastColoredTextBoxNS
 
         Protected Overrides Sub OnBackColorChanged(e As EventArgs)
             MyBase.OnBackColorChanged(e)
+            If BackColor.A < 255 Then Return   ' a RichTextBox takes no transparent colour (the WPF host may pass one on)
             Box.BackColor = BackColor
             ShowStyles(0, Raw.Length)
         End Sub

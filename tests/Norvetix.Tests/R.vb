@@ -16,11 +16,17 @@ Public Module R
         Return dir
     End Function
 
-    ''' <summary>Runs the script with Rscript in the given folder and gives back what R printed.</summary>
+    ''' <summary>What Functions.R_Process_Restart sends when it starts the program's R session.</summary>
+    Public Const SessionStart As String = "suppressMessages(require(tidyverse))" & vbCrLf & "suppressMessages(require(gridExtra))" & vbCrLf
+
+    ''' <summary>
+    ''' Runs the script with Rscript in the given folder, in a session started as the program starts
+    ''' its own, and gives back what R printed.
+    ''' </summary>
     Public Function Run(code As String, Optional folder As String = Nothing) As RResult
         If folder Is Nothing Then folder = NewFolder()
         Dim script As String = Path.Combine(folder, "script.R")
-        File.WriteAllText(script, code)
+        File.WriteAllText(script, SessionStart & code)
         Dim psi As New ProcessStartInfo("Rscript", "--vanilla """ & script & """") With {
             .WorkingDirectory = folder, .UseShellExecute = False,
             .RedirectStandardOutput = True, .RedirectStandardError = True}
