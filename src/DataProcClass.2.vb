@@ -58,11 +58,10 @@ Partial Public Class DataProcClass
                             cmd = cmd & " tryCatch({" & vbCrLf
                             cmd = cmd & Objects(i).RCode & vbCrLf
                             cmd = cmd & "is_ok_stgr<<-TRUE" & vbCrLf
-                            ' Each handler re-signals its condition, but tryCatch has already
-                            ' unwound the step, so a warning or even a message ends it before
-                            ' is_ok_stgr<<-TRUE. Such a step counts as failed, later steps are
-                            ' skipped, and the dataset is removed at the end.
-                            cmd = cmd & "}, error = function(c){stop(c)},warning=function(c){warning(c)},message =function(c){message(c)}) " & vbCrLf
+                            ' An error ends the step before is_ok_stgr<<-TRUE. Such a step counts
+                            ' as failed, later steps are skipped, and the dataset is removed at the
+                            ' end. Warnings and messages reach the console and the step goes on.
+                            cmd = cmd & "}, error = function(c){stop(c)}) " & vbCrLf
                             cmd = cmd & "if (is_ok_stgr==TRUE) {" & vbCrLf
                             cmd = cmd & "tryCatch({" & vbCrLf
 

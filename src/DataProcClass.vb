@@ -22,6 +22,8 @@ Partial Public Class DataProcClass
                 isValid = False
             Case "data_dbf"
                 isValid = False
+            Case "data_shapefile", "data_raster"
+                isValid = False
             Case "data_custom"
                 isValid = False
             Case "data_us_cities"

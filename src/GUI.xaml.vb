@@ -635,6 +635,9 @@ Partial Public Class win_PairsPlot_Panel
             ' it now stands. It is skipped when the constructor or Add throws, because control
             ' jumps straight to the Catch.
             RefreshPanel()
+            ' As in Functions.AddGeomToPlot, the element just added (the last one) gets the plot as
+            ' parent; stat panels read parent when they load.
+            CurrentPlot.Objects(CurrentPlot.Objects.Count - 1).parent = CurrentPlot
 
         Catch ex As Exception
 

@@ -153,9 +153,12 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_core_fg_params_vjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    ' c_txt_vjust keeps its menu on an Image, so the TextBox has none.
+                    If curContextMenu IsNot Nothing Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_core_fg_params_x
 
@@ -261,9 +264,11 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_colhead_fg_params_vjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    If curContextMenu IsNot Nothing Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_colhead_fg_params_x
 
@@ -369,9 +374,11 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_rowhead_fg_params_vjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    If curContextMenu IsNot Nothing Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_rowhead_fg_params_x
 
@@ -840,9 +847,11 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_core_fg_params_vjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    If curContextMenu IsNot Nothing Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_core_fg_params_x
 
@@ -948,9 +957,11 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_colhead_fg_params_vjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    If curContextMenu IsNot Nothing Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_colhead_fg_params_x
 
@@ -1056,9 +1067,11 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_rowhead_fg_params_vjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    If curContextMenu IsNot Nothing Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_rowhead_fg_params_x
 

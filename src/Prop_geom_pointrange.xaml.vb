@@ -20,7 +20,7 @@ Class prop_geom_pointrange
 
     Private FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         Me.dataAES.RefreshGUI()
     End Sub
 

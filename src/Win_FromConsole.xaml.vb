@@ -47,10 +47,10 @@ Partial Public Class win_FromConsole
                                 End If
                             Next
 
-                            ' If the name is only whitespace, nothing happens and the dialog stays
+                            ' If the cleaned name is empty, nothing happens and the dialog stays
                             ' open with no message.
-                            If dataset_name <> "" Then
-                                Dim rs As New DataProcClass.DataSet2(txt_name.Text)
+                            If result <> "" Then
+                                Dim rs As New DataProcClass.DataSet2(result)
                                 ' The dataset is registered before its console object is attached
                                 ' and run in R.
                                 My.Application.lst_DataSets.Add(rs)

@@ -57,10 +57,10 @@ Partial Public Class cPlotDefinition
 
                             ' Without an active tab, only animation options are passed. tooltip
                             ' and dynamicTicks are used only in the branch below.
-                            Dim res As String = "ggplotly(" & CurrentPlot.Name & ") "
+                            Dim res As String = "plotly::ggplotly(" & CurrentPlot.Name & ") "
 
                             'animation_opts
-                            res &= "%>% animation_opts("
+                            res &= "%>% plotly::animation_opts("
                             If CurrentPlot.opts_frame <> "" Then
                                 ' frame and transition are inserted unquoted, so they must already
                                 ' be valid R expressions. easing and mode are wrapped in double
@@ -108,7 +108,7 @@ Partial Public Class cPlotDefinition
                                 ' The opening "ggplotly(name, " relies on the trim below.
                                 ' dynamicTicks is always appended, so the final argument always
                                 ' ends with ", ".
-                                Dim res As String = "ggplotly(" & CurrentPlot.Name & ", "
+                                Dim res As String = "plotly::ggplotly(" & CurrentPlot.Name & ", "
 
                                 If CurrentPlot.tooltip <> "" Then
                                     ' tooltip is inserted unquoted and must be an R expression,
@@ -128,7 +128,7 @@ Partial Public Class cPlotDefinition
 
                                 res &= ")"
                                 'animation_opts
-                                res &= "%>% animation_opts("
+                                res &= "%>% plotly::animation_opts("
                                 If CurrentPlot.opts_frame <> "" Then
                                     res &= "frame=" & CurrentPlot.opts_frame & ", "
                                 End If
@@ -179,9 +179,12 @@ Partial Public Class cPlotDefinition
                             Functions.ActivePlot.Plot = currentAnnotation
                         End If
                         ' Previous output is cleared so that RenderPlot draws into an empty grid.
-                        Functions.ActivePlot.myGRD.Children.Clear()
-                        Functions.ActivePlot.RenderPlot()
-                        Functions.ActivePlot.Cursor = Cursors.Wait
+                        ' An interactive plot is shown by plotly, so the tab is left as it is.
+                        If IsNothing(CurrentPlot) OrElse Not CurrentPlot.IsInteractive Then
+                            Functions.ActivePlot.myGRD.Children.Clear()
+                            Functions.ActivePlot.RenderPlot()
+                            Functions.ActivePlot.Cursor = Cursors.Wait
+                        End If
                     End If
                 End If
 
@@ -226,9 +229,9 @@ Partial Public Class cPlotDefinition
                 Dim w As New win_SavePlot
                 w.PlotName = CurrentPairs.Name
                 w.Show()
-            ElseIf Not IsNothing(currentAnnotation) Then
+            ElseIf Not IsNothing(CurrentTextParagraph) Then
                 Dim w As New win_SavePlot
-                w.PlotName = currentAnnotation.Name
+                w.PlotName = CurrentTextParagraph.Name
                 w.Show()
             End If
         Catch ex As Exception
@@ -392,6 +395,8 @@ Partial Public Class cPlotDefinition
                 StreamInput(currentAnnotation.RCode)
             ElseIf Not IsNothing(CurrentPairs) Then
                 StreamInput(CurrentPairs.RCode)
+            ElseIf Not IsNothing(CurrentTextParagraph) Then
+                StreamInput(CurrentTextParagraph.RCode)
             ElseIf Not IsNothing(currentDataSet) Then
                 StreamInput(currentDataSet.RCode(False))
             End If

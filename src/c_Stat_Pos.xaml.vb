@@ -128,7 +128,7 @@ Public Class c_Stat_Pos
                     'stat_density_2d(...level..)
                     MyStatValues.Add("..level..")
 
-                Case "ecfd"
+                Case "ecdf"
                     'stat_ecdf(Name Value Description
                     '..x.. x data values
                     '..y.. y data values (quantile)
@@ -619,7 +619,7 @@ Public Class c_Stat_Pos
             myStats.Add("count")
             myStats.Add("density")
             myStats.Add("density_2d")
-            myStats.Add("ecfd")
+            myStats.Add("ecdf")
             myStats.Add("ellipse")
             myStats.Add("qq")
             myStats.Add("quantile")

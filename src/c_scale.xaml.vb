@@ -251,7 +251,7 @@ Partial Public Class c_scale
 
     Private Sub txt_datelabels_TextChanged(sender As Object, e As TextChangedEventArgs)
         Try
-            If firstLoad = False Then CurrentObject.labels = txt_datelabels.Text
+            If firstLoad = False Then CurrentObject.date_labels = txt_datelabels.Text
         Catch ex As Exception
 
         End Try

@@ -10,7 +10,7 @@ Public Class c_txt_FontFamily
     Public Obj As Object
     Public mode As String = ""
     Private Sub MenuItem_Click(sender As Object, e As RoutedEventArgs)
-        txt_T.Text = "NULL"
+        txt_T.Text = ""
     End Sub
 
     Private Sub MenuItem_Click_1(sender As Object, e As RoutedEventArgs)
@@ -35,19 +35,18 @@ Public Class c_txt_FontFamily
     End Sub
 
     Private Sub txt_T_TextChanged_1(sender As Object, e As TextChangedEventArgs)
-        ' Obj is late-bound, so assigning a member its runtime type lacks throws. The family and
-        ' base_family properties are probed first, but the mode branches are not.
+        ' Obj is late-bound, so assigning a member its runtime type lacks throws. With no mode, the
+        ' family and base_family properties are probed; a mode names the one member to write.
         If IsNothing(Obj) = False Then
             Dim oType As Type = Obj.GetType()
-            If IsNothing(oType.GetProperty("family")) = False Then
+            If mode = "" AndAlso IsNothing(oType.GetProperty("family")) = False Then
                 Obj.family = txt_T.Text
             End If
-            If IsNothing(oType.GetProperty("base_family")) = False Then
+            If mode = "" AndAlso IsNothing(oType.GetProperty("base_family")) = False Then
                 Obj.base_family = txt_T.Text
             End If
 
-            ' This runs after the probes, so mode "family" writes family a second time. An empty
-            ' or unmatched mode adds nothing.
+            ' An empty or unmatched mode adds nothing.
             If mode = "m_theme_core_fg_params_fontfamily" Then
                 Obj.m_theme_core_fg_params_fontfamily = txt_T.Text
             ElseIf mode = "m_theme_colhead_fg_params_fontfamily" Then

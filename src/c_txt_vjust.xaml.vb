@@ -42,7 +42,7 @@ Public Class c_txt_vjust
     End Sub
 
     Private Sub MenuItem_Click_2(sender As Object, e As RoutedEventArgs)
-        txt_T.Text = 0.5
+        txt_T.Text = "0.5"
     End Sub
 
     Private Sub MenuItem_Click_3(sender As Object, e As RoutedEventArgs)

@@ -68,7 +68,7 @@ Partial Public Class c_geom_aes
             Case "density_2d"
                 returnStrings.Add("..level..")
 
-            Case "ecfd"
+            Case "ecdf"
                 returnStrings.Add("..x..")
                 returnStrings.Add("..y..")
 

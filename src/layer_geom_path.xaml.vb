@@ -8,7 +8,7 @@ Imports Norvetix.DataClass
 ''' </summary>
 Public Class prop_geom_path
     Public Property CurrentObject As geom_path
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
     ''' <summary>

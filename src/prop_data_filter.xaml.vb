@@ -748,7 +748,7 @@ Public Class prop_data_filter
                     "strftime(as.Date(_Col_,'%d-%m-%Y'),format=""%W"") %in% c(""01"",""02"")")
             ElseIf sender.Tag = "Date_DayofWeek" Then
                 myEditor.InsertText(
-                    "weekdays(as.Date(_Col_,'%d-%m-%Y')) %in% c(""monday"")")
+                    "weekdays(as.Date(_Col_,'%d-%m-%Y')) %in% c(""Monday"")")
 
             ElseIf sender.Tag = "hta" Then
 

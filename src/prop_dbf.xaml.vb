@@ -85,16 +85,4 @@ Public Class prop_dbf
         End Try
     End Sub
 
-    Private Sub MenuItem_Click_1(sender As Object, e As RoutedEventArgs)
-        If Not firstLoad Then
-            txt_fileName.Text = "url(""http://example.com/data.csv"")"
-        End If
-    End Sub
-
-    Private Sub MenuItem_Click_2(sender As Object, e As RoutedEventArgs)
-        If Not firstLoad Then
-            txt_fileName.Text = "url(""ftp://example.com/data.csv"")"
-        End If
-    End Sub
-
 End Class

@@ -113,19 +113,6 @@ Public Class prop_excel
         End Try
     End Sub
 
-    Private Sub MenuItem_Click_1(sender As Object, e As RoutedEventArgs)
-        If Not firstLoad Then
-            ' Replaces the whole box with a url(...) call that holds a placeholder address.
-            txt_fileName.Text = "url(""http://example.com/data.csv"")"
-        End If
-    End Sub
-
-    Private Sub MenuItem_Click_2(sender As Object, e As RoutedEventArgs)
-        If Not firstLoad Then
-            txt_fileName.Text = "url(""ftp://example.com/data.csv"")"
-        End If
-    End Sub
-
 
     Private Sub MenuItem_Click_3(sender As Object, e As RoutedEventArgs)
         ' Left unquoted, so the sheet is given as a number, unlike the quoted name set by the next

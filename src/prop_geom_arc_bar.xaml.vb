@@ -52,7 +52,7 @@ Partial Public Class prop_geom_arc_bar
         End If
     End Sub
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

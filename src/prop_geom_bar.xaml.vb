@@ -6,7 +6,7 @@ Public Class prop_geom_bar
     Public Property CurrentObject As DataClass.geom_bar
     Dim FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 
@@ -86,13 +86,13 @@ Public Class prop_geom_bar
         ' "60 %" gives 0.6, stored through TextChanged.
         Select Case CType(sender, MenuItem).Header
             Case "20 %"
-                txt_width.Text = 0.2
+                txt_width.Text = "0.2"
             Case "40 %"
-                txt_width.Text = 0.4
+                txt_width.Text = "0.4"
             Case "60 %"
-                txt_width.Text = 0.6
+                txt_width.Text = "0.6"
             Case "80 %"
-                txt_width.Text = 0.8
+                txt_width.Text = "0.8"
             Case "100 %"
                 txt_width.Text = 1
         End Select

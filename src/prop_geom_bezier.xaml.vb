@@ -13,7 +13,7 @@ Public Class prop_geom_bezier
     Public Property CurrentObject As DataClass.geom_bezier
     Dim FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

@@ -16,7 +16,7 @@ Public Class prop_geom_bin2d
     Private FirstLoad As Boolean = True
 
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

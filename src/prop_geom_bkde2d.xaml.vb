@@ -16,7 +16,7 @@ Class prop_geom_bkde2d
         End Set
     End Property
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         Me.dataAES.RefreshGUI()
     End Sub
 

@@ -18,7 +18,7 @@ Public Class prop_geom_boxplot
         End Set
     End Property
 
-    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txt_StatPos.StatChanged
 
         dataAES.RefreshGUI()
 

@@ -25,7 +25,7 @@ Public Class prop_geom_bspline
     ''' </summary>
     Dim FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

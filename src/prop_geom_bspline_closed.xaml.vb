@@ -21,7 +21,7 @@ Public Class prop_geom_bspline_closed
     ''' Stops later Loaded events from reloading the controls from the object.
     ''' </summary>
     Dim FirstLoad As Boolean = True
-    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

@@ -7,7 +7,7 @@ Public Class prop_geom_col
     Public Property CurrentObject() As DataClass.geom_col
     Private FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 
@@ -89,13 +89,13 @@ Public Class prop_geom_col
         ' stores in width without redrawing.
         Select Case DirectCast(sender, MenuItem).Header
             Case "20 %"
-                txt_width.Text = 0.2
+                txt_width.Text = "0.2"
             Case "40 %"
-                txt_width.Text = 0.4
+                txt_width.Text = "0.4"
             Case "60 %"
-                txt_width.Text = 0.6
+                txt_width.Text = "0.6"
             Case "80 %"
-                txt_width.Text = 0.8
+                txt_width.Text = "0.8"
             Case "100 %"
                 txt_width.Text = 1
         End Select

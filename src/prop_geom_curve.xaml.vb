@@ -15,7 +15,7 @@ Public Class prop_geom_curve
     ''' </summary>
     Private FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txt_StatPos_StatChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

@@ -21,7 +21,7 @@ Public Class prop_geom_density
     ''' values back.
     ''' </summary>
     Dim FirstLoad As Boolean = True
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         Me.dataAES.RefreshGUI()
     End Sub
     Private Sub prop_geom_density_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded

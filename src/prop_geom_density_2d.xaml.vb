@@ -22,7 +22,7 @@ Public Class prop_geom_density_2d
         ' Add any initialization after the InitializeComponent() call.
 
     End Sub
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
     ''' <summary>

@@ -27,7 +27,7 @@ Class prop_geom_dotplot
     ''' <summary>
     ''' Het geom opnieuw tekenen bij wijzigingen in de statPos-control
     ''' </summary>
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

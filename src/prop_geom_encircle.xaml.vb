@@ -27,7 +27,7 @@ Public Class prop_geom_encircle
 		InitializeComponent()
 	End Sub
 
-	Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+	Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
 		dataAES.RefreshGUI()
 	End Sub
 

@@ -18,7 +18,7 @@ Public Class prop_geom_errorbarh
     End Property
     Private FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         '   Update gui
         dataAES.RefreshGUI()
     End Sub

@@ -142,7 +142,7 @@ Public Class prop_geom_fit_text
         End If
     End Sub
 
-    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

@@ -11,7 +11,7 @@ Class prop_geom_freqpoly
     ''' </summary>
     Private FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

@@ -13,7 +13,7 @@ Public Class prop_geom_histogram
     Public Property CurrentObject As geom_histogram
 
     Dim FirstLoad As Boolean = True
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         Me.dataAES.RefreshGUI()
     End Sub
 

@@ -80,7 +80,7 @@ Public Class prop_geom_joy
         End If
     End Sub
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

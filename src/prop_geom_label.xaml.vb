@@ -6,7 +6,7 @@ Public Class prop_geom_label
     Public Property CurrentObject As DataClass.geom_label
     Dim FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_StatPos.StatChanged
         Me.dataAES.RefreshGUI()
     End Sub
 

@@ -5,7 +5,7 @@
 Public Class prop_geom_linerange
    Public Property CurrentObject As DataClass.geom_linerange
    Dim FirstLoad As Boolean = True
-   Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+   Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
        dataAES.RefreshGUI()
    End Sub
    Private Sub prop_geom_linerange_Loaded(sender As Object, e As Windows.RoutedEventArgs) Handles Me.Loaded

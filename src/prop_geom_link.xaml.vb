@@ -17,7 +17,7 @@ Partial Public Class prop_geom_link
     Dim FirstLoad As Boolean = True
 
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

@@ -68,7 +68,7 @@ Public Class prop_geom_mark_circle
         txt_expand.Text = "unit(5, ""mm"")"
     End Sub
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As System.EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

@@ -59,7 +59,7 @@ Public Class prop_geom_mark_ellipsis
         txt_expand.Text = "unit(5, ""mm"")"
     End Sub
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

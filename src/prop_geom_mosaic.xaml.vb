@@ -91,7 +91,7 @@ Public Class prop_geom_mosaic
         End If
     End Sub
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         Me.dataAES.RefreshGUI()
     End Sub
     ''' <summary>
@@ -169,7 +169,6 @@ Public Class prop_geom_mosaic
     End Sub
 
     Private Sub MenuItem_Click_7(sender As Object, e As RoutedEventArgs)
-        ' The Double is converted to text using the current culture.
-        txt_offset.Text = 0.01
+        txt_offset.Text = "0.01"
     End Sub
 End Class

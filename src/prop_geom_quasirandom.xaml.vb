@@ -16,7 +16,7 @@ Public Class prop_geom_quasirandom
 
     Private FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

@@ -8,7 +8,7 @@ Public Class prop_geom_ribbon
     Public Property CurrentObject() As DataClass.geom_ribbon
     Dim FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

@@ -14,7 +14,7 @@ Public Class prop_geom_rug
         ' Add any initialization after the InitializeComponent() call.
 
     End Sub
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         Me.dataAES.RefreshGUI()
     End Sub
 

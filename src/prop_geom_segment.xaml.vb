@@ -13,7 +13,7 @@ Public Class prop_geom_segment
         ' Add any initialization after the InitializeComponent() call.
 
     End Sub
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         Me.dataAES.RefreshGUI()
     End Sub
 

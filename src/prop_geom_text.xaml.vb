@@ -6,7 +6,7 @@ Public Class prop_geom_text
     Public Property CurrentObject As DataClass.geom_text
     Dim FirstLoad As Boolean = True
 
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

@@ -23,7 +23,7 @@ Public Class prop_geom_text_repel
 #End Region
 
 #Region "txt_StatPos"
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 #End Region

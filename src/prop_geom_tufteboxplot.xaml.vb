@@ -21,7 +21,7 @@ Public Class prop_geom_tufteboxplot
     ''' Changing the stat or position can change which mappings apply, so the aesthetics editor is
     ''' redrawn.
     ''' </summary>
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
 

@@ -19,7 +19,7 @@ Public Class prop_geom_violin
     ''' the object.
     ''' </summary>
     Private FirstLoad As Boolean = True
-    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs)
+    Private Sub txt_StatPos_StatChanged(sender As Object, e As EventArgs) Handles txt_StatPos.StatChanged
         dataAES.RefreshGUI()
     End Sub
     Private Sub prop_geom_violin_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded

@@ -117,7 +117,9 @@ Public Class prop_guides
                 End If
                 LoadContent()
             Else
-                Select Case e.RemovedItems(0).ToString
+                ' FirstLoad stops the reverted selection from asking again.
+                FirstLoad = True
+                Select Case True
                     Case e.RemovedItems(e.RemovedItems.Count - 1).ToString.Contains("legend")
                         cb_Type.SelectedIndex = 0
                     Case e.RemovedItems(e.RemovedItems.Count - 1).ToString.Contains("colourbar")
@@ -126,6 +128,7 @@ Public Class prop_guides
                         cb_Type.SelectedIndex = 2
 
                 End Select
+                FirstLoad = False
                 LoadContent()
             End If
         End If

@@ -598,7 +598,11 @@ Public Class prop_theme
                 Dim loadedTheme = CType(f.Deserialize(s), DataClass.CustomTheme)
                 s.Close()
                 If Not IsNothing(loadedTheme) Then
-                    CurrentObject = loadedTheme
+                    ' The plot holds CurrentObject itself, so the loaded settings are copied into it
+                    ' (parent is a field and stays as it is).
+                    For Each p In GetType(DataClass.CustomTheme).GetProperties()
+                        If p.CanWrite AndAlso p.GetValue(loadedTheme) IsNot Nothing Then p.SetValue(CurrentObject, p.GetValue(loadedTheme))
+                    Next
                 End If
 
             End If

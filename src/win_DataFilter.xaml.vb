@@ -559,7 +559,7 @@ Public Class win_DataFilter
                     ElseIf a.Tag = "Date_Weeks" Then
                         myEditor.InsertText("strftime(as.Date(_Col_,'%d-%m-%Y'),format=""%W"") %in% c(""01"",""02"")")
                     ElseIf a.Tag = "Date_DayofWeek" Then
-                        myEditor.InsertText("weekdays(as.Date(_Col_,'%d-%m-%Y')) %in% c(""monday"")")
+                        myEditor.InsertText("weekdays(as.Date(_Col_,'%d-%m-%Y')) %in% c(""Monday"")")
                     ElseIf a.Tag = "hta" Then
                         myEditor.InsertText("_Col_ > mean(_Col_)")
                     ElseIf a.Tag = "sel_out" Then

@@ -34,7 +34,7 @@ Public Class win_FontFamily
   End Sub
 
   ''' <summary>
-  ''' Returns the selected family name, or the literal text "NULL" when nothing is selected; check
+  ''' Returns the selected family name, or "" (no family argument) when nothing is selected; check
   ''' isApply for whether the user confirmed.
   ''' </summary>
   Public Function getFont() As String
@@ -42,7 +42,7 @@ Public Class win_FontFamily
     Try
 
 
-      Dim tempBack As String = "NULL"
+      Dim tempBack As String = ""
       If lst_Fonts.SelectedIndex > -1 Then
         tempBack = CType(lst_Fonts.SelectedItem, FontName).Name
       End If

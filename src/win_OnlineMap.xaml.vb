@@ -48,6 +48,8 @@ Partial Public Class win_OnlineMap
             ' ----------------------------- nastavenie stredu mapy ---------------------------------- '
             txt_c_Lat.Text = Math.Round(myMap.Position.Lat, 6)
             txt_c_Lon.Text = Math.Round(myMap.Position.Lng, 6)
+            ' The caller reads the zoom from this label.
+            lbl_zoom.Content = myMap.Zoom
             ' ----------------------------- nastavenie bodov ohranicujucich myMap ---------------------------------- '
             txt_b_lat_1.Text = Math.Round(myMap.FromLocalToLatLng(0, myMap.ActualHeight).Lat, 6)
             txt_b_lon_1.Text = Math.Round(myMap.FromLocalToLatLng(0, myMap.ActualHeight).Lng, 6)

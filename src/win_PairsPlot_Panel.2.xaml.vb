@@ -1284,10 +1284,10 @@ Partial Public Class win_PairsPlot_Panel
                         cProperties.Child = prop_stat_stars
 
 
-                    ' geom_joy, geom_joy_gradient, geom_joy2, geom_ridgeline and
-                    ' geom_ridgeline_gradient all share prop_geom_joy, with the item passed
-                    ' uncast.
-                    Case Is = "norvetix.dataclass+geom_joy"
+                    ' geom_density_ridges, geom_density_ridges_gradient, geom_density_ridges2,
+                    ' geom_ridgeline and geom_ridgeline_gradient all share prop_geom_joy, with the
+                    ' item passed uncast.
+                    Case Is = "norvetix.dataclass+geom_density_ridges"
 
                         Dim prop_geom_joy = New prop_geom_joy
 
@@ -1296,7 +1296,7 @@ Partial Public Class win_PairsPlot_Panel
                         cProperties.Child = prop_geom_joy
 
 
-                    Case Is = "norvetix.dataclass+geom_joy_gradient"
+                    Case Is = "norvetix.dataclass+geom_density_ridges_gradient"
 
                         Dim prop_geom_joy = New prop_geom_joy
 
@@ -1305,7 +1305,7 @@ Partial Public Class win_PairsPlot_Panel
                         cProperties.Child = prop_geom_joy
 
 
-                    Case Is = "norvetix.dataclass+geom_joy2"
+                    Case Is = "norvetix.dataclass+geom_density_ridges2"
 
                         Dim prop_geom_joy = New prop_geom_joy
 
@@ -1331,14 +1331,10 @@ Partial Public Class win_PairsPlot_Panel
 
                         cProperties.Child = prop_geom_joy
 
-                    Case Is = "norvetix.dataclass+stat_joy"
+                    Case Is = "norvetix.dataclass+stat_density_ridges"
 
                         Dim prop_stat_joy = New prop_stat_joy
 
-                        ' The type matched is stat_joy, but the item is cast to
-                        ' DataClass.stat_density_ridges. The cast succeeds only if a stat_joy
-                        ' instance is, or converts to, that class; otherwise the Catch leaves the
-                        ' panel empty.
                         prop_stat_joy.CurrentObject = CType(lst_PlotObjects.SelectedItem, DataClass.stat_density_ridges)
 
                         cProperties.Child = prop_stat_joy

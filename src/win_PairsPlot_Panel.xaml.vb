@@ -64,7 +64,6 @@ Partial Public Class win_PairsPlot_Panel
                     items.Add("facetbar")
                     items.Add("ratio")
                     items.Add("blank")
-                    items.Add("blank")
                     items.Add("Custom Plot")
 
                 ElseIf Mode = "Lower_NA" Then
@@ -102,7 +101,6 @@ Partial Public Class win_PairsPlot_Panel
                     items.Add("facetbar")
                     items.Add("ratio")
                     items.Add("blank")
-                    items.Add("blank")
                     items.Add("Custom Plot")
 
                 ElseIf Mode = "Upper_NA" Then
@@ -127,6 +125,7 @@ Partial Public Class win_PairsPlot_Panel
 
                 ElseIf Mode = "Diag_NA" Then
 
+                    items.Add("naDiag")
                     items.Add("barDiag")
                     items.Add("blankDiag")
                     items.Add("Custom Plot")

@@ -28,6 +28,7 @@ Public Class win_Properties
             cb_sound_dataset.IsChecked = My.Application.Norvetix_settings.Sound_Dataset
             cb_sound_Log.IsChecked = My.Application.Norvetix_settings.Sound_Log
             cb_sound_plot.IsChecked = My.Application.Norvetix_settings.Sound_Plot
+            cb_dataset_auto.IsChecked = My.Application.Norvetix_settings.AutoExecuteDataset
             txt_DPI.Text = CStr(My.Application.Norvetix_settings.DPI)
         Catch ex As Exception
 

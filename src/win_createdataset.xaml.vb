@@ -87,10 +87,8 @@ Public Class win_CreateDataSet
                 Dim s As String
                 Dim v As String
                 Dim D As Double
-                Double.TryParse(SampleVals(i), D)
-                ' For a Double, Nothing compares as 0. A sample that parses to zero, or fails to
-                ' parse, goes on to the date test.
-                If D <> Nothing Then
+                ' A sample that fails to parse goes on to the date test.
+                If Double.TryParse(SampleVals(i), D) Then
                     s = "Number"
                     v = D.ToString
                 Else
@@ -281,10 +279,8 @@ Public Class win_CreateDataSet
                             Case "Text"
                                 CurrentLine &= """" & EscapeR(CellValue) & ""","
                             Case "Number"
-                                Dim Val As Double = -1.2341231232341232
-                                Dim CommaTempValue As Double = -1.2341231232341232
-                                Double.TryParse(CellValue, CommaTempValue)
-                                If Val <> CommaTempValue Then
+                                Dim CommaTempValue As Double
+                                If Double.TryParse(CellValue, CommaTempValue) Then
                                     ' The number is written as a quoted string and converted later
                                     ' by as.numeric. Commas are replaced with dots so that a
                                     ' culture using decimal commas still yields R syntax, e.g. 3,5

@@ -70,6 +70,7 @@ Public Class win_PlotMath
         Try
             If fnc = "" Then
                 NacitajVeci()
+                fnc = "plotmath"
             Else
                 ' Clears the old styles from the changed range before restyling it, so text that
                 ' no longer matches a pattern loses its colour.
@@ -537,7 +538,7 @@ Public Class win_PlotMath
             Vedecka.Add(New AutocompleteItem("atop"))
             Vedecka.Add(New AutocompleteItem("bar"))
             Vedecka.Add(New AutocompleteItem("bgroup"))
-            Vedecka.Add(New AutocompleteItem("Bold"))
+            Vedecka.Add(New AutocompleteItem("bold"))
             Vedecka.Add(New AutocompleteItem("bolditalic"))
             Vedecka.Add(New AutocompleteItem("cdots"))
             Vedecka.Add(New AutocompleteItem("dbldown"))
@@ -551,14 +552,14 @@ Public Class win_PlotMath
             Vedecka.Add(New AutocompleteItem("infinity"))
             Vedecka.Add(New AutocompleteItem("integral"))
             Vedecka.Add(New AutocompleteItem("intersect"))
-            Vedecka.Add(New AutocompleteItem("Italic"))
+            Vedecka.Add(New AutocompleteItem("italic"))
             Vedecka.Add(New AutocompleteItem("lceil"))
             Vedecka.Add(New AutocompleteItem("ldots"))
             Vedecka.Add(New AutocompleteItem("lfloor"))
             Vedecka.Add(New AutocompleteItem("lim"))
             Vedecka.Add(New AutocompleteItem("list"))
             Vedecka.Add(New AutocompleteItem("min"))
-            Vedecka.Add(New AutocompleteItem("Minute"))
+            Vedecka.Add(New AutocompleteItem("minute"))
             Vedecka.Add(New AutocompleteItem("notin"))
             Vedecka.Add(New AutocompleteItem("notsubset"))
             Vedecka.Add(New AutocompleteItem("paste"))
@@ -570,7 +571,7 @@ Public Class win_PlotMath
             Vedecka.Add(New AutocompleteItem("rceil"))
             Vedecka.Add(New AutocompleteItem("rfloor"))
             Vedecka.Add(New AutocompleteItem("ring"))
-            Vedecka.Add(New AutocompleteItem("Second"))
+            Vedecka.Add(New AutocompleteItem("second"))
             Vedecka.Add(New AutocompleteItem("sigma1"))
             Vedecka.Add(New AutocompleteItem("sqrt"))
             Vedecka.Add(New AutocompleteItem("subset"))
@@ -580,7 +581,7 @@ Public Class win_PlotMath
             Vedecka.Add(New AutocompleteItem("supset"))
             Vedecka.Add(New AutocompleteItem("supsetq"))
             Vedecka.Add(New AutocompleteItem("tilde"))
-            Vedecka.Add(New AutocompleteItem("Underline"))
+            Vedecka.Add(New AutocompleteItem("underline"))
             Vedecka.Add(New AutocompleteItem("union"))
             Vedecka.Add(New AutocompleteItem("up"))
             Vedecka.Add(New AutocompleteItem("Upsilon1"))

@@ -21,6 +21,7 @@ Public Class win_SavePlot
                 ' R reads backslash as an escape inside string literals, so Windows paths are sent
                 ' with forward slashes.
                 Code += """" & SaveFileDialog.FileName.ToString.Replace("\", "/") & """, "
+                Code += "plot = " & PlotName & ", "
 
                 Code += "scale = " & txt_scale.Text & ", "
 
@@ -61,9 +62,10 @@ Public Class win_SavePlot
             ' The size boxes are filled only when both pixel sizes are positive.
             If Functions.ActivePlot.px_h > 0 And Functions.ActivePlot.px_w > 0 Then
                 ' 37.795 pixels per centimetre is 96 px per inch divided by 2.54. This matches the
-                ' cm unit preselected in cb_Unit. For example, 756 px becomes 20 cm.
-                txt_width.Text = Math.Round(Functions.ActivePlot.px_w / 37.79527559055118, 2)
-                txt_height.Text = Math.Round(Functions.ActivePlot.px_h / 37.79527559055118, 2)
+                ' cm unit preselected in cb_Unit. For example, 756 px becomes 20 cm. The invariant
+                ' culture keeps the decimal point R needs.
+                txt_width.Text = Math.Round(Functions.ActivePlot.px_w / 37.79527559055118, 2).ToString(Globalization.CultureInfo.InvariantCulture)
+                txt_height.Text = Math.Round(Functions.ActivePlot.px_h / 37.79527559055118, 2).ToString(Globalization.CultureInfo.InvariantCulture)
 
             End If
         End If
