@@ -814,7 +814,7 @@ Partial Public Class DataClass
         Public ComputedVariables As List(Of String) = New List(Of String)
 
         Sub New()
-            m_geom = New stat_geom("sina")
+            m_geom = New stat_geom("point")
             m_geom.is_X_Applied = True
             m_geom.is_Y_Applied = True
             m_geom.is_Ymin_Applied = False

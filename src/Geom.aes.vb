@@ -129,16 +129,16 @@ Partial Public Class DataClass
                 End If
             End If
             If Not xend = "" And g_isUsed_xend Then res += "xend=" & xend & ", "
-            If Not x0 = "" And g_isUsed_x0 Then res &= "x0=" & x0 & ", "
-            If Not y0 = "" And g_isUsed_y0 Then res &= "y0=" & y0 & ", "
+            If Not x0 = "" And g_isUsed_x0 And g_isAES_x0 Then res &= "x0=" & x0 & ", "
+            If Not y0 = "" And g_isUsed_y0 And g_isAES_y0 Then res &= "y0=" & y0 & ", "
 
-            If Not r = "" And g_isUsed_r Then res += "r=" & r & ", "
-            If Not explode = "" And g_isUsed_explode Then res += "explode=" & explode & ", "
-            If Not r0 = "" And g_isUsed_r0 Then res += "r0=" & r0 & ", "
-            If Not start = "" And g_isUsed_start Then res += "start=" & start & ", "
+            If Not r = "" And g_isUsed_r And g_isAES_r Then res += "r=" & r & ", "
+            If Not explode = "" And g_isUsed_explode And g_isAES_explode Then res += "explode=" & explode & ", "
+            If Not r0 = "" And g_isUsed_r0 And g_isAES_r0 Then res += "r0=" & r0 & ", "
+            If Not start = "" And g_isUsed_start And g_isAES_start Then res += "start=" & start & ", "
             ' The field is named _end because End is a reserved word, but the argument written is
             ' end.
-            If Not _end = "" And g_isUsed_end Then res += "end=" & _end & ", "
+            If Not _end = "" And g_isUsed_end And g_isAES_end Then res += "end=" & _end & ", "
 
             If Not xmax = "" And g_isUsed_xmax Then res += "xmax=" & xmax & ", "
             If Not xmin = "" And g_isUsed_xmin Then res += "xmin=" & xmin & ", "
@@ -149,9 +149,9 @@ Partial Public Class DataClass
             If Not ymin = "" And g_isUsed_ymin Then res += "ymin=" & ymin & ", "
             If Not z = "" And g_isUsed_z Then res += "z=" & z & ", "
 
-            If Not map = "" And g_isUsed_map Then res += "map=" & map & ", "
+            If Not map = "" And g_isUsed_map And g_isAES_map Then res += "map=" & map & ", "
             ' The field mapId is written as the argument map_id.
-            If Not mapId = "" And g_isUsed_mapId Then res += "map_id=" & mapId & ", "
+            If Not mapId = "" And g_isUsed_mapId And g_isAES_mapId Then res += "map_id=" & mapId & ", "
 
             If Not sample = "" And g_isUsed_sample Then res += "sample=" & sample & ", "
             ' From here on each property is also gated by its g_isAES_ flag, and

@@ -1,30 +1,217 @@
 Imports System.IO
+Imports System.Runtime.CompilerServices
 Imports System.Text.RegularExpressions
 Imports Xunit
 
+''' <summary>
+''' The plot layers (geoms and stats) the ribbon offers, built as Functions.AddGeomToPlot builds
+''' them, in plots whose R code R draws.
+''' </summary>
 Public Class LayerTests
+
+    ' The data every layer plot draws (Plot.Data = "d"), and m, the map geom_map takes.
+    Private Const Data As String =
+        "set.seed(1)" & vbLf &
+        "d <- data.frame(x=1:12, y=c(2,4,3,6,5,8,7,9,12,10,11,13), g=rep(c(""a"",""b"",""c""), 4))" & vbLf &
+        "d$lo <- d$y - 1; d$hi <- d$y + 1; d$gx <- rep(1:4, 3); d$gy <- rep(1:3, each=4); d$gz <- d$gx * d$gy" & vbLf &
+        "m <- data.frame(long=c(0,1,1,0, 1,2,2,1, 2,3,3,2), lat=rep(c(0,0,1,1), 3), id=rep(c(""a"",""b"",""c""), each=4))" & vbLf
+
+    ' What a user sets on a layer before it can draw: the aesthetics ggplot2 requires that the
+    ' defaults leave empty (a member of the layer, else of its aes or m_geom, as R text; a
+    ' g_isAES_ flag ticks "mapped"), plot.<member> for the plot-level mapping (x and y are set
+    ' for every layer), and needs= an R package the layer calls beyond its own (when it is not
+    ' installed, the layer is parsed only).
+    Private Shared ReadOnly Setup As New Dictionary(Of String, String) From {
+        {"geom_bar", "plot.y="}, {"geom_histogram", "plot.y="}, {"geom_freqpoly", "plot.y="},
+        {"geom_density", "plot.y="}, {"geom_dotplot", "plot.y="},
+        {"stat_bin", "plot.y="}, {"stat_count", "plot.y="}, {"stat_density", "plot.y="},
+        {"geom_text", "label=""A"""}, {"geom_label", "label=""A"""},
+        {"geom_text_repel", "label=""A"""}, {"geom_label_repel", "label=""A"""},
+        {"geom_contour", "plot.x=gx; plot.y=gy; z=gz"}, {"stat_contour", "plot.x=gx; plot.y=gy; z=gz"},
+        {"stat_summary_hex", "z=y"}, {"stat_summary_2d", "z=y"},
+        {"geom_crossbar", "ymin=lo; ymax=hi"}, {"geom_errorbar", "ymin=lo; ymax=hi"},
+        {"geom_linerange", "ymin=lo; ymax=hi"}, {"geom_pointrange", "ymin=lo; ymax=hi"},
+        {"geom_ribbon", "ymin=lo; ymax=hi"}, {"geom_errorbarh", "xmin=lo; xmax=hi"},
+        {"geom_rect", "xmin=lo; xmax=hi; ymin=lo; ymax=hi"},
+        {"geom_hline", "yintercept=5"}, {"geom_vline", "xintercept=5"},
+        {"geom_map", "map=m; mapId=g"},
+        {"geom_segment", "xend=hi; yend=hi"}, {"geom_curve", "xend=hi; yend=hi"}, {"geom_link", "xend=hi; yend=hi"},
+        {"geom_spoke", "angle=1; radius=0.5"},
+        {"stat_function", "fun=dnorm"},
+        {"stat_qq", "plot.x=; plot.y=; sample=y"},
+        {"geom_density_ridges", "plot.y=g"}, {"geom_density_ridges2", "plot.y=g"},
+        {"geom_density_ridges_gradient", "plot.y=g"}, {"stat_density_ridges", "plot.y=g"}, {"stat_binline", "plot.y=g"},
+        {"geom_ridgeline", "height=y; g_isAES_height=True"}, {"geom_ridgeline_gradient", "height=y; g_isAES_height=True"},
+        {"geom_vridgeline", "width=x; g_isAES_width=True"}, {"stat_compare_means", "plot.x=g"},
+        {"geom_bezier", "plot.Group=gy"}, {"stat_bezier", "plot.Group=gy"},
+        {"geom_arc", "x0=x; y0=y; r=hi; start=lo; _end=hi"},
+        {"geom_arc_bar", "x0=x; y0=y; r0=lo; r=hi; start=lo; _end=hi"},
+        {"geom_circle", "x0=x; y0=y; r=lo"}, {"stat_circle", "x0=x; y0=y; r=lo"},
+        {"geom_sina", "plot.x=g"}, {"stat_sina", "plot.x=g"},
+        {"geom_voronoi_tile", "needs=deldir"}, {"geom_delaunay_tile", "needs=deldir"},
+        {"stat_delvor_summary", "needs=deldir"}, {"geom_mark_hull", "needs=concaveman"}}
+
+    ''' <summary>
+    ''' src/ of the repo: up from the test's build folder (tests/Norvetix.Tests/bin/...), else up
+    ''' from this source file (for a build folder outside the repo).
+    ''' </summary>
+    Private Shared Function SrcDir(<CallerFilePath> Optional here As String = "") As String
+        For Each start As String In {AppDomain.CurrentDomain.BaseDirectory, Path.GetDirectoryName(here)}
+            Dim dir As DirectoryInfo = New DirectoryInfo(start)
+            While dir IsNot Nothing
+                If File.Exists(Path.Combine(dir.FullName, "src", "Functions.3.vb")) Then Return Path.Combine(dir.FullName, "src")
+                dir = dir.Parent
+            End While
+        Next
+        Throw New DirectoryNotFoundException("src/Functions.3.vb not found above " & AppDomain.CurrentDomain.BaseDirectory)
+    End Function
+
+    ''' <summary>Sets a member of the layer, else of its aes (geoms) or m_geom (stats), to the value.</summary>
+    Private Shared Sub SetMember(layer As Object, name As String, value As String)
+        Dim aesObj As Object = Nothing
+        If layer.GetType().GetProperty("aes") IsNot Nothing Then aesObj = layer.aes
+        If layer.GetType().GetField("m_geom") IsNot Nothing Then aesObj = layer.m_geom
+        For Each target As Object In {layer, aesObj}
+            If target Is Nothing Then Continue For
+            Dim p = target.GetType().GetProperty(name)
+            If p IsNot Nothing AndAlso p.CanWrite Then p.SetValue(target, Convert.ChangeType(value, p.PropertyType)) : Return
+            Dim f = target.GetType().GetField(name)
+            If f IsNot Nothing Then f.SetValue(target, Convert.ChangeType(value, f.FieldType)) : Return
+        Next
+        Throw New MissingMemberException(layer.GetType().Name, name)
+    End Sub
+
+    ' Job: every geom and stat the ribbon offers, at its defaults on a small dataset, in a plot R
+    ' accepts. AddGeomToPlot (WPF) is done here as it does it: the geom_/stat_ Tags of
+    ' MainWindow.xaml, each created as its Case in Functions.3.vb creates it (with the plot when
+    ' the Case passes it), parent set, added to the plot. Each plot's code is wrapped as
+    ' cPlotDocument.RenderPlot wraps it (png, print, dev.off). Layers of packages not in Debian
+    ' (ggalt, ggfittext, treemapify, ggmosaic, ggpmisc, qqplotr, ggTimeSeries, emojifont) and
+    ' those needing an absent package are parsed by R only.
     <Fact>
-    Public Sub Dump()
-        Dim src As String = "/work/main/src"
-        Dim keys As New HashSet(Of String)(Regex.Matches(File.ReadAllText(Path.Combine(src, "MainWindow.xaml")), "Tag=""((?:geom|stat)_\w+)""").Cast(Of Match).Select(Function(m) m.Groups(1).Value))
-        Dim asm = GetType(DataClass).Assembly
-        Dim sb As New System.Text.StringBuilder
-        For Each m As Match In Regex.Matches(File.ReadAllText(Path.Combine(src, "Functions.3.vb")), "Case ""(\w+)"" : .*Objects\.Add\(New (\w+)(\(myDef\.CurrentPlot\))?")
-            Dim key = m.Groups(1).Value
-            If Not keys.Contains(key) Then Continue For
-            Dim p As New DataClass.Plot("p_" & key)
-            p.Data = "d" : p.x = "x" : p.y = "y"
+    Public Sub EveryRibbonLayerDrawsAtItsDefaults()
+        Dim src As String = SrcDir()
+        Dim keys As New HashSet(Of String)(Regex.Matches(File.ReadAllText(Path.Combine(src, "MainWindow.xaml")),
+            "Tag=""((?:geom|stat)_\w+)""").Cast(Of Match).Select(Function(m) m.Groups(1).Value))
+        Dim cases = Regex.Matches(File.ReadAllText(Path.Combine(src, "Functions.3.vb")),
+            "Case ""(\w+)"" : myDef\.CurrentPlot\.Objects\.Add\(New (\w+)(\(myDef\.CurrentPlot\))?").Cast(Of Match).
+            Where(Function(m) keys.Contains(m.Groups(1).Value)).ToList()
+        Dim failures As New List(Of String)
+        For Each k In keys.Where(Function(key) Not cases.Any(Function(m) m.Groups(1).Value = key))
+            failures.Add(k & ": no Case in AddGeomToPlot")
+        Next
+
+        Dim dir As String = R.NewFolder()
+        Directory.CreateDirectory(Path.Combine(dir, "layers"))
+        Dim needs As String = ""
+        For Each m As Match In cases
+            Dim key As String = m.Groups(1).Value
+            Dim plot As New DataClass.Plot("lt_" & key)
+            plot.Data = "d" : plot.x = "x" : plot.y = "y"
             Try
-                Dim t = asm.GetType("Norvetix.DataClass+" & m.Groups(2).Value, True)
-                Dim o As Object = If(m.Groups(3).Success, Activator.CreateInstance(t, p), Activator.CreateInstance(t))
-                p.Objects.Add(o)
-                o.parent = p
-                sb.AppendLine("#### " & key)
-                sb.AppendLine(p.RCode)
+                Dim t As Type = GetType(DataClass).Assembly.GetType("Norvetix.DataClass+" & m.Groups(2).Value, True)
+                Dim layer As Object = If(m.Groups(3).Success, Activator.CreateInstance(t, plot), Activator.CreateInstance(t))
+                plot.Objects.Add(layer)
+                layer.parent = plot
+                If Setup.ContainsKey(key) Then
+                    For Each s As String In Setup(key).Split(";"c)
+                        Dim name As String = s.Split("="c)(0).Trim(), value As String = s.Substring(s.IndexOf("="c) + 1).Trim()
+                        If name.StartsWith("plot.") Then
+                            GetType(DataClass.Plot).GetProperty(name.Substring(5)).SetValue(plot, value)
+                        ElseIf name = "needs" Then
+                            needs &= key & "=""" & value & """, "
+                        Else
+                            SetMember(layer, name, value)
+                        End If
+                    Next
+                End If
+                Dim png As String = Path.Combine(dir, key & ".png").Replace("\", "/")
+                File.WriteAllText(Path.Combine(dir, "layers", key & ".R"), plot.RCode & vbLf &
+                    "png(filename=""" & png & """, width=300, height=200)" & vbLf & "print(" & plot.Name & ")" & vbLf & "dev.off()" & vbLf)
             Catch ex As Exception
-                sb.AppendLine("#### " & key & " EXC " & ex.ToString().Split(vbLf)(0))
+                failures.Add(key & ": " & ex.GetType().Name & " " & ex.Message)
             End Try
         Next
-        File.WriteAllText("/tmp/lt_proto/dump.R", sb.ToString())
+
+        ' One R run for all layers: each file is parsed; when its packages (pkg:: and needs) are
+        ' installed it runs. A stat that fails or an argument ggplot2 ignores (it only warns) fails.
+        Dim res As RResult = R.Run(
+            "suppressMessages(require(tidyverse)); suppressMessages(require(gridExtra))" & vbLf & Data &
+            "needs <- list(" & needs.TrimEnd(","c, " "c) & ")" & vbLf &
+            "for (f in list.files(""layers"", full.names=TRUE)) {" & vbLf &
+            "  key <- sub(""\\.R$"", """", basename(f))" & vbLf &
+            "  msg <- tryCatch({" & vbLf &
+            "    ex <- parse(file=f)" & vbLf &
+            "    pk <- c(unique(regmatches(readLines(f), regexpr(""[A-Za-z0-9.]+(?=::)"", readLines(f), perl=TRUE))), needs[[key]])" & vbLf &
+            "    if (!all(sapply(pk, requireNamespace, quietly=TRUE))) ""parsed"" else withCallingHandlers({" & vbLf &
+            "      for (e in ex) eval(e, globalenv()); ""drawn""" & vbLf &
+            "    }, warning=function(w) if (grepl(""Computation failed|Ignoring unknown"", conditionMessage(w))) stop(conditionMessage(w)))" & vbLf &
+            "  }, error=function(e) { while (dev.cur() > 1) dev.off(); paste(""ERROR"", gsub(""\\s+"", "" "", conditionMessage(e))) })" & vbLf &
+            "  cat(""LT:"", key, "":"", msg, ""\n"", sep="""")" & vbLf &
+            "}" & vbLf, dir)
+
+        Dim drawn As Integer = 0
+        For Each m As Match In cases
+            Dim key As String = m.Groups(1).Value
+            Dim line As String = res.Output.Split({vbLf}, StringSplitOptions.None).FirstOrDefault(Function(l) l.StartsWith("LT:" & key & ":"))
+            If line Is Nothing Then
+                If Not failures.Any(Function(f) f.StartsWith(key & ":")) Then failures.Add(key & ": not run by R")
+            ElseIf line.Contains(":ERROR") Then
+                failures.Add(key & ": " & line.Substring(line.IndexOf(":ERROR") + 7) & vbLf & "    " &
+                    File.ReadAllText(Path.Combine(dir, "layers", key & ".R")).Split({vbLf}, StringSplitOptions.None)(1))
+            ElseIf line.EndsWith(":drawn") Then
+                Dim png As New FileInfo(Path.Combine(dir, key & ".png"))
+                If png.Exists AndAlso png.Length > 0 Then drawn += 1 Else failures.Add(key & ": no PNG")
+            End If
+        Next
+        Assert.True(failures.Count = 0, failures.Count & " of " & keys.Count & " layers fail (" & drawn & " drawn):" & vbLf &
+            String.Join(vbLf, failures) & If(res.ExitCode <> 0, vbLf & res.Errors, ""))
+        Assert.True(keys.Count > 100 AndAlso drawn > 60, keys.Count & " keys, " & drawn & " drawn")
     End Sub
+
+    ' Layer settings the defaults above never write (issue 11: a stat's weight and height,
+    ' stat_smooth's na.rm; issue 7: geom_aes.SetAESVisibility gives a geom frame/text/ids only on
+    ' an interactive plot, which plotly then reads). R reads back what each setting did.
+    <Fact>
+    Public Sub LayerSettingsReachR()
+        Dim plot As New DataClass.Plot("lt_set")
+        plot.Data = "d" : plot.x = "x"
+        ' stat_count: weight mapped (the panel's "mapped" box); the counts become sums of y.
+        Dim cnt As New DataClass.stat_count()
+        plot.Objects.Add(cnt) : cnt.parent = plot
+        cnt.m_geom.weigth = "y" : cnt.m_geom.g_isAES_weigth = True
+        ' stat_identity drawn as tiles of a fixed height.
+        Dim ident As New DataClass.stat_identity()
+        plot.Objects.Add(ident) : ident.parent = plot
+        ident.y = "y" : ident.m_geom.Name = "tile" : ident.m_geom.heigth = "0.5"
+        ' stat_smooth with na.rm set: the NA row is dropped without a warning.
+        Dim smooth As New DataClass.stat_smooth()
+        plot.Objects.Add(smooth) : smooth.parent = plot
+        smooth.y = "y" : smooth.na_rm = True
+        ' geom_point with a tooltip text mapped: written only once the plot is interactive.
+        Dim point As New DataClass.geom_point(plot)
+        plot.Objects.Add(point) : point.parent = plot
+        point.aes.y = "y" : point.aes.itext = "g" : point.aes.g_isAES_text = True
+        Dim before As String = plot.RCode
+        plot.IsInteractive = True
+        Dim code As String = plot.RCode
+
+        Assert.DoesNotContain("text=g", before)
+        Assert.Contains("aes(weight=y)", code)
+        Assert.Contains("height=0.5", code)
+        Assert.Contains("na.rm=TRUE", code)
+        Dim res As RResult = R.RunOk("suppressMessages(require(tidyverse))" & vbLf & Data &
+            "d <- rbind(d, data.frame(x=13, y=NA, g=""a"", lo=NA, hi=NA, gx=NA, gy=NA, gz=NA))" & vbLf & code & vbLf &
+            "ld <- suppressWarnings(lapply(1:2, function(i) layer_data(lt_set, i)))" & vbLf &
+            "cat(""counts:"", sum(ld[[1]]$count), ""\n"")" & vbLf &
+            "cat(""heights:"", unique(na.omit(round(ld[[2]]$ymax - ld[[2]]$ymin, 3))), ""\n"")" & vbLf &
+            "invisible(layer_data(lt_set, 3))" & vbLf &
+            "tips <- unlist(lapply(plotly::plotly_build(plotly::ggplotly(lt_set, tooltip=""text""))$x$data, function(t) t$text))" & vbLf &
+            "cat(""tooltips:"", intersect(tips, d$g), ""\n"")" & vbLf)
+        Assert.Contains("counts: 90", res.Output)
+        Assert.Contains("heights: 0.5 " & vbLf, res.Output)
+        Assert.DoesNotContain("stat_smooth", res.Errors)
+        Assert.Contains("tooltips: a b c", res.Output)
+    End Sub
+
 End Class
