@@ -32,10 +32,9 @@ Partial Public Class DataClass
         End Property
 
         ''' <summary>
-        ''' Builds one ggplot2 term for this scale. stata is always written, as TRUE or FALSE, so
-        ''' the argument list is never empty and the trailing separator is always trimmed. For
-        ''' example, stata False and expand "c(0, 0)" give
-        ''' ggthemes::scale_colour_economist(stata=FALSE, expand=c(0, 0)) + and then a line break.
+        ''' Builds one ggplot2 term for this scale. stata is written only when set, since ggthemes 4
+        ''' dropped the argument. For example, expand "c(0, 0)" gives
+        ''' ggthemes::scale_colour_economist(expand=c(0, 0)) + and then a line break.
         ''' </summary>
         Public ReadOnly Property RCode As String
             Get
@@ -44,8 +43,6 @@ Partial Public Class DataClass
 
                 If stata Then
                     c &= "stata=TRUE, "
-                Else
-                    c &= "stata=FALSE, "
                 End If
 
                 ' VB string inequality treats Nothing the same as "", so an unset value is skipped
@@ -183,8 +180,8 @@ Partial Public Class DataClass
             End Set
         End Property
         ''' <summary>
-        ''' Always emits stata, so even a default object gives
-        ''' ggthemes::scale_fill_economist(stata=FALSE) + and then a line break.
+        ''' Emits stata only when set, so a default object gives
+        ''' ggthemes::scale_fill_economist() + and then a line break.
         ''' </summary>
         Public ReadOnly Property RCode As String
             Get
@@ -193,8 +190,6 @@ Partial Public Class DataClass
 
                 If stata Then
                     c &= "stata=TRUE, "
-                Else
-                    c &= "stata=FALSE, "
                 End If
 
                 ' Every argument is passed by name, so the order they are appended in does not

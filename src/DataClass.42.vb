@@ -62,6 +62,8 @@ Partial Public Class DataClass
             m_geom.is_X_Applied = False
             m_geom.is_Y_Applied = False
             m_geom.is_Z_applied = False
+            ' The Name setter reads the flags above, so it runs again once they are set.
+            m_geom.Name = "text"
         End Sub
 
         ReadOnly Property Text() As String

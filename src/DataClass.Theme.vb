@@ -419,10 +419,11 @@ Partial Public Class DataClass
                 If base_family <> "" Then c += "base_family=" & Chr(34) & base_family & Chr(34) & ", "
                 ' Because the flags are always written, the list always ends in ", " and the trim
                 ' below always runs. Defaults give ggthemes::theme_economist(base_size=10,
-                ' base_family="sans", horizontal=TRUE, dkpanel=FALSE, stata=FALSE) + .
+                ' base_family="sans", horizontal=TRUE, dkpanel=FALSE) + ; stata is written only when
+                ' set, since ggthemes 4 dropped the argument.
                 If horizontal Then c += "horizontal=TRUE, " Else c += "horizontal=FALSE, "
                 If dkpanel Then c += "dkpanel=TRUE, " Else c += "dkpanel=FALSE, "
-                If stata Then c += "stata=TRUE, " Else c += "stata=FALSE, "
+                If stata Then c += "stata=TRUE, "
 
                 If c.EndsWith(", ") Then c = c.Substring(0, c.Length - 2)
                 c += ") + " & vbCrLf

@@ -756,7 +756,7 @@ Partial Public Class DataProcClass
                 ' An empty x leaves the second argument out entirely, and the call still ends with
                 ' fun and .desc.
                 If x <> "" Then s &= parent.Name & "$" & x & ", "
-                If fun <> "" Then s &= "fun=" & fun & ", "
+                If fun <> "" Then s &= ".fun=" & fun & ", "
                 If desc = True Then s &= ".desc=TRUE" & ", " Else s &= ".desc=FALSE" & ", "
 
                 If s.EndsWith(", ") Then s = s.Substring(0, s.Length - 2)
@@ -905,7 +905,7 @@ Partial Public Class DataProcClass
                 ' the source column.
                 If x <> "" Then s &= parent.Name & "$" & x & ", "
                 If y <> "" Then s &= parent.Name & "$" & y & ", "
-                If fun <> "" Then s &= "fun=" & fun & ", "
+                If fun <> "" Then s &= ".fun=" & fun & ", "
                 If desc = True Then s &= ".desc=TRUE" & ", " Else s &= ".desc=FALSE" & ", "
 
                 If s.EndsWith(", ") Then s = s.Substring(0, s.Length - 2)
