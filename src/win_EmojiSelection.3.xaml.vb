@@ -40,9 +40,9 @@ Partial Public Class win_EmojiSelection
                 ' VB treats a Nothing string as equal to "", so an item with no Code also takes
                 ' the icon-font path.
                 If Code <> "" Then
-                    Return "/Norvetix;component/Images/Emojis/" + Code + ".png "
+                    Return "/Norvetix;component/Images/Emojis/" + Code + ".png"
                 Else
-                    Return "/Norvetix;component/Images/fa-icons/" + Name + ".png "
+                    Return "/Norvetix;component/Images/fa-icons/" + Name + ".png"
                 End If
             End Get
 
