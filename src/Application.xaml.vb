@@ -26,12 +26,6 @@ Partial Public Class Application
         End Try
     End Sub
 
-    Private Sub Application_DispatcherUnhandledException(ByVal sender As Object, ByVal e As System.Windows.Threading.DispatcherUnhandledExceptionEventArgs) Handles Me.DispatcherUnhandledException
-        ' A fault in one panel (e.g. in its Loaded) goes to the log instead of ending the program.
-        If Not IsNothing(Functions.ActiveLog) Then Functions.ActiveLog.ReloadLog("(" & DateTime.Now.ToLongTimeString & ") " & e.Exception.Message)
-        e.Handled = True
-    End Sub
-
     Private Sub Application_Startup(ByVal sender As Object, ByVal e As System.Windows.StartupEventArgs) Handles Me.Startup
         Try
             'Check whether the application is licensed or not

@@ -4,7 +4,8 @@ Partial Public Class DataClass
         ' Custom GG Theme for Plot object
 
         ' Backing fields of the properties below. OptionalField lets a theme saved without them
-        ' load; the element objects start as New because RCode reads IsDefined on them.
+        ' load (they are then Nothing); in a new theme the element objects start as New because
+        ' RCode reads IsDefined on them.
         <System.Runtime.Serialization.OptionalField> Private m_plot_title As New ggText
         <System.Runtime.Serialization.OptionalField> Private m_plot_subtitle As New ggText
         <System.Runtime.Serialization.OptionalField> Private m_plot_caption As New ggText
@@ -406,7 +407,7 @@ Partial Public Class DataClass
         Public Property base_family As String = "sans"
         Public Property horizontal As Boolean = True
         ''' <summary>
-        ''' Like horizontal and stata, this is always written as TRUE or FALSE, never left out.
+        ''' Like horizontal, this is always written as TRUE or FALSE, never left out.
         ''' </summary>
         Public Property dkpanel As Boolean = False 'alternative style
         Public Property stata As Boolean = False

@@ -1410,9 +1410,7 @@ Partial Public Class DataProcClass
         Public ReadOnly Property RCode As String
             Get
                 Dim cmd As String = ""
-                ' suppressMessages keeps the package startup text away from the message handler in
-                ' the wrapper script, which would otherwise end the step and mark the load as
-                ' failed.
+                ' suppressMessages keeps the package startup text out of the console.
                 cmd = "suppressMessages(require(maps))" & vbCrLf
                 ' Map is wrapped in quotes here, so it holds a bare map name. SelectedRegions is
                 ' inserted as is. Example: Map "state" with c("texas") gives `ds  <-

@@ -1173,7 +1173,7 @@ Partial Public Class DataProcClass
         ''' <summary>
         ''' Builds one summarize_at call. With columns a and b, funs "mean" and args "na.rm=TRUE"
         ''' the result is "ds &lt;- dplyr::summarize_at(ds, vars(a, b), list(mean), na.rm=TRUE)".
-        ''' funs() is not written: dplyr deprecates it, and the step wrapper fails on the warning.
+        ''' funs() is not written: dplyr deprecates it.
         ''' </summary>
         Public ReadOnly Property RCode As String
             Get

@@ -153,12 +153,9 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_core_fg_params_vjust.txt_T.ContextMenu
 
-                    ' c_txt_vjust keeps its menu on an Image, so the TextBox has none.
-                    If curContextMenu IsNot Nothing Then
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    End If
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
 
                     ' m_theme_core_fg_params_x
 
@@ -264,11 +261,9 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_colhead_fg_params_vjust.txt_T.ContextMenu
 
-                    If curContextMenu IsNot Nothing Then
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    End If
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
 
                     ' m_theme_colhead_fg_params_x
 
@@ -374,11 +369,9 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_rowhead_fg_params_vjust.txt_T.ContextMenu
 
-                    If curContextMenu IsNot Nothing Then
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    End If
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
 
                     ' m_theme_rowhead_fg_params_x
 
@@ -847,11 +840,9 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_core_fg_params_vjust.txt_T.ContextMenu
 
-                    If curContextMenu IsNot Nothing Then
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    End If
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
 
                     ' m_theme_core_fg_params_x
 
@@ -957,11 +948,9 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_colhead_fg_params_vjust.txt_T.ContextMenu
 
-                    If curContextMenu IsNot Nothing Then
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    End If
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
 
                     ' m_theme_colhead_fg_params_x
 
@@ -1067,11 +1056,9 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_rowhead_fg_params_vjust.txt_T.ContextMenu
 
-                    If curContextMenu IsNot Nothing Then
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    End If
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
 
                     ' m_theme_rowhead_fg_params_x
 

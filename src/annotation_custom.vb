@@ -115,7 +115,7 @@ Partial Public Class DataClass
                 If ymax <> "" Then Dim_RCode &= "ymax=" & ymax & ", "
 
                 ' If no argument is set, the text ends in "(" rather than ", ". Nothing is
-                ' trimmed, and the result is "annotation_custom()".
+                ' trimmed, and the result is "annotation_custom() + ".
                 If Dim_RCode.EndsWith(", ") Then Dim_RCode = Dim_RCode.Substring(0, Dim_RCode.Length - 2)
                 ' Like the other layers it ends in " + " and a line break.
                 Dim_RCode &= ") + " & vbCrLf

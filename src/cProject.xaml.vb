@@ -352,10 +352,6 @@ Public Class cProject
     End Sub
 
     Private Sub btn_ReloadAllData_Click(sender As Object, e As RoutedEventArgs)
-        ' Runs every dataset again in R, as the Run icon does for one.
-        For Each nld As DataProcClass.DataSet2 In My.Application.lst_DataSets
-            nld.ExecuteInR(False)
-        Next
         LoadDataSetsToPanel()
     End Sub
 

@@ -12,9 +12,7 @@ Namespace GMap.NET
     End Structure
 
     Public Enum AccessMode
-        ServerOnly
         ServerAndCache
-        CacheOnly
     End Enum
 End Namespace
 
