@@ -1292,11 +1292,9 @@ Partial Public Class DataClass
                     code &= "if(!exists(""" & mapName & """)) " & mapName & " <- ggmap::get_map(" & MapArguments() & ")" & vbCrLf
                     ' ggmap draws the map; base_layer keeps the plot's data and aesthetics for
                     ' the layers.
-                    If Data <> "" Then
-                        code &= Name & " <- ggmap::ggmap(" & mapName & ", base_layer=" & base & ") + " & vbCrLf
-                    Else
-                        code &= Name & " <- ggmap::ggmap(" & mapName & ") + " & vbCrLf
-                    End If
+                    code &= Name & " <- ggmap::ggmap(" & mapName
+                    If Data <> "" Then code &= ", base_layer=" & base
+                    code &= ") + " & vbCrLf
                 Else
                     code &= Name & " <- " & base & " + " & vbCrLf
                 End If

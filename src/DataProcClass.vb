@@ -20,11 +20,7 @@ Partial Public Class DataProcClass
                 isValid = False
             Case "data_excel"
                 isValid = False
-            Case "data_dbf"
-                isValid = False
-            Case "data_shapefile", "data_raster"
-                isValid = False
-            Case "data_custom"
+            Case "data_dbf", "data_shapefile", "data_raster", "data_custom"
                 isValid = False
             Case "data_us_cities"
                 isValid = False

@@ -276,126 +276,48 @@ Partial Public Class DataClass
         End Function
 
         ''' <summary>
-        ''' Sets every g_isUsed flag from Name, the way the stat_geom Name setter does for stats:
-        ''' each flag is cleared, then the case for this geometry switches on the aesthetics it
-        ''' takes. frame, text and ids follow the plot's IsInteractive. Called by the constructor
-        ''' and again whenever the plot's IsInteractive is set. g_isAES flags are left alone, so a
-        ''' user's choice between mapping and fixed value survives.
+        ''' Sets every g_isUsed flag from Name. The table is stat_geom's Name setter
+        ''' (src/DataClass.18.vb), read through a stat_geom with none of its is_*_Applied
+        ''' overrides; a name only geom layers pass is read as the stat name with the same
+        ''' aesthetics, and the aesthetics only geoms take are added after. frame, text and ids
+        ''' follow the plot's IsInteractive. Called by the constructor and again whenever the plot's
+        ''' IsInteractive is set. g_isAES flags are left alone, so a user's choice between mapping
+        ''' and fixed value survives.
         ''' </summary>
         Public Sub SetAESVisibility()
-            g_isUsed_group = False : g_isUsed_x = False : g_isUsed_x0 = False : g_isUsed_y0 = False
-            g_isUsed_r = False : g_isUsed_explode = False : g_isUsed_r0 = False : g_isUsed_start = False
-            g_isUsed_end = False : g_isUsed_sample = False : g_isUsed_xend = False : g_isUsed_xmax = False
-            g_isUsed_xmin = False : g_isUsed_xintercept = False : g_isUsed_yintercept = False : g_isUsed_slope = False
-            g_isUsed_intercept = False : g_isUsed_y = False : g_isUsed_yend = False : g_isUsed_ymax = False
-            g_isUsed_ymin = False : g_isUsed_z = False : g_isUsed_map = False : g_isUsed_mapId = False
-            g_isUsed_lower = False : g_isUsed_middle = False : g_isUsed_upper = False : g_isUsed_alpha = False
-            g_isUsed_color = False : g_isUsed_fill = False : g_isUsed_size = False : g_isUsed_stroke = False
-            g_isUsed_lineheight = False : g_isUsed_shape = False : g_isUsed_linetype = False : g_isUsed_label = False
-            g_isUsed_family = False : g_isUsed_fontface = False : g_isUsed_hjust = False : g_isUsed_vjust = False
-            g_isUsed_angle = False : g_isUsed_weigth = False : g_isUsed_width = False : g_isUsed_height = False
-            g_isUsed_radius = False : g_isUsed_scale = False : g_isUsed_min_height = False : g_isUSed_min_width = False
-            g_isUsed_rel_min_height = False : g_isUsed_area = False : g_isUsed_subgroup = False : g_isUsed_conds = False
-
-            ' Same table as stat_geom.Name (src/DataClass.18.vb), with heigth read as height. The
-            ' cases marked "geom" are names only geom layers pass.
+            Dim t As New stat_geom("") With {.is_X_Applied = False, .is_group_applied = False}
             Select Case Name
-                Case "voronoi_tile", "delaunay_tile"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_alpha = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "mark_rect", "mark_ellipsis", "mark_circle", "mark_hull"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_group = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
-                Case "sina"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_size = True : g_isUsed_alpha = True : g_isUsed_shape = True : g_isUsed_stroke = True
-                Case "circle"
-                    g_isUsed_x0 = True : g_isUsed_y0 = True : g_isUsed_r = True : g_isUsed_group = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
-                Case "bezier", "link2", "bspline"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_color = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
-                Case "link"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_xend = True : g_isUsed_yend = True : g_isUsed_group = True : g_isUsed_color = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
-                Case "bspline_closed"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
-                Case "arc"
-                    g_isUsed_x0 = True : g_isUsed_y0 = True : g_isUsed_r = True : g_isUsed_start = True : g_isUsed_end = True : g_isUsed_color = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
-                Case "arc_bar"
-                    g_isUsed_x0 = True : g_isUsed_y0 = True : g_isUsed_r = True : g_isUsed_explode = True : g_isUsed_r0 = True : g_isUsed_start = True : g_isUsed_end = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_alpha = True
-                Case "blank"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True
-                Case "horizon", "bkde2d", "bkde", "encircle", "area", "polygon", "raster"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "point", "count", "lollipop", "beeswarm", "quasirandom" ' beeswarm, quasirandom: geom
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_shape = True : g_isUsed_size = True : g_isUsed_stroke = True
-                Case "xspline", "line", "path", "step", "rug", "density_2d", "rangeframe" ' rangeframe: geom
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "stepribbon"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_ymin = True : g_isUsed_ymax = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_group = True
-                Case "ash"
-                    g_isUsed_x = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_group = True
-                Case "dumbbell"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_xend = True : g_isUsed_yend = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_group = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "mosaic" ' geom: ggmosaic takes x=product(...), conds, fill and weight
+                Case "beeswarm", "quasirandom" : t.Name = "point"
+                Case "rangeframe" : t.Name = "line"
+                Case "bind2d" : t.Name = "bin_2d" ' the name geom_bin2d passes
+                Case "col" : t.Name = "area" ' a bar drawn from given y values
+                Case "mark_hull" : t.Name = "mark_rect"
+                Case "tufteboxplot" : t.Name = "boxplot"
+                Case Else : t.Name = Name
+            End Select
+            g_isUsed_group = t.g_isUsed_group : g_isUsed_x = t.g_isUsed_x : g_isUsed_x0 = t.g_isUsed_x0 : g_isUsed_y0 = t.g_isUsed_y0
+            g_isUsed_r = t.g_isUsed_r : g_isUsed_explode = t.g_isUsed_explode : g_isUsed_r0 = t.g_isUsed_r0 : g_isUsed_start = t.g_isUsed_start
+            g_isUsed_end = t.g_isUsed_end : g_isUsed_xend = t.g_isUsed_xend : g_isUsed_xmax = t.g_isUsed_xmax : g_isUsed_xmin = t.g_isUsed_xmin
+            g_isUsed_xintercept = t.g_isUsed_xintercept : g_isUsed_yintercept = t.g_isUsed_yintercept : g_isUsed_slope = t.g_isUsed_slope
+            g_isUsed_intercept = t.g_isUsed_intercept : g_isUsed_y = t.g_isUsed_y : g_isUsed_yend = t.g_isUsed_yend : g_isUsed_ymax = t.g_isUsed_ymax
+            g_isUsed_ymin = t.g_isUsed_ymin : g_isUsed_z = t.g_isUsed_z : g_isUsed_lower = t.g_isUsed_lower : g_isUsed_middle = t.g_isUsed_middle
+            g_isUsed_upper = t.g_isUsed_upper : g_isUsed_alpha = t.g_isUsed_alpha : g_isUsed_color = t.g_isUsed_color : g_isUsed_fill = t.g_isUsed_fill
+            g_isUsed_size = t.g_isUsed_size : g_isUsed_stroke = t.g_isUsed_stroke : g_isUsed_lineheight = t.g_isUsed_lineheight : g_isUsed_shape = t.g_isUsed_shape
+            g_isUsed_linetype = t.g_isUsed_linetype : g_isUsed_label = t.g_isUsed_label : g_isUsed_family = t.g_isUsed_family : g_isUsed_fontface = t.g_isUsed_fontface
+            g_isUsed_hjust = t.g_isUsed_hjust : g_isUsed_vjust = t.g_isUsed_vjust : g_isUsed_angle = t.g_isUsed_angle : g_isUsed_weigth = t.g_isUsed_weigth
+            g_isUsed_width = t.g_isUsed_width : g_isUsed_height = t.g_isUsed_heigth : g_isUsed_radius = t.g_isUsed_radius : g_isUsed_scale = t.g_isUsed_scale
+            g_isUsed_min_height = t.g_isUsed_min_height : g_isUSed_min_width = t.G_isUsed_min_width : g_isUsed_rel_min_height = t.g_isUsed_rel_min_height
+            g_isUsed_area = t.g_isUsed_area : g_isUsed_subgroup = t.g_isUsed_subgroup : g_isUsed_conds = t.g_isUsed_conds
+            g_isUsed_sample = False : g_isUsed_map = False : g_isUsed_mapId = False
+
+            ' Aesthetics only geom layers take.
+            Select Case Name
+                Case "boxplot", "tufteboxplot" ' y, the value the box is computed from
+                    g_isUsed_y = True
+                Case "map" ' map and map_id, which geom_map needs
+                    g_isUsed_map = True : g_isUsed_mapId = True
+                Case "mosaic" ' ggmosaic takes x=product(...), conds, fill and weight
                     g_isUsed_x = True : g_isUsed_conds = True : g_isUsed_fill = True : g_isUsed_weigth = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "treemap"
-                    g_isUsed_area = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_subgroup = True
-                Case "treemap_subgroup_border"
-                    g_isUsed_area = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_size = True : g_isUsed_linetype = True : g_isUsed_subgroup = True
-                Case "treemap_subgroup_text", "treemap_text"
-                    g_isUsed_area = True : g_isUsed_label = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_size = True : g_isUsed_family = True : g_isUsed_fontface = True : g_isUsed_angle = True : g_isUsed_subgroup = True
-                Case "fit_text"
-                    g_isUsed_label = True : g_isUsed_x = True : g_isUsed_xmin = True : g_isUsed_xmax = True : g_isUsed_width = True : g_isUsed_y = True : g_isUsed_ymin = True : g_isUsed_ymax = True : g_isUsed_height = True : g_isUsed_alpha = True : g_isUsed_angle = True : g_isUsed_color = True : g_isUsed_family = True : g_isUsed_fontface = True : g_isUsed_lineheight = True : g_isUsed_size = True
-                Case "density_ridges", "density_ridges_gradient", "density_ridges2"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_scale = True : g_isUsed_rel_min_height = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "ridgeline", "ridgeline_gradient"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_height = True : g_isUsed_scale = True : g_isUsed_min_height = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "vridgeline"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_width = True : g_isUsed_scale = True : g_isUSed_min_width = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "bar", "histogram", "freqpoly"
-                    g_isUsed_x = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_weigth = True
-                Case "col" ' geom: a bar drawn from given y values
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "text", "text_repel"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_label = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_angle = True : g_isUsed_family = True : g_isUsed_fontface = True : g_isUsed_hjust = True : g_isUsed_vjust = True : g_isUsed_lineheight = True : g_isUsed_size = True
-                Case "label", "label_repel"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_label = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_angle = True : g_isUsed_family = True : g_isUsed_fontface = True : g_isUsed_hjust = True : g_isUsed_vjust = True : g_isUsed_lineheight = True : g_isUsed_size = True
-                Case "abline"
-                    g_isUsed_slope = True : g_isUsed_intercept = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "bin_2d", "bind2d", "density", "smooth", "violin" ' bind2d: the name geom_bin2d passes
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_weigth = True
-                Case "boxplot", "tufteboxplot" ' geom: y added, the value the box is computed from
-                    g_isUsed_ymax = True : g_isUsed_ymin = True : g_isUsed_lower = True : g_isUsed_middle = True : g_isUsed_upper = True : g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_shape = True : g_isUsed_size = True : g_isUsed_weigth = True
-                Case "contour"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_z = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_weigth = True
-                Case "crossbar"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_ymax = True : g_isUsed_ymin = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_width = True
-                Case "dotplot"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True
-                Case "errorbar"
-                    g_isUsed_x = True : g_isUsed_ymax = True : g_isUsed_ymin = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_width = True
-                Case "errorbarh"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_xmax = True : g_isUsed_xmin = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_height = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "hex"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_size = True
-                Case "hline"
-                    g_isUsed_yintercept = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "vline"
-                    g_isUsed_xintercept = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "linerange"
-                    g_isUsed_x = True : g_isUsed_ymax = True : g_isUsed_ymin = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "map" ' geom: map and map_id, which geom_map needs, are added
-                    g_isUsed_map = True : g_isUsed_mapId = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_group = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "pointrange"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_ymax = True : g_isUsed_ymin = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "quantile"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True : g_isUsed_weigth = True
-                Case "rect"
-                    g_isUsed_xmin = True : g_isUsed_xmax = True : g_isUsed_ymin = True : g_isUsed_ymax = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "ribbon"
-                    g_isUsed_x = True : g_isUsed_ymin = True : g_isUsed_ymax = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "segment", "curve"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_xend = True : g_isUsed_yend = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "tile"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_width = True : g_isUsed_height = True : g_isUsed_group = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_fill = True : g_isUsed_linetype = True : g_isUsed_size = True
-                Case "spoke"
-                    g_isUsed_x = True : g_isUsed_y = True : g_isUsed_group = True : g_isUsed_angle = True : g_isUsed_radius = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
             End Select
 
             ' frame, text and ids exist only for plotly output. parent is the layer and

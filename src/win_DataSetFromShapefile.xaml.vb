@@ -42,22 +42,12 @@ Public Class win_DataSetFromShapefile
       Dim newName As String = txt_DatasetName.Text.ToString()
 
       ' Datasets and plots share one name space.
-      For Each item In My.Application.lst_DataSets
-        If item.Name = newName Then
-          MessageBox.Show("Your new dataset must have unique name.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
-          txt_DatasetName.Focus()
-          txt_DatasetName.SelectAll()
-          Return
-        End If
-      Next
-      For Each item In My.Application.lst_Plot
-        If item.Name = newName Then
-          MessageBox.Show("Your new dataset must have unique name.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
-          txt_DatasetName.Focus()
-          txt_DatasetName.SelectAll()
-          Return
-        End If
-      Next
+      If Not IsNameUnique(newName) Then
+        MessageBox.Show("Your new dataset must have unique name.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+        txt_DatasetName.Focus()
+        txt_DatasetName.SelectAll()
+        Return
+      End If
 
       Dim ds As New DataProcClass.DataSet2(newName)
       My.Application.lst_DataSets.Add(ds)

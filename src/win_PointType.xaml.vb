@@ -55,10 +55,7 @@ Public Class win_PointType
     End Sub
 
     Private Sub lst_Points_MouseDoubleClick(sender As Object, e As Input.MouseButtonEventArgs)
-        If lst_Points.SelectedIndex > -1 Then
-            Point = CType(lst_Points.SelectedItem, PointItem).Code
-            Me.Close()
-        End If
+        If lst_Points.SelectedIndex > -1 Then Button_Click_1(Nothing, Nothing)
     End Sub
 
     ''' <summary>

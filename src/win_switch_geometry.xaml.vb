@@ -10,32 +10,15 @@ Public Class win_switch_geometry
     Public newGeom As Object
     Public isApplied As Boolean = False
 
-    ''' <summary>
-    ''' Class names of the geoms whose constructor takes the plot, as Functions.AddGeomToPlot
-    ''' builds them.
-    ''' </summary>
-    Private ReadOnly GeomNames() As String = { _
-        "geom_blank", "geom_point", "geom_line", "geom_bar", "geom_col", "geom_area", "geom_text", _
-        "geom_polygon", "geom_abline", "geom_bin2d", "geom_boxplot", "geom_contour", "geom_crossbar", _
-        "geom_density", "geom_density_2d", "geom_dotplot", "geom_errorbar", "geom_errorbarh", _
-        "geom_freqpoly", "geom_hex", "geom_histogram", "geom_hline", "geom_linerange", "geom_map", _
-        "geom_path", "geom_pointrange", "geom_quantile", "geom_raster", "geom_rect", "geom_ribbon", _
-        "geom_rug", "geom_segment", "geom_smooth", "geom_step", "geom_tile", "geom_violin", "geom_vline", _
-        "geom_count", "geom_curve", "geom_label", "geom_spoke", "geom_text_repel", "geom_label_repel", _
-        "geom_density_ridges", "geom_density_ridges2", "geom_density_ridges_gradient", "geom_ridgeline", _
-        "geom_vridgeline", "geom_ridgeline_gradient", "geom_treemap", "geom_treemap_subgroup_border", _
-        "geom_treemap_subgroup_text", "geom_treemap_text", "geom_fit_text", "geom_mosaic", _
-        "geom_encircle", "geom_dumbbell", "geom_lollipop", "geom_xspline", "geom_bkde", "geom_bkde2d", _
-        "geom_horizon", "geom_arc", "geom_arc_bar", "geom_bezier", "geom_bspline", "geom_bspline_closed", _
-        "geom_link", "geom_link2", "geom_circle", "geom_sina", "geom_voronoi_tile", "geom_delaunay_tile", _
-        "geom_mark_circle", "geom_mark_ellipsis", "geom_mark_rect", "geom_mark_hull", "geom_beeswarm", _
-        "geom_quasirandom", "geom_rangeframe", "geom_tufteboxplot"}
-
     Private Sub win_switch_geometry_Loaded(sender As Object, e As RoutedEventArgs) Handles Me.Loaded
         Try
             lbl_Old.Text = "Replace " & oldGeom.Text & " with:"
+            ' The geoms are the DataClass classes named geom_ whose constructor takes the plot, the
+            ' ones Functions.AddGeomToPlot builds with the plot.
             Dim Items As New List(Of String)
-            For Each gName As String In GeomNames
+            For Each t As Type In GetType(DataClass).GetNestedTypes()
+                If Not t.Name.StartsWith("geom_") OrElse IsNothing(t.GetConstructor({GetType(Plot)})) Then Continue For
+                Dim gName As String = t.Name
                 ' The free edition offers only the geometries that AddGeomToPlot lets it add.
                 If run.isRegistered = False AndAlso
                     gName <> "geom_point" And
@@ -48,6 +31,7 @@ Public Class win_switch_geometry
                 End If
                 Items.Add(gName)
             Next
+            Items.Sort()
             lst_Geoms.ItemsSource = Items
             If Items.Contains(oldGeom.Text) Then lst_Geoms.SelectedItem = oldGeom.Text
         Catch ex As Exception

@@ -1,8 +1,8 @@
 ' Stand-in for the FastColoredTextBox editor library (namespace FastColoredTextBoxNS), which no registry serves.
 ' It holds only the types and members that Norvetix calls. The editor is a UserControl around a RichTextBox that
 ' holds and edits the text; a style colours the characters its regular expression matches; undo/redo keep the text's
-' history; bookmarks, go-to-line, printing, hover tooltips and the autocomplete menu work plainly. Folding markers are
-' kept as data only: a RichTextBox cannot hide lines, so CollapseBlock does nothing.
+' history; bookmarks, go-to-line, printing, hover tooltips and the autocomplete menu work plainly. A RichTextBox
+' cannot hide lines, so the folding markers and CollapseBlock do nothing.
 Imports System.Drawing
 Imports System.Drawing.Printing
 Imports System.Linq
@@ -22,9 +22,6 @@ Namespace FastColoredTextBoxNS
 
     Public Class RangeBounds
         Public iStartLine As Integer
-        Public iStartChar As Integer
-        Public iEndLine As Integer
-        Public iEndChar As Integer
     End Class
 
     Public MustInherit Class Style
@@ -52,8 +49,8 @@ Namespace FastColoredTextBoxNS
             Me.End = [end]
         End Sub
 
-        Public Property Start As Place
-        Public Property [End] As Place
+        Public ReadOnly Property Start As Place
+        Public ReadOnly Property [End] As Place
 
         ' Start and end as offsets in the editor's text, in order.
         Private ReadOnly Property FromPos As Integer
@@ -75,8 +72,7 @@ Namespace FastColoredTextBoxNS
 
         Public ReadOnly Property Bounds As RangeBounds
             Get
-                Dim a = tb.PlaceOf(FromPos), b = tb.PlaceOf(ToPos)
-                Return New RangeBounds With {.iStartLine = a.iLine, .iStartChar = a.iChar, .iEndLine = b.iLine, .iEndChar = b.iChar}
+                Return New RangeBounds With {.iStartLine = tb.PlaceOf(FromPos).iLine}
             End Get
         End Property
 
@@ -97,21 +93,12 @@ Namespace FastColoredTextBoxNS
             tb.ClearMarks(FromPos, ToPos, styles)
         End Sub
 
+        ''' <summary>Does nothing: a RichTextBox cannot fold lines.</summary>
         Public Sub ClearFoldingMarkers()
-            Dim b = Bounds
-            For i = b.iStartLine To b.iEndLine
-                tb.FoldStarts.Remove(i)
-                tb.FoldEnds.Remove(i)
-            Next
         End Sub
 
-        ''' <summary>Notes the lines of this range where a block starts or finishes.</summary>
+        ''' <summary>Does nothing: a RichTextBox cannot fold lines.</summary>
         Public Sub SetFoldingMarkers(startFoldingPattern As String, finishFoldingPattern As String)
-            Dim b = Bounds
-            For i = b.iStartLine To b.iEndLine
-                If Regex.IsMatch(tb.GetLineText(i), startFoldingPattern) Then tb.FoldStarts.Add(i)
-                If Regex.IsMatch(tb.GetLineText(i), finishFoldingPattern) Then tb.FoldEnds.Add(i)
-            Next
         End Sub
     End Class
 
@@ -163,7 +150,6 @@ Namespace FastColoredTextBoxNS
 
         Friend ReadOnly Box As New RichTextBox With {.Dock = DockStyle.Fill, .WordWrap = False, .AcceptsTab = True, .DetectUrls = False,
             .HideSelection = False, .BorderStyle = BorderStyle.None, .Font = New Font("Courier New", 9.75F)}
-        Friend ReadOnly FoldStarts As New HashSet(Of Integer), FoldEnds As New HashSet(Of Integer)
         ''' <summary>The text as the box holds it: lines end in vbLf.</summary>
         Friend Raw As String = ""
         Private ReadOnly Marks As New List(Of Style)   ' the style of each character of Raw (Nothing = none)
@@ -202,14 +188,10 @@ Namespace FastColoredTextBoxNS
         End Property
 
         ''' <summary>The selected text's range; with nothing selected Start and End are both the caret.</summary>
-        Public Property Selection As Range
+        Public ReadOnly Property Selection As Range
             Get
                 Return New Range(Me, PlaceOf(Box.SelectionStart), PlaceOf(Box.SelectionStart + Box.SelectionLength))
             End Get
-            Set(value As Range)
-                Dim a = PosOf(value.Start), b = PosOf(value.End)
-                Box.Select(Math.Min(a, b), Math.Abs(b - a))
-            End Set
         End Property
 
         Public ReadOnly Property Range As Range
@@ -218,20 +200,14 @@ Namespace FastColoredTextBoxNS
             End Get
         End Property
 
-        Public Property SelectedText As String
+        Public ReadOnly Property SelectedText As String
             Get
                 Return Box.SelectedText.Replace(vbLf, vbCrLf)
             End Get
-            Set(value As String)
-                Box.SelectedText = value
-            End Set
         End Property
 
-        ''' <summary>Caret offset in Text (each line break counts two characters).</summary>
-        Public Property SelectionStart As Integer
-            Get
-                Return Box.SelectionStart + PlaceOf(Box.SelectionStart).iLine
-            End Get
+        ''' <summary>Moves the caret to an offset in Text (each line break counts two characters).</summary>
+        Public WriteOnly Property SelectionStart As Integer
             Set(value As Integer)
                 Dim i = 0, breaks = 0
                 Do While i < Raw.Length AndAlso i + breaks < value
@@ -332,15 +308,11 @@ Namespace FastColoredTextBoxNS
         End Sub
 
         Public Sub Undo()
-            If UndoList.Count = 0 Then Return
-            RedoList.Add(Raw)
-            Restore(UndoList)
+            Restore(UndoList, RedoList)
         End Sub
 
         Public Sub Redo()
-            If RedoList.Count = 0 Then Return
-            UndoList.Add(Raw)
-            Restore(RedoList)
+            Restore(RedoList, UndoList)
         End Sub
 
         ''' <summary>Asks for a line number and moves the caret there.</summary>
@@ -495,13 +467,13 @@ Namespace FastColoredTextBoxNS
             RaiseEvent TextChangedDelayed(Me, New TextChangedEventArgs With {.ChangedRange = r})
         End Sub
 
-        ' Sets the text to the last entry of a history list, which loses it.
-        Private Sub Restore(history As List(Of String))
+        ' Sets the text to the last entry of one history list, which loses it; the present text goes on the other.
+        Private Sub Restore(history As List(Of String), other As List(Of String))
+            If history.Count = 0 Then Return
+            other.Add(Raw)
             restoring = True
-            wholeText = True
-            Box.Text = history(history.Count - 1)
+            Text = history(history.Count - 1)
             history.RemoveAt(history.Count - 1)
-            wholeText = False
             restoring = False
         End Sub
 
@@ -542,7 +514,6 @@ Namespace FastColoredTextBoxNS
 
     Public Class AutocompleteItem
         Public Property Text As String
-        Public Property ImageIndex As Integer
         Public Property MenuText As String
         Public Property ToolTipTitle As String
         Public Property ToolTipText As String
@@ -551,7 +522,6 @@ Namespace FastColoredTextBoxNS
         End Sub
         Public Sub New(text As String, imageIndex As Integer, menuText As String, toolTipTitle As String, toolTipText As String)
             Me.Text = text
-            Me.ImageIndex = imageIndex
             Me.MenuText = menuText
             Me.ToolTipTitle = toolTipTitle
             Me.ToolTipText = toolTipText

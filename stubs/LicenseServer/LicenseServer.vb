@@ -1,15 +1,15 @@
 ' Stands in for the licensing server that src/run.vb calls (ServerURL http://licensing.example/):
 ' a plain stand-in that answers App/Online.aspx with "Online" and refuses every activation
 ' (App/Instal.aspx) and every detaching (App/Deactivate.aspx). It holds no keys and never answers True.
-' Needs the hosts line "127.0.0.1 licensing.example"; listens on loopback only, port 80 by default (as root).
-' Run: mono stubs/LicenseServer/bin/Debug/net48/LicenseServer.exe [port | prefix]
+' Needs the hosts line "127.0.0.1 licensing.example"; listens on loopback only, port 80 (as root).
+' Run: mono stubs/LicenseServer/bin/Debug/net48/LicenseServer.exe
 Imports System.Linq
 Imports System.Net
 Imports System.Text
 
 Module LicenseServer
 
-    Function Main(args As String()) As Integer
+    Function Main() As Integer
         Dim Local As Boolean = False
         Try
             Local = Dns.GetHostAddresses("licensing.example").Any(Function(a) IPAddress.IsLoopback(a))
@@ -19,15 +19,10 @@ Module LicenseServer
             Console.WriteLine("licensing.example does not point at this machine: add ""127.0.0.1 licensing.example"" to the hosts file.")
             Return 1
         End If
-        Dim Port As String = If(args.Length > 0 AndAlso IsNumeric(args(0)), args(0), "80")
         Dim Listener As New HttpListener()
-        If args.Length > 0 AndAlso Not IsNumeric(args(0)) Then
-            Listener.Prefixes.Add(args(0))
-        Else
-            ' HttpListener matches the Host header, so both names are listed; both resolve to 127.0.0.1.
-            Listener.Prefixes.Add("http://licensing.example:" & Port & "/")
-            Listener.Prefixes.Add("http://127.0.0.1:" & Port & "/")
-        End If
+        ' HttpListener matches the Host header, so both names are listed; both resolve to 127.0.0.1.
+        Listener.Prefixes.Add("http://licensing.example:80/")
+        Listener.Prefixes.Add("http://127.0.0.1:80/")
         Listener.Start()
         Console.WriteLine("Licence stand-in listening on " & String.Join(" ", Listener.Prefixes))
         Do

@@ -18,20 +18,9 @@ Namespace WPFExtensions.Controls
             End Get
             Set(value As Double)
                 m_Zoom = value
-                ApplyZoom()
+                Dim el = TryCast(Content, FrameworkElement)
+                If el IsNot Nothing Then el.LayoutTransform = New ScaleTransform(value, value)
             End Set
         End Property
-
-        Protected Overrides Sub OnContentChanged(oldContent As Object, newContent As Object)
-            MyBase.OnContentChanged(oldContent, newContent)
-            Dim old = TryCast(oldContent, FrameworkElement)
-            If old IsNot Nothing Then old.LayoutTransform = Transform.Identity
-            ApplyZoom()
-        End Sub
-
-        Private Sub ApplyZoom()
-            Dim el = TryCast(Content, FrameworkElement)
-            If el IsNot Nothing Then el.LayoutTransform = New ScaleTransform(m_Zoom, m_Zoom)
-        End Sub
     End Class
 End Namespace

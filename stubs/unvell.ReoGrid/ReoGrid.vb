@@ -29,19 +29,13 @@ Namespace unvell.ReoGrid
     Public Class ColumnHeader
         Friend ReadOnly Column As New DataGridTextColumn
 
-        Public Property Text As String
-            Get
-                Return CStr(Column.Header)
-            End Get
+        Public WriteOnly Property Text As String
             Set(value As String)
                 Column.Header = value
             End Set
         End Property
 
-        Public Property Width As Integer
-            Get
-                Return CInt(If(Column.Width.IsAbsolute, Column.Width.Value, Column.ActualWidth))
-            End Get
+        Public WriteOnly Property Width As Integer
             Set(value As Integer)
                 Column.Width = New DataGridLength(value)
             End Set
@@ -61,7 +55,7 @@ Namespace unvell.ReoGrid
 
         Friend Sub New(owner As ReoGridControl, name As String)
             Me.Owner = owner
-            Me.Name = name
+            Tab.Header = name
             Tab.Tag = Me
             Tab.Content = Grid
             AddHandler Grid.LoadingRow, Sub(s, e) e.Row.Header = (e.Row.GetIndex() + 1).ToString(CultureInfo.CurrentCulture)
@@ -74,13 +68,10 @@ Namespace unvell.ReoGrid
             loading = False
         End Sub
 
-        Public Property Name As String
+        Public ReadOnly Property Name As String
             Get
                 Return CStr(Tab.Header)
             End Get
-            Set(value As String)
-                Tab.Header = value
-            End Set
         End Property
 
         Public Property ColumnCount As Integer
@@ -92,13 +83,10 @@ Namespace unvell.ReoGrid
             End Set
         End Property
 
-        Public Property RowCount As Integer
+        Public ReadOnly Property RowCount As Integer
             Get
                 Return Table.Rows.Count
             End Get
-            Set(value As Integer)
-                SetRows(value)
-            End Set
         End Property
 
         Public ReadOnly Property Columns As Integer
@@ -267,16 +255,13 @@ Namespace unvell.ReoGrid
             End Get
         End Property
 
-        ''' <summary>A new 200 x 100 worksheet, named "SheetN" unless a name is given; add it to Worksheets to show it.</summary>
-        Public Function CreateWorksheet(Optional name As String = Nothing) As Worksheet
-            If String.IsNullOrEmpty(name) Then
-                Dim i = 1
-                Do While Worksheets.Any(Function(w) w.Name = "Sheet" & i)
-                    i += 1
-                Loop
-                name = "Sheet" & i
-            End If
-            Return New Worksheet(Me, name)
+        ''' <summary>A new 200 x 100 worksheet named "SheetN"; add it to Worksheets to show it.</summary>
+        Public Function CreateWorksheet() As Worksheet
+            Dim i = 1
+            Do While Worksheets.Any(Function(w) w.Name = "Sheet" & i)
+                i += 1
+            Loop
+            Return New Worksheet(Me, "Sheet" & i)
         End Function
 
         ''' <summary>Replaces the worksheets with those of an Excel 2007 (.xlsx) file.</summary>

@@ -28,11 +28,6 @@ Public Class DataImportTests
         Assert.Equal("name|speed|dist", rep(7))
     End Sub
 
-    ''' <summary>The first 200 rows the wrapper wrote to the .prw preview (tab-separated, header first).</summary>
-    Private Shared Function Preview(ds As DataProcClass.DataSet2) As String()
-        Return File.ReadAllLines(Path.Combine(Path.GetTempPath(), "Norvetix", ds.Name & ds.RunID & ".prw"))
-    End Function
-
     ''' <summary>
     ''' Runs the script as the program's R console does. The program feeds it to an interactive R
     ''' (Rterm --ess, Functions.R_Process_Restart), where an error ends only the top-level expression
@@ -158,23 +153,22 @@ Public Class DataImportTests
         Dim rep As String() = R.Report(ds)
         Assert.Equal("2", rep(6))
         Assert.Equal("name|price|sold", rep(7))
-        Dim prw As String() = Preview(ds)
+        Dim prw As String() = R.Preview(ds)
         Assert.StartsWith("pen" & vbTab & "1.5" & vbTab & "2020-01-31", prw(1))
         Assert.Equal("ink" & vbTab & "NA" & vbTab & "2021-06-01 12:30:00", prw(2))
     End Sub
 
     ' Map and city datasets: win_Map_World.Button_Click_1 (Mode "state", regions picked) and
     ' MainWindow.rb_Map_World_Click for the us/world/canada city tags. map_data is ggplot2's, which the
-    ' program's R session attaches at start (Functions.vb: suppressMessages(require(tidyverse))).
+    ' program's R session attaches at start (R.SessionStart).
     <Fact>
     Public Sub MapAndCityDatasets()
-        Const Session As String = "suppressMessages(require(tidyverse))" & vbCrLf
         Dim ms As New DataProcClass.DataSet2("di_map")
         Dim obj As New DataProcClass.maps(ms)
         ms.Objects.Add(obj)
         obj.Map = "state"
         obj.SelectedRegions = "c(""texas"", ""ohio"")"
-        Dim res As RResult = R.RunOk(Session & ms.RCode(True) & "cat(sort(unique(di_map$region)), sep="","")" & vbLf)
+        Dim res As RResult = R.RunOk(ms.RCode(True) & "cat(sort(unique(di_map$region)), sep="","")" & vbLf)
         Assert.EndsWith("ohio,texas", res.Output.TrimEnd())
         Assert.Equal("long|lat|group|order|region|subregion", R.Report(ms)(7))
 
@@ -184,7 +178,7 @@ Public Class DataImportTests
         world.Objects.Add(New DataProcClass.world_cities(world))
         Dim ca As New DataProcClass.DataSet2("di_ca")
         ca.Objects.Add(New DataProcClass.canada_cities(ca))
-        R.RunOk(Session & us.RCode(True) & world.RCode(True) & ca.RCode(True))
+        R.RunOk(us.RCode(True) & world.RCode(True) & ca.RCode(True))
         For Each cities As DataProcClass.DataSet2 In {us, world, ca}
             Dim rep As String() = R.Report(cities)
             Assert.True(CInt(rep(6)) > 500, cities.Name & " has " & rep(6) & " rows")

@@ -1,4 +1,3 @@
-Imports System.IO
 Imports Xunit
 Imports P = Norvetix.DataProcClass
 
@@ -38,15 +37,12 @@ Public Class DataStepTests
     ''' "columns rows names" (fields 5, 6 and 7 of "Norvetix:DT:OK:name:size:ncol:nrow:cols:classes").
     ''' </summary>
     Private Shared Function Steps(ds As P.DataSet2) As String()
-        Dim f As String = Path.Combine(Path.GetTempPath(), "Norvetix", ds.Name & ds.RunID & ".txt")
-        Return File.ReadAllLines(f).Where(Function(l) l.StartsWith("Norvetix:DT:OK:")).
-            Select(Function(l) String.Join(" ", l.Split(":"c).Skip(5).Take(3))).ToArray()
+        Return R.ReportLines(ds).Select(Function(f) String.Join(" ", f.Skip(5).Take(3))).ToArray()
     End Function
 
     ''' <summary>The preview file of the last run: each column's values joined by "|".</summary>
     Private Shared Function Prw(ds As P.DataSet2) As Dictionary(Of String, String)
-        Dim rows = File.ReadAllLines(Path.Combine(Path.GetTempPath(), "Norvetix", ds.Name & ds.RunID & ".prw")).
-            Select(Function(l) l.Split(ControlChars.Tab)).ToArray()
+        Dim rows = R.Preview(ds).Select(Function(l) l.Split(ControlChars.Tab)).ToArray()
         Return Enumerable.Range(0, rows(0).Length).ToDictionary(Function(i) rows(0)(i),
             Function(i) String.Join("|", rows.Skip(1).Select(Function(r) r(i))))
     End Function

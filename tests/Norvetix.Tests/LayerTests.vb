@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Runtime.CompilerServices
 Imports System.Text.RegularExpressions
 Imports Xunit
 
@@ -51,21 +50,6 @@ Public Class LayerTests
         {"geom_voronoi_tile", "needs=deldir"}, {"geom_delaunay_tile", "needs=deldir"},
         {"stat_delvor_summary", "needs=deldir"}, {"geom_mark_hull", "needs=concaveman"}}
 
-    ''' <summary>
-    ''' src/ of the repo: up from the test's build folder (tests/Norvetix.Tests/bin/...), else up
-    ''' from this source file (for a build folder outside the repo).
-    ''' </summary>
-    Private Shared Function SrcDir(<CallerFilePath> Optional here As String = "") As String
-        For Each start As String In {AppDomain.CurrentDomain.BaseDirectory, Path.GetDirectoryName(here)}
-            Dim dir As DirectoryInfo = New DirectoryInfo(start)
-            While dir IsNot Nothing
-                If File.Exists(Path.Combine(dir.FullName, "src", "Functions.3.vb")) Then Return Path.Combine(dir.FullName, "src")
-                dir = dir.Parent
-            End While
-        Next
-        Throw New DirectoryNotFoundException("src/Functions.3.vb not found above " & AppDomain.CurrentDomain.BaseDirectory)
-    End Function
-
     ''' <summary>Sets a member of the layer, else of its aes (geoms) or m_geom (stats), to the value.</summary>
     Private Shared Sub SetMember(layer As Object, name As String, value As String)
         Dim aesObj As Object = Nothing
@@ -90,7 +74,7 @@ Public Class LayerTests
     ' those needing an absent package are parsed by R only.
     <Fact>
     Public Sub EveryRibbonLayerDrawsAtItsDefaults()
-        Dim src As String = SrcDir()
+        Dim src As String = R.SrcDir()
         Dim keys As New HashSet(Of String)(Regex.Matches(File.ReadAllText(Path.Combine(src, "MainWindow.xaml")),
             "Tag=""((?:geom|stat)_\w+)""").Cast(Of Match).Select(Function(m) m.Groups(1).Value))
         Dim cases = Regex.Matches(File.ReadAllText(Path.Combine(src, "Functions.3.vb")),
@@ -136,7 +120,7 @@ Public Class LayerTests
         ' One R run for all layers: each file is parsed; when its packages (pkg:: and needs) are
         ' installed it runs. A stat that fails or an argument ggplot2 ignores (it only warns) fails.
         Dim res As RResult = R.Run(
-            "suppressMessages(require(tidyverse)); suppressMessages(require(gridExtra))" & vbLf & Data &
+            Data &
             "needs <- list(" & needs.TrimEnd(","c, " "c) & ")" & vbLf &
             "for (f in list.files(""layers"", full.names=TRUE)) {" & vbLf &
             "  key <- sub(""\\.R$"", """", basename(f))" & vbLf &
@@ -200,7 +184,7 @@ Public Class LayerTests
         Assert.Contains("aes(weight=y)", code)
         Assert.Contains("height=0.5", code)
         Assert.Contains("na.rm=TRUE", code)
-        Dim res As RResult = R.RunOk("suppressMessages(require(tidyverse))" & vbLf & Data &
+        Dim res As RResult = R.RunOk(Data &
             "d <- rbind(d, data.frame(x=13, y=NA, g=""a"", lo=NA, hi=NA, gx=NA, gy=NA, gz=NA))" & vbLf & code & vbLf &
             "ld <- suppressWarnings(lapply(1:2, function(i) layer_data(lt_set, i)))" & vbLf &
             "cat(""counts:"", sum(ld[[1]]$count), ""\n"")" & vbLf &

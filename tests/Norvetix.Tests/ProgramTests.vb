@@ -5,11 +5,6 @@ Imports Xunit
 ''' <summary>The program's own files: projects, settings, the R function list, resources and the licence server.</summary>
 Public Class ProgramTests
 
-    ''' <summary>The src folder of this checkout, found from the test's folder.</summary>
-    Private Shared Function SrcDir(<Runtime.CompilerServices.CallerFilePath> Optional here As String = "") As String
-        Return Path.Combine(Path.GetDirectoryName(here), "..", "..", "src")
-    End Function
-
     ''' <summary>
     ''' Save and Open (MainWindow.rb_Save_Click / Open) write and read an App_Project with
     ''' BinaryFormatter; the reopened dataset and plot write the same R code, which R runs.
@@ -99,7 +94,7 @@ Public Class ProgramTests
         End Using
         Dim pattern As New Text.RegularExpressions.Regex("(?:Images|images|Controls/images|Resources)/[\w\-/. ]+?\.(?:png|gif|ico)", Text.RegularExpressions.RegexOptions.IgnoreCase)
         Dim missing As New List(Of String)
-        For Each f In Directory.GetFiles(SrcDir()).Where(Function(p) p.EndsWith(".xaml") Or p.EndsWith(".vb"))
+        For Each f In Directory.GetFiles(R.SrcDir()).Where(Function(p) p.EndsWith(".xaml") Or p.EndsWith(".vb"))
             For Each m As Text.RegularExpressions.Match In pattern.Matches(File.ReadAllText(f))
                 If Not names.Contains(Uri.EscapeUriString(m.Value.ToLowerInvariant())) Then missing.Add(Path.GetFileName(f) & ": " & m.Value)
             Next

@@ -44,15 +44,31 @@ Public Module R
         Xunit.Assert.True(res.ExitCode = 0, "R failed:" & vbLf & res.Errors & vbLf & "--- script ---" & vbLf & code)
         Return res
     End Function
-    '''<summary>
-    ''' The fields of the last report line that the dataset wrapper wrote on its last run:
-    ''' 3 name, 4 size, 5 columns, 6 rows, 7 names joined by "|", 8 classes joined by ", ".
-    ''' (DataSet2.LoadProperties reads the same file, but it also refreshes WPF panels, which mono can't load.)
-    '''</summary>
-    Public Function Report(ds As DataProcClass.DataSet2) As String()
+    ''' <summary>The src folder of this checkout, found from this file's own path.</summary>
+    Public Function SrcDir(<Runtime.CompilerServices.CallerFilePath> Optional here As String = "") As String
+        Return Path.Combine(Path.GetDirectoryName(here), "..", "..", "src")
+    End Function
+
+    ''' <summary>
+    ''' The report lines the dataset wrapper wrote on its last run, one per step that succeeded,
+    ''' each split into its fields: 3 name, 4 size, 5 columns, 6 rows, 7 names joined by "|",
+    ''' 8 classes joined by ", ". (DataSet2.LoadProperties reads the same file, but it also
+    ''' refreshes WPF panels, which mono can't load.)
+    ''' </summary>
+    Public Function ReportLines(ds As DataProcClass.DataSet2) As String()()
         Dim f As String = Path.Combine(Path.GetTempPath(), "Norvetix", ds.Name & ds.RunID & ".txt")
-        Dim lines As String() = File.ReadAllLines(f).Where(Function(l) l.StartsWith("Norvetix:DT:OK:")).ToArray()
+        Return File.ReadAllLines(f).Where(Function(l) l.StartsWith("Norvetix:DT:OK:")).Select(Function(l) l.Split(":"c)).ToArray()
+    End Function
+
+    ''' <summary>The fields of the last report line (see ReportLines).</summary>
+    Public Function Report(ds As DataProcClass.DataSet2) As String()
+        Dim lines As String()() = ReportLines(ds)
         Xunit.Assert.NotEmpty(lines)
-        Return lines.Last().Split(":"c)
+        Return lines.Last()
+    End Function
+
+    ''' <summary>The first 200 rows the wrapper wrote to the .prw preview (tab-separated, header first).</summary>
+    Public Function Preview(ds As DataProcClass.DataSet2) As String()
+        Return File.ReadAllLines(Path.Combine(Path.GetTempPath(), "Norvetix", ds.Name & ds.RunID & ".prw"))
     End Function
 End Module
