@@ -18,7 +18,7 @@ Partial Public Class DataClass
         Private m_Data As String = ""
 
         Private m_location As String = Chr(34) & "topright" & Chr(34)
-        Private m_scale As String = 0.1
+        Private m_scale As String = "0.1"
         Private m_symbol As String = 1
         ''' <summary>
         ''' The bounds start as Nothing. VB compares Nothing as equal to "", so they are omitted

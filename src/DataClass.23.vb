@@ -1096,7 +1096,7 @@ Partial Public Class DataClass
         Public parent As Plot
         Public ReadOnly Property Text As String
             Get
-                Return "compare_means"
+                Return "stat_compare_means"
             End Get
         End Property
 

@@ -28,8 +28,8 @@ Partial Public Class DataClass
         ''' The numeric initializers are stored as the text "0.02" and "5". As a result, height,
         ''' st.dist and st.size are always written unless cleared.
         ''' </summary>
-        Private m_height As String = 0.02
-        Private m_st_dist As String = 0.02
+        Private m_height As String = "0.02"
+        Private m_st_dist As String = "0.02"
         ''' <summary>
         ''' st_bottom and dd2km are Booleans and have no empty state, so RCode always writes them as
         ''' TRUE or FALSE.

@@ -314,18 +314,17 @@ Partial Public Class DataClass
         End Property
         ''' <summary>
         ''' With the defaults and name "Sales" this yields
-        ''' ggthemes::scale_colour_excel(palette="line", name="Sales") + and then a line break.
+        ''' ggthemes::scale_colour_excel(name="Sales") + and then a line break.
         ''' </summary>
         Public ReadOnly Property RCode As String
             Get
                 Dim c As String = ""
-                c &= "ggthemes::scale_colour_excel("
-
-                ' An empty palette drops the argument so that ggthemes falls back to its own
-                ' default. Any other value goes in verbatim, so it must be a quoted R string or
-                ' another R expression.
-                If palette <> "" Then
-                    c &= "palette=" & palette & ", "
+                ' ggthemes 4 takes no palette: "new" is scale_colour_excel_new (the Office theme),
+                ' "line" and "fill" are scale_colour_excel, which has the classic line colours only.
+                If palette = """new""" Then
+                    c &= "ggthemes::scale_colour_excel_new("
+                Else
+                    c &= "ggthemes::scale_colour_excel("
                 End If
 
                 If name <> "" Then
@@ -369,8 +368,7 @@ Partial Public Class DataClass
         Private m_limits As String = ""
         Private m_expand As String = ""
         ''' <summary>
-        ''' Stored with its R quote marks, just like the colour scale's default. Clearing it removes
-        ''' the palette argument entirely.
+        ''' Stored with its R quote marks, just like the colour scale's default.
         ''' </summary>
         Private m_palette As String = """fill"""
         Public ReadOnly Property Text As String
@@ -446,16 +444,17 @@ Partial Public Class DataClass
         End Property
         ''' <summary>
         ''' Example: the defaults plus limits "c(0, 100)" give
-        ''' ggthemes::scale_fill_excel(palette="fill", limits=c(0, 100)) + and then a line break.
+        ''' ggthemes::scale_fill_excel(limits=c(0, 100)) + and then a line break.
         ''' </summary>
         Public ReadOnly Property RCode As String
             Get
                 Dim c As String = ""
-                c &= "ggthemes::scale_fill_excel("
-
-                ' Inserted unquoted, so the value in palette must already contain its R quotes.
-                If palette <> "" Then
-                    c &= "palette=" & palette & ", "
+                ' As the colour scale: "new" is scale_fill_excel_new, "line" and "fill" are
+                ' scale_fill_excel, which has the classic fill colours only.
+                If palette = """new""" Then
+                    c &= "ggthemes::scale_fill_excel_new("
+                Else
+                    c &= "ggthemes::scale_fill_excel("
                 End If
 
                 If name <> "" Then
@@ -497,9 +496,9 @@ Partial Public Class DataClass
         Private m_expand As String = ""
         ''' <summary>
         ''' The default is a quoted R string, not a bare word. Removing the inner quotes would make
-        ''' R look for a variable named medium.
+        ''' R look for a variable named Medium.
         ''' </summary>
-        Private m_palette As String = """medium"""
+        Private m_palette As String = """Medium"""
         Public ReadOnly Property Text As String
             Get
                 Return "scale_colour_few"
@@ -573,7 +572,7 @@ Partial Public Class DataClass
         End Property
         ''' <summary>
         ''' With the defaults and labels "c('A', 'B')" this gives
-        ''' ggthemes::scale_colour_few(palette="medium", labels=c('A', 'B')) + and then a line
+        ''' ggthemes::scale_colour_few(palette="Medium", labels=c('A', 'B')) + and then a line
         ''' break.
         ''' </summary>
         Public ReadOnly Property RCode As String
@@ -627,7 +626,7 @@ Partial Public Class DataClass
         ''' <summary>
         ''' Quoted R string, following the same rule as the other palette defaults.
         ''' </summary>
-        Private m_palette As String = """light"""
+        Private m_palette As String = """Light"""
         Public ReadOnly Property Text As String
             Get
                 Return "scale_fill_few"

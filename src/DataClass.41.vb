@@ -894,7 +894,7 @@ Partial Public Class DataClass
         ''' Serialized along with this scale when set.
         ''' </summary>
         Public parent As Plot
-        'ggthemes::scale_colour_tableau(palette="tableau10",name="Actor", breaks=c("Disease-Free", "ODC"), labels=c("DFS", "ODC"), na.translate=FALSE)
+        'ggthemes::scale_colour_tableau(palette="Classic 10",name="Actor", breaks=c("Disease-Free", "ODC"), labels=c("DFS", "ODC"), na.translate=FALSE)
 
         Private m_IsEnabled As Boolean = True
         Private m_name As String = ""
@@ -904,9 +904,9 @@ Partial Public Class DataClass
         Private m_expand As String = ""
         ''' <summary>
         ''' Stored quoted because RCode pastes palette unchanged, so the default gives
-        ''' palette="tableau10". Clearing it to "" drops the argument entirely.
+        ''' palette="Classic 10". Clearing it to "" drops the argument entirely.
         ''' </summary>
-        Private m_palette As String = ControlChars.Quote & "tableau10" & ControlChars.Quote
+        Private m_palette As String = ControlChars.Quote & "Classic 10" & ControlChars.Quote
 
         Public ReadOnly Property Text As String
             Get
@@ -1009,7 +1009,7 @@ Partial Public Class DataClass
         ''' Serialized along with this scale when set.
         ''' </summary>
         Public parent As Plot
-        'ggthemes::scale_fill_tableau(palette="tableau10",name="Actor", breaks=c("Disease-Free", "ODC"), labels=c("DFS", "ODC"), na.translate=FALSE)	
+        'ggthemes::scale_fill_tableau(palette="Classic 10",name="Actor", breaks=c("Disease-Free", "ODC"), labels=c("DFS", "ODC"), na.translate=FALSE)	
 
         Private m_IsEnabled As Boolean = True
         Private m_name As String = ""
@@ -1020,7 +1020,7 @@ Partial Public Class DataClass
         ''' <summary>
         ''' Same quoting rule as scale_colour_tableau: palette is inserted verbatim.
         ''' </summary>
-        Private m_palette As String = ControlChars.Quote & "tableau10" & ControlChars.Quote
+        Private m_palette As String = ControlChars.Quote & "Classic 10" & ControlChars.Quote
 
         Public ReadOnly Property Text As String
             Get

@@ -165,7 +165,8 @@ Partial Public Class DataProcClass
         End Property
 
         ''' <summary>
-        ''' True projects the raster to longitude and latitude (WGS84) before the table is made.
+        ''' True projects the raster to longitude and latitude (WGS84) before the table is made,
+        ''' taking each cell's nearest value so values are not interpolated.
         ''' </summary>
         Public Property ConvertCoord As Boolean
             Set(value As Boolean)
@@ -185,7 +186,7 @@ Partial Public Class DataProcClass
                 cmd = parent.Name & "<- raster::as.data.frame("
 
                 If ConvertCoord = True Then
-                    cmd = cmd & "raster::projectRaster(raster::raster(" & FileName & "), crs=""+proj=longlat +datum=WGS84""), "
+                    cmd = cmd & "raster::projectRaster(raster::raster(" & FileName & "), crs=""+proj=longlat +datum=WGS84"", method=""ngb""), "
                 Else
                     cmd = cmd & "raster::raster(" & FileName & "), "
                 End If

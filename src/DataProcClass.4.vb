@@ -126,14 +126,14 @@ Partial Public Class DataProcClass
                 tstr = parent.Name & " <- dplyr::arrange(" & parent.Name & ", "
                 If cols.Count > 0 Then
                     ' Columns are emitted in ascending ArrangeID order, so ArrangeID sets sort
-                    ' priority and the smallest positive ID becomes the primary key.
+                    ' priority and the smallest ID (the panel numbers ticked columns from 0)
+                    ' becomes the primary key.
                     Dim qcols = From x In cols Order By x.ArrangeID
                     For i = 0 To qcols.Count - 1
-                        ' Columns that are unchecked or have an ArrangeID of 0 or less stay in the
-                        ' list but are left out of the sort.
-                        If qcols(i).Checked And qcols(i).ArrangeID > 0 Then
-                            ' desc() reverses the order for that one column only. ArrangeID 1
-                            ' "year" descending and ArrangeID 2 "name" ascending give
+                        ' Unchecked columns stay in the list but are left out of the sort.
+                        If qcols(i).Checked Then
+                            ' desc() reverses the order for that one column only. ArrangeID 0
+                            ' "year" descending and ArrangeID 1 "name" ascending give
                             ' "dplyr::desc(year), name".
                             If qcols(i).Desc Then
                                 tstr &= "dplyr::desc(" & qcols(i).Name & "), "

@@ -611,7 +611,9 @@ Partial Public Class DataProcClass
         Private m_quiet As Boolean = False
         ''' <summary>
         ''' tz, locale and truncated are pasted as raw R expressions, so a time zone needs its own
-        ''' quotes. An empty value omits the argument, and lubridate's default applies.
+        ''' quotes. An empty value omits the argument, and lubridate's default applies. Formats
+        ''' whose function lacks the argument omit it too: yq has no truncated, and hms, hm and ms
+        ''' take none of the three.
         ''' </summary>
         Private m_tz As String = ""
         ''' <summary>
@@ -744,13 +746,14 @@ Partial Public Class DataProcClass
                 Else
                     Out &= "quiet=FALSE, "
                 End If
-                If tz <> "" Then
+                Dim period As Boolean = format = "hms" Or format = "hm" Or format = "ms"
+                If tz <> "" And Not period Then
                     Out &= "tz=" & tz & ", "
                 End If
-                If locale <> "" Then
+                If locale <> "" And Not period Then
                     Out &= "locale=" & locale & ", "
                 End If
-                If truncated <> "" Then
+                If truncated <> "" And Not period And format <> "yq" Then
                     Out &= "truncated=" & truncated & ", "
                 End If
 

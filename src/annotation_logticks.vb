@@ -135,7 +135,7 @@ Partial Public Class DataClass
         End Property
 
         'Default value = 0.5
-        Private m_size As String = 0.5
+        Private m_size As String = "0.5"
         Property size() As String
             Get
                 Return (m_size)

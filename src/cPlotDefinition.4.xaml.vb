@@ -274,6 +274,7 @@ Partial Public Class cPlotDefinition
                     ' A deep clone keeps the duplicate from sharing state with the original layer.
                     y = DeepClone(lay)
                     CurrentPlot.Objects.Add(y)
+                    y.parent = CurrentPlot
                     RefreshPanel()
                 End If
             End If

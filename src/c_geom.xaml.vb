@@ -21,9 +21,9 @@ Partial Public Class c_geom
         ' handled after that step keeps the state it had before this call.
         Try
 
-            ' If object is FirstLoad or a new object has been selected.
-
-            If Not FirstLoad Then m_geom.Name = cb_Geom.SelectedItem
+            ' Setting Name applies the layer's is_*_Applied overrides (set by the stat after its
+            ' stat_geom was built), so it also runs on the first load, with the stored name.
+            m_geom.Name = If(FirstLoad, m_geom.Name, cb_Geom.SelectedItem)
 
             'define visibility of images and labels
 

@@ -88,8 +88,6 @@ Partial Public Class prop_scale_colour_canva
         res.Add(New prop_scale_colour_canva.Itm("Nightlife", Windows.Media.ColorConverter.ConvertFromString("#00cffa"), Windows.Media.ColorConverter.ConvertFromString("#ff0038"), Windows.Media.ColorConverter.ConvertFromString("#ffce38"), Windows.Media.ColorConverter.ConvertFromString("#020509")))
         res.Add(New prop_scale_colour_canva.Itm("Coastal", Windows.Media.ColorConverter.ConvertFromString("#a5c3cf"), Windows.Media.ColorConverter.ConvertFromString("#f3d3b8"), Windows.Media.ColorConverter.ConvertFromString("#e59d5c"), Windows.Media.ColorConverter.ConvertFromString("#a99f3c")))
         res.Add(New prop_scale_colour_canva.Itm("Maritime brights", Windows.Media.ColorConverter.ConvertFromString("#257985"), Windows.Media.ColorConverter.ConvertFromString("#5ea8a7"), Windows.Media.ColorConverter.ConvertFromString("#ffffff"), Windows.Media.ColorConverter.ConvertFromString("#ff4447")))
-        ' This name appears again further down with different colours. Anything that finds a
-        ' palette by Name alone will return whichever of the two comes first in the sorted list.
         res.Add(New prop_scale_colour_canva.Itm("Vintage charm", Windows.Media.ColorConverter.ConvertFromString("#fcc875"), Windows.Media.ColorConverter.ConvertFromString("#baa896"), Windows.Media.ColorConverter.ConvertFromString("#e6ccb5"), Windows.Media.ColorConverter.ConvertFromString("#e38b75")))
         res.Add(New prop_scale_colour_canva.Itm("Understated and versatile", Windows.Media.ColorConverter.ConvertFromString("#335252"), Windows.Media.ColorConverter.ConvertFromString("#d4dde1"), Windows.Media.ColorConverter.ConvertFromString("#aa4b41"), Windows.Media.ColorConverter.ConvertFromString("#2d3033")))
         res.Add(New prop_scale_colour_canva.Itm("Artic sunrise", Windows.Media.ColorConverter.ConvertFromString("#ffccbb"), Windows.Media.ColorConverter.ConvertFromString("#6eb5c0"), Windows.Media.ColorConverter.ConvertFromString("#006c84"), Windows.Media.ColorConverter.ConvertFromString("#e2e8e4")))
@@ -120,10 +118,9 @@ Partial Public Class prop_scale_colour_canva
         res.Add(New prop_scale_colour_canva.Itm("Back to school", Windows.Media.ColorConverter.ConvertFromString("#81715e"), Windows.Media.ColorConverter.ConvertFromString("#faae3d"), Windows.Media.ColorConverter.ConvertFromString("#e38533"), Windows.Media.ColorConverter.ConvertFromString("#e4535e")))
         res.Add(New prop_scale_colour_canva.Itm("Bright and painterly", Windows.Media.ColorConverter.ConvertFromString("#061283"), Windows.Media.ColorConverter.ConvertFromString("#fd3c3c"), Windows.Media.ColorConverter.ConvertFromString("#ffb74c"), Windows.Media.ColorConverter.ConvertFromString("#138d90")))
         res.Add(New prop_scale_colour_canva.Itm("Urban living", Windows.Media.ColorConverter.ConvertFromString("#dddede"), Windows.Media.ColorConverter.ConvertFromString("#232122"), Windows.Media.ColorConverter.ConvertFromString("#a5c05b"), Windows.Media.ColorConverter.ConvertFromString("#7ba4a8")))
-        ' The name starts with a digit and contains an apostrophe. Its place in the returned list
-        ' comes from the culture-aware name comparison at the end, not from where it is added
-        ' here.
-        res.Add(New prop_scale_colour_canva.Itm("1950's kitchen", Windows.Media.ColorConverter.ConvertFromString("#b3dbc0"), Windows.Media.ColorConverter.ConvertFromString("#fe0000"), Windows.Media.ColorConverter.ConvertFromString("#fdf6f6"), Windows.Media.ColorConverter.ConvertFromString("#67baca")))
+        ' The name starts with a digit. Its place in the returned list comes from the
+        ' culture-aware name comparison at the end, not from where it is added here.
+        res.Add(New prop_scale_colour_canva.Itm("1950s kitchen", Windows.Media.ColorConverter.ConvertFromString("#b3dbc0"), Windows.Media.ColorConverter.ConvertFromString("#fe0000"), Windows.Media.ColorConverter.ConvertFromString("#fdf6f6"), Windows.Media.ColorConverter.ConvertFromString("#67baca")))
         res.Add(New prop_scale_colour_canva.Itm("Smoky purples", Windows.Media.ColorConverter.ConvertFromString("#a49592"), Windows.Media.ColorConverter.ConvertFromString("#727077"), Windows.Media.ColorConverter.ConvertFromString("#eed8c9"), Windows.Media.ColorConverter.ConvertFromString("#e99787")))
         res.Add(New prop_scale_colour_canva.Itm("Trendy and metropolitan", Windows.Media.ColorConverter.ConvertFromString("#488a99 "), Windows.Media.ColorConverter.ConvertFromString("#dbae58"), Windows.Media.ColorConverter.ConvertFromString("#fbe9e7"), Windows.Media.ColorConverter.ConvertFromString("#b4b4b4")))
         res.Add(New prop_scale_colour_canva.Itm("Fun and professional", Windows.Media.ColorConverter.ConvertFromString("#4abdac"), Windows.Media.ColorConverter.ConvertFromString("#fc4a1a"), Windows.Media.ColorConverter.ConvertFromString("#f7b733"), Windows.Media.ColorConverter.ConvertFromString("#dfdce3")))
@@ -134,7 +131,7 @@ Partial Public Class prop_scale_colour_canva
         res.Add(New prop_scale_colour_canva.Itm("Muted and minimal", Windows.Media.ColorConverter.ConvertFromString("#96858f"), Windows.Media.ColorConverter.ConvertFromString("#6d7993"), Windows.Media.ColorConverter.ConvertFromString("#9099a2"), Windows.Media.ColorConverter.ConvertFromString("#d5d5d5")))
         ' "#000000" is opaque black (A=255, R=G=B=0), not transparent. Only an eight-digit
         ' "#aarrggbb" string with a zero alpha would give a transparent colour.
-        res.Add(New prop_scale_colour_canva.Itm("Warm and Bold", Windows.Media.ColorConverter.ConvertFromString("#000000"), Windows.Media.ColorConverter.ConvertFromString("#062f4f"), Windows.Media.ColorConverter.ConvertFromString("#813772"), Windows.Media.ColorConverter.ConvertFromString("#b82601")))
+        res.Add(New prop_scale_colour_canva.Itm("Warm and bold", Windows.Media.ColorConverter.ConvertFromString("#000000"), Windows.Media.ColorConverter.ConvertFromString("#062f4f"), Windows.Media.ColorConverter.ConvertFromString("#813772"), Windows.Media.ColorConverter.ConvertFromString("#b82601")))
         res.Add(New prop_scale_colour_canva.Itm("Clean and highlighted", Windows.Media.ColorConverter.ConvertFromString("#caebf2"), Windows.Media.ColorConverter.ConvertFromString("#a9a9a9"), Windows.Media.ColorConverter.ConvertFromString("#ff3b3f"), Windows.Media.ColorConverter.ConvertFromString("#efefef")))
         res.Add(New prop_scale_colour_canva.Itm("Warm tones", Windows.Media.ColorConverter.ConvertFromString("#d7cec7"), Windows.Media.ColorConverter.ConvertFromString("#565656"), Windows.Media.ColorConverter.ConvertFromString("#76323f"), Windows.Media.ColorConverter.ConvertFromString("#c09f80")))
         res.Add(New prop_scale_colour_canva.Itm("Sharp and modern", Windows.Media.ColorConverter.ConvertFromString("#3cc47c"), Windows.Media.ColorConverter.ConvertFromString("#1e392a"), Windows.Media.ColorConverter.ConvertFromString("#e9c893"), Windows.Media.ColorConverter.ConvertFromString("#828081")))
@@ -162,10 +159,7 @@ Partial Public Class prop_scale_colour_canva
         res.Add(New prop_scale_colour_canva.Itm("Earthy and fresh", Windows.Media.ColorConverter.ConvertFromString("#945d60"), Windows.Media.ColorConverter.ConvertFromString("#626e60"), Windows.Media.ColorConverter.ConvertFromString("#af473c"), Windows.Media.ColorConverter.ConvertFromString("#3c3c3c")))
         res.Add(New prop_scale_colour_canva.Itm("High saturation and high energy", Windows.Media.ColorConverter.ConvertFromString("#fe65b7"), Windows.Media.ColorConverter.ConvertFromString("#e9c904"), Windows.Media.ColorConverter.ConvertFromString("#8fc33a"), Windows.Media.ColorConverter.ConvertFromString("#62edd6")))
         res.Add(New prop_scale_colour_canva.Itm("Warm and wonderful", Windows.Media.ColorConverter.ConvertFromString("#7cd8d5"), Windows.Media.ColorConverter.ConvertFromString("#f53240"), Windows.Media.ColorConverter.ConvertFromString("#f9be02"), Windows.Media.ColorConverter.ConvertFromString("#02c8a7")))
-        ' This is the second palette named "Vintage charm". OrderBy is a stable sort, so after
-        ' sorting it sits directly after the earlier "#fcc875" entry of the same name and never
-        ' before it.
-        res.Add(New prop_scale_colour_canva.Itm("Vintage charm", Windows.Media.ColorConverter.ConvertFromString("#cda34f"), Windows.Media.ColorConverter.ConvertFromString("#e9e7da"), Windows.Media.ColorConverter.ConvertFromString("#636b46"), Windows.Media.ColorConverter.ConvertFromString("#373f27")))
+        res.Add(New prop_scale_colour_canva.Itm("Vintage charm 2", Windows.Media.ColorConverter.ConvertFromString("#cda34f"), Windows.Media.ColorConverter.ConvertFromString("#e9e7da"), Windows.Media.ColorConverter.ConvertFromString("#636b46"), Windows.Media.ColorConverter.ConvertFromString("#373f27")))
         res.Add(New prop_scale_colour_canva.Itm("Cool jewel tones", Windows.Media.ColorConverter.ConvertFromString("#67aeca"), Windows.Media.ColorConverter.ConvertFromString("#675682"), Windows.Media.ColorConverter.ConvertFromString("#5f0f4e"), Windows.Media.ColorConverter.ConvertFromString("#e52a6f")))
         res.Add(New prop_scale_colour_canva.Itm("Stormy hues", Windows.Media.ColorConverter.ConvertFromString("#494e6b"), Windows.Media.ColorConverter.ConvertFromString("#98878f"), Windows.Media.ColorConverter.ConvertFromString("#985e6d"), Windows.Media.ColorConverter.ConvertFromString("#192231")))
         res.Add(New prop_scale_colour_canva.Itm("Clean and collegiate", Windows.Media.ColorConverter.ConvertFromString("#4abdac"), Windows.Media.ColorConverter.ConvertFromString("#99ced4"), Windows.Media.ColorConverter.ConvertFromString("#eeb6b7"), Windows.Media.ColorConverter.ConvertFromString("#6e7376")))
@@ -183,10 +177,9 @@ Partial Public Class prop_scale_colour_canva
 
         ' OrderBy uses the default string comparer, which compares using the current culture. The
         ' order users see can therefore vary between cultures, and case or punctuation differences
-        ' such as "Warm and Bold" versus other "Warm and ..." names are ranked by culture rules
-        ' rather than by character codes. Only the name is compared, so the four colours inside
-        ' each entry keep their original order. ToList makes a new list, which means the sorted
-        ' result is separate from res.
+        ' between names are ranked by culture rules rather than by character codes. Only the name
+        ' is compared, so the four colours inside each entry keep their original order. ToList
+        ' makes a new list, which means the sorted result is separate from res.
         Return res.OrderBy(Function(x) x.Name).ToList
     End Function
 

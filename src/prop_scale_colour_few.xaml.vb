@@ -12,11 +12,11 @@ Public Partial Class prop_scale_colour_few
             scale_prop.LoadGUI()
             ' Compared with the quotes included, so the stored value for medium is 8 characters,
             ' not 6. An unmatched value leaves the list with nothing selected.
-            If CurrentObject.palette = """medium""" Then
+            If CurrentObject.palette = """Medium""" Then
                 txt_palette.SelectedIndex = 0
-            ElseIf CurrentObject.palette = """dark""" Then
+            ElseIf CurrentObject.palette = """Dark""" Then
                 txt_palette.SelectedIndex = 1
-            ElseIf CurrentObject.palette = """light""" Then
+            ElseIf CurrentObject.palette = """Light""" Then
                 txt_palette.SelectedIndex = 2
             End If
             ' Cleared after SelectedIndex is set, so the selection made here is not echoed back
@@ -37,11 +37,11 @@ Public Partial Class prop_scale_colour_few
         If firstLoad = False Then
             ' Index -1, when nothing is selected, matches no branch and leaves palette unchanged.
             If txt_palette.SelectedIndex = 0 Then
-                CurrentObject.palette = """medium"""
+                CurrentObject.palette = """Medium"""
             ElseIf txt_palette.SelectedIndex = 1 Then
-                CurrentObject.palette = """dark"""
+                CurrentObject.palette = """Dark"""
             ElseIf txt_palette.SelectedIndex = 2 Then
-                CurrentObject.palette = """light"""
+                CurrentObject.palette = """Light"""
             End If
         End If
     End Sub

@@ -13,26 +13,27 @@ Public Class prop_scale_colour_tableau
             scale_prop.CurrentObject = CurrentObject
             scale_prop.LoadGUI()
             ' Indices 0 to 9 follow the ComboBoxItem order in the XAML, so adding or reordering
-            ' items means changing both chains. Values include literal double quotes.
-            If CurrentObject.palette = """tableau10""" Then
+            ' items means changing both chains. Values are the ggthemes 4 names of the classic
+            ' palettes the items list, with literal double quotes.
+            If CurrentObject.palette = """Classic 10""" Then
                 txt_palette.SelectedIndex = 0
-            ElseIf CurrentObject.palette = """tableau20""" Then
+            ElseIf CurrentObject.palette = """Classic 20""" Then
                 txt_palette.SelectedIndex = 1
-            ElseIf CurrentObject.palette = """tableau10medium""" Then
+            ElseIf CurrentObject.palette = """Classic 10 Medium""" Then
                 txt_palette.SelectedIndex = 2
-            ElseIf CurrentObject.palette = """tableau10light""" Then
+            ElseIf CurrentObject.palette = """Classic 10 Light""" Then
                 txt_palette.SelectedIndex = 3
-            ElseIf CurrentObject.palette = """colorblind10""" Then
+            ElseIf CurrentObject.palette = """Classic Color Blind""" Then
                 txt_palette.SelectedIndex = 4
-            ElseIf CurrentObject.palette = """trafficlight""" Then
+            ElseIf CurrentObject.palette = """Classic Traffic Light""" Then
                 txt_palette.SelectedIndex = 5
-            ElseIf CurrentObject.palette = """purplegray12""" Then
+            ElseIf CurrentObject.palette = """Classic Purple-Gray 12""" Then
                 txt_palette.SelectedIndex = 6
-            ElseIf CurrentObject.palette = """bluered12""" Then
+            ElseIf CurrentObject.palette = """Classic Blue-Red 12""" Then
                 txt_palette.SelectedIndex = 7
-            ElseIf CurrentObject.palette = """greenorange12""" Then
+            ElseIf CurrentObject.palette = """Classic Green-Orange 12""" Then
                 txt_palette.SelectedIndex = 8
-            ElseIf CurrentObject.palette = """cyclic""" Then
+            ElseIf CurrentObject.palette = """Classic Cyclic""" Then
                 txt_palette.SelectedIndex = 9
             End If
             ' Cleared after the selection is set, so SelectionChanged leaves palette untouched
@@ -53,25 +54,25 @@ Public Class prop_scale_colour_tableau
         ' leaves palette unchanged.
         If Me.firstLoad = False Then
             If Me.txt_palette.SelectedIndex = 0 Then
-                CurrentObject.palette = """tableau10"""
+                CurrentObject.palette = """Classic 10"""
             ElseIf Me.txt_palette.SelectedIndex = 1 Then
-                CurrentObject.palette = """tableau20"""
+                CurrentObject.palette = """Classic 20"""
             ElseIf Me.txt_palette.SelectedIndex = 2 Then
-                CurrentObject.palette = """tableau10medium"""
+                CurrentObject.palette = """Classic 10 Medium"""
             ElseIf Me.txt_palette.SelectedIndex = 3 Then
-                CurrentObject.palette = """tableau10light"""
+                CurrentObject.palette = """Classic 10 Light"""
             ElseIf Me.txt_palette.SelectedIndex = 4 Then
-                CurrentObject.palette = """colorblind10"""
+                CurrentObject.palette = """Classic Color Blind"""
             ElseIf Me.txt_palette.SelectedIndex = 5 Then
-                CurrentObject.palette = """trafficlight"""
+                CurrentObject.palette = """Classic Traffic Light"""
             ElseIf Me.txt_palette.SelectedIndex = 6 Then
-                CurrentObject.palette = """purplegray12"""
+                CurrentObject.palette = """Classic Purple-Gray 12"""
             ElseIf Me.txt_palette.SelectedIndex = 7 Then
-                CurrentObject.palette = """bluered12"""
+                CurrentObject.palette = """Classic Blue-Red 12"""
             ElseIf Me.txt_palette.SelectedIndex = 8 Then
-                CurrentObject.palette = """greenorange12"""
+                CurrentObject.palette = """Classic Green-Orange 12"""
             ElseIf Me.txt_palette.SelectedIndex = 9 Then
-                CurrentObject.palette = """cyclic"""
+                CurrentObject.palette = """Classic Cyclic"""
             End If
         End If
 

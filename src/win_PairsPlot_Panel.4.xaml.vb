@@ -138,6 +138,17 @@ Partial Public Class win_PairsPlot_Panel
 
     End Sub
 
+    ' The move and remove icons below lst_PlotObjects.
+    Private Sub img_MovePlotObjectUp_MouseDown(sender As Object, e As Input.MouseButtonEventArgs)
+        MovePlotObjectUp()
+    End Sub
+    Private Sub img_MovePlotObjectDown_MouseDown(sender As Object, e As Input.MouseButtonEventArgs)
+        MovePlotObjectDown()
+    End Sub
+    Private Sub img_DeletePlotObjects_MouseDown(sender As Object, e As Input.MouseButtonEventArgs)
+        DeletePlotObjects()
+    End Sub
+
     Private Sub Button_Click(sender As Object, e As RoutedEventArgs)
 
         Close()

@@ -114,6 +114,8 @@ Public Class win_ProjectExport
                     For a = 0 To My.Application.lst_DataSets.Count - 1
                         myEditor.InsertText(vbCrLf & "#>--" & My.Application.lst_DataSets(a).Name & "---" & vbCrLf & vbCrLf)
                         For i = 0 To My.Application.lst_DataSets(a).Objects.count - 1
+                            ' Disabled steps are left out, as in the dataset's own RCode.
+                            If My.Application.lst_DataSets(a).Objects(i).IsEnabled = False Then Continue For
                             Dim themykode As String = ""
                             themykode = My.Application.lst_DataSets(a).Objects(i).RCode
                             ' Any run of CR and LF becomes one CRLF, so blank lines inside the

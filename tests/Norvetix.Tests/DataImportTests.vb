@@ -132,32 +132,6 @@ Public Class DataImportTests
         Assert.Equal("32", rep(6))
     End Sub
 
-    ' Dataset made by hand: win_createdataset.btn_Apply_Click on a sheet with a header row and the
-    ' columns name (Text), price (Number, one cell empty) and sold (Date Time). The script below is
-    ' what its loops write for that sheet; the create step carries it.
-    <Fact>
-    Public Sub CreatedByHand()
-        Dim script As String = vbNewLine & "col_0<- c(""pen"",""ink"")" &
-            vbNewLine & "col_1<- as.numeric(c(""1.5"",NA))" &
-            vbNewLine & "col_2<- strptime(c(""2020-01-31 00:00:00"",""2021-06-01 12:30:00""), format=""%Y-%m-%d %H:%M:%S"")" &
-            vbNewLine & "di_hand<-data.frame( col_0, col_1, col_2, row.names = NULL, check.rows = FALSE, check.names = TRUE, fix.empty.names = TRUE,  stringsAsFactors =FALSE)" & vbNewLine &
-            "names(di_hand)[1] <- ""name""" & vbNewLine &
-            "names(di_hand)[2] <- ""price""" & vbNewLine &
-            "names(di_hand)[3] <- ""sold""" & vbNewLine
-        Dim ds As New DataProcClass.DataSet2("di_hand")
-        Dim createCommand As New DataProcClass.create(ds)
-        createCommand.dataset = script
-        ds.Objects.Add(createCommand)
-
-        R.RunOk(ds.RCode(True))
-        Dim rep As String() = R.Report(ds)
-        Assert.Equal("2", rep(6))
-        Assert.Equal("name|price|sold", rep(7))
-        Dim prw As String() = R.Preview(ds)
-        Assert.StartsWith("pen" & vbTab & "1.5" & vbTab & "2020-01-31", prw(1))
-        Assert.Equal("ink" & vbTab & "NA" & vbTab & "2021-06-01 12:30:00", prw(2))
-    End Sub
-
     ' Map and city datasets: win_Map_World.Button_Click_1 (Mode "state", regions picked) and
     ' MainWindow.rb_Map_World_Click for the us/world/canada city tags. map_data is ggplot2's, which the
     ' program's R session attaches at start (R.SessionStart).
@@ -188,16 +162,17 @@ Public Class DataImportTests
     End Sub
 
     ' Shapefile and raster imports: win_DataSetFromShapefile and win_DataSetFromRasterFile
-    ' Button_Click_1 with "Convert coordinates" unchecked (their default).
+    ' Button_Click_1, the shapefile with "Convert coordinate system" unticked (its window ticks it by
+    ' default), the raster with it ticked: the projected cells keep the file's values, NA included.
     <Fact>
     Public Sub ShapefileAndRasterImports()
         Dim dir As String = R.NewFolder()
         Dim shpPath As String = Path.Combine(dir, "fields.shp").Replace("\", "/")
         Dim tifPath As String = Path.Combine(dir, "grid.tif").Replace("\", "/")
-        ' Two squares (5 vertices each, the ring closed) and a 3 x 4 grid holding 1..12.
+        ' Two squares (5 vertices each, the ring closed) and a 3 x 4 grid holding 1..12, 6 missing.
         R.RunOk("sq <- function(x) sf::st_polygon(list(rbind(c(x,0), c(x+1,0), c(x+1,1), c(x,1), c(x,0))))" & vbLf &
                 "sf::st_write(sf::st_sf(crop=c(""corn"",""rye""), geometry=sf::st_sfc(sq(0), sq(2), crs=4326)), """ & shpPath & """, quiet=TRUE)" & vbLf &
-                "raster::writeRaster(raster::raster(nrows=3, ncols=4, xmn=0, xmx=4, ymn=0, ymx=3, vals=1:12), """ & tifPath & """)", dir)
+                "raster::writeRaster(raster::raster(nrows=3, ncols=4, xmn=0, xmx=4, ymn=0, ymx=3, vals=c(1:5,NA,7:12)), """ & tifPath & """)", dir)
 
         Dim shp As New DataProcClass.DataSet2("di_shp")
         Dim shpFile As New DataProcClass.shapefile(shp)
@@ -208,10 +183,10 @@ Public Class DataImportTests
         Dim rasterFile As New DataProcClass.raster_file(ras)
         ras.Objects.Add(rasterFile)
         rasterFile.FileName = """" & tifPath & """"
-        rasterFile.ConvertCoord = False
+        rasterFile.ConvertCoord = True
 
-        Dim res As RResult = R.RunOk(shp.RCode(True) & ras.RCode(True) & "cat(tapply(di_shp$crop, di_shp$group, unique), sum(di_ras$layer))" & vbLf)
-        Assert.EndsWith("corn rye 78", res.Output.TrimEnd())
+        Dim res As RResult = R.RunOk(shp.RCode(True) & ras.RCode(True) & "cat(tapply(di_shp$crop, di_shp$group, unique), di_ras$layer)" & vbLf)
+        Assert.EndsWith("corn rye 1 2 3 4 5 NA 7 8 9 10 11 12", res.Output.TrimEnd())
         Dim rep As String() = R.Report(shp)
         Assert.Equal("10", rep(6))
         Assert.Equal("long|lat|group|order|crop", rep(7))

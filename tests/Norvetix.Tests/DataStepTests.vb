@@ -59,13 +59,13 @@ Public Class DataStepTests
 
     ' dplyr verbs: rows (filter, arrange, slice, head and tail with an empty n, top_n, distinct),
     ' columns and groups (mutate, rename, select, group_by, transmute, ungroup, summarize_at),
-    ' sampling and summarize.
+    ' sampling and summarize; arrange numbers ticked columns from 0, as its panel does.
     <Fact>
     Public Sub DplyrVerbs()
         Dim a As P.DataSet2 = Src("dv_rows", Six)
         Add(a, New P.data_filter(a) With {.conds = "x > 1"},
             New P.data_arrange(a) With {.cols = New List(Of P.CheckedColumn) From {
-                New P.CheckedColumn("x", "") With {.Checked = True, .ArrangeID = 1, .Desc = True}}},
+                New P.CheckedColumn("x", "") With {.Checked = True, .ArrangeID = 0, .Desc = True}}},
             New P.data_slice(a) With {.slice = "2:5"},
             New P.data_head(a) With {.n = ""}, New P.data_tail(a) With {.n = ""},
             New P.data_top_n(a) With {.n = "3", .wt = "x"},
@@ -81,7 +81,10 @@ Public Class DataStepTests
         Dim s As P.DataSet2 = Src("dv_samp", Six)
         Add(s, New P.data_sample_n(s) With {.size = "4"}, New P.data_sample_frac(s) With {.size = "0.5"},
             New P.data_summarize(s) With {.ColumnName = "n", .AggregateFunction = "length", .Column = "x"})
-        R.RunOk(a.RCode(True) & b.RCode(True) & s.RCode(True))
+        Dim o As P.DataSet2 = Src("dv_arr", Six)
+        Add(o, New P.data_arrange(o) With {.cols = New List(Of P.CheckedColumn) From {New P.CheckedColumn("g", "") With {.Checked = True, .ArrangeID = 0},
+                New P.CheckedColumn("x", "") With {.Checked = True, .ArrangeID = 1, .Desc = True}}})
+        R.RunOk(a.RCode(True) & b.RCode(True) & s.RCode(True) & o.RCode(True))
 
         ' x 2..6, then 6..2, then 5..2; head and tail keep all 4; the top 3 by x are 5,4,3 (c,b,b).
         Assert.Equal({"3 6 g|x|y", "3 5 g|x|y", "3 5 g|x|y", "3 4 g|x|y", "3 4 g|x|y", "3 4 g|x|y", "3 3 g|x|y", "1 2 g"}, Steps(a))
@@ -91,6 +94,8 @@ Public Class DataStepTests
         Assert.Equal("48", Prw(b)("m"))
         Assert.Equal({"3 6 g|x|y", "3 4 g|x|y", "3 2 g|x|y", "1 1 n"}, Steps(s))
         Assert.Equal("2", Prw(s)("n"))
+        ' By g, then by x descending within each g.
+        Assert.Equal("2|1|4|3|6|5", Prw(o)("x"))
     End Sub
 
     ' Joins on two id pairs, bind_cols and bind_rows; intersect, union, union_all and setdiff both
@@ -236,7 +241,8 @@ Public Class DataStepTests
     End Sub
 
     ' Dates: each step writes a new column, read from the preview; the first steps are date_add
-    ' (a period of months) and date_update (lubridate's update methods).
+    ' (a period of months) and date_update (lubridate's update methods). date_parse also runs at
+    ' its defaults the formats whose functions lack some of its arguments (yq, hms, hm, ms).
     <Fact>
     Public Sub Dates()
         Const Days As String = "data.frame(s=c(""15/03/2021"",""10/01/2020""), d0=as.Date(c(""2021-03-15"",""2020-01-10"")), stringsAsFactors=FALSE)"
@@ -251,8 +257,12 @@ Public Class DataStepTests
             New P.date_ceiling(d) With {.col = "dt", .colNAme = "ce", .unit = """month"""},
             New P.date_rollback(d) With {.col = "dt", .colNAme = "rb"},
             New P.date_set_timezone(d) With {.col = "mk", .colNAme = "tk", .tzone = """Asia/Tokyo"""})
-        R.RunOk(d.RCode(True))
+        Dim f As P.DataSet2 = Src("dt_f", "data.frame(q=c(""2021.1"",""2020.4""), t=c(""12:30:15"",""1:02:03""), h=c(""12:30"",""1:02""), stringsAsFactors=FALSE)")
+        Add(f, New P.date_parse(f) With {.col = "q", .colNAme = "yq", .format = "yq"}, New P.date_parse(f) With {.col = "t", .colNAme = "hms", .format = "hms"},
+            New P.date_parse(f) With {.col = "h", .colNAme = "hm", .format = "hm"}, New P.date_parse(f) With {.col = "h", .colNAme = "ms", .format = "ms"})
+        R.RunOk(d.RCode(True) & f.RCode(True))
 
+        Expect(Prw(f), "yq=2021-01-01|2020-10-01", "hms=12H 30M 15S|1H 2M 3S", "hm=12H 30M 0S|1H 2M 0S", "ms=12M 30S|1M 2S")
         Expect(Prw(d), "ad=2021-04-17|2020-02-12", "up=2000-03-15|2000-01-10", "dt=2021-03-15|2020-01-10", "yr=2021|2020",
                "mk=2020-02-29 12:00:00|2020-02-29 12:00:00", "rd=2021-03-01|2020-01-01", "fl=2021-01-01|2020-01-01",
                "ce=2021-04-01|2020-02-01", "rb=2021-02-28|2019-12-31", "tk=2020-02-29 21:00:00|2020-02-29 21:00:00")

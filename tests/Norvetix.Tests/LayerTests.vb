@@ -18,8 +18,7 @@ Public Class LayerTests
     ' What a user sets on a layer before it can draw: the aesthetics ggplot2 requires that the
     ' defaults leave empty (a member of the layer, else of its aes or m_geom, as R text; a
     ' g_isAES_ flag ticks "mapped"), plot.<member> for the plot-level mapping (x and y are set
-    ' for every layer), and needs= an R package the layer calls beyond its own (when it is not
-    ' installed, the layer is parsed only).
+    ' for every layer), and needs= an R package the layer calls beyond its own.
     Private Shared ReadOnly Setup As New Dictionary(Of String, String) From {
         {"geom_bar", "plot.y="}, {"geom_histogram", "plot.y="}, {"geom_freqpoly", "plot.y="},
         {"geom_density", "plot.y="}, {"geom_dotplot", "plot.y="},
@@ -50,6 +49,11 @@ Public Class LayerTests
         {"geom_voronoi_tile", "needs=deldir"}, {"geom_delaunay_tile", "needs=deldir"},
         {"stat_delvor_summary", "needs=deldir"}, {"geom_mark_hull", "needs=concaveman"}}
 
+    ' The R packages the layers call that Debian does not carry (README); a layer that needs one
+    ' of them is parsed only. Any other missing package fails the layer.
+    Private Shared ReadOnly NotInDebian As String() = {"ggalt", "ggfittext", "treemapify", "ggmosaic", "ggpmisc",
+        "qqplotr", "ggTimeSeries", "emojifont", "ggsn", "geofacet", "ggmap", "concaveman"}
+
     ''' <summary>Sets a member of the layer, else of its aes (geoms) or m_geom (stats), to the value.</summary>
     Private Shared Sub SetMember(layer As Object, name As String, value As String)
         Dim aesObj As Object = Nothing
@@ -70,8 +74,7 @@ Public Class LayerTests
     ' MainWindow.xaml, each created as its Case in Functions.3.vb creates it (with the plot when
     ' the Case passes it), parent set, added to the plot. Each plot's code is wrapped as
     ' cPlotDocument.RenderPlot wraps it (png, print, dev.off). Layers of packages not in Debian
-    ' (ggalt, ggfittext, treemapify, ggmosaic, ggpmisc, qqplotr, ggTimeSeries, emojifont) and
-    ' those needing an absent package are parsed by R only.
+    ' (NotInDebian) are parsed by R only.
     <Fact>
     Public Sub EveryRibbonLayerDrawsAtItsDefaults()
         Dim src As String = R.SrcDir()
@@ -97,6 +100,8 @@ Public Class LayerTests
                 Dim layer As Object = If(m.Groups(3).Success, Activator.CreateInstance(t, plot), Activator.CreateInstance(t))
                 plot.Objects.Add(layer)
                 layer.parent = plot
+                ' MainWindow's free-edition strip drops layers by Text, so it begins as the key does.
+                If Not CStr(layer.Text).StartsWith(key.Substring(0, 5)) Then failures.Add(key & ": Text " & layer.Text)
                 If Setup.ContainsKey(key) Then
                     For Each s As String In Setup(key).Split(";"c)
                         Dim name As String = s.Split("="c)(0).Trim(), value As String = s.Substring(s.IndexOf("="c) + 1).Trim()
@@ -118,16 +123,20 @@ Public Class LayerTests
         Next
 
         ' One R run for all layers: each file is parsed; when its packages (pkg:: and needs) are
-        ' installed it runs. A stat that fails or an argument ggplot2 ignores (it only warns) fails.
+        ' installed it runs, and it is only parsed when the missing ones are all NotInDebian. A
+        ' stat that fails or an argument ggplot2 ignores (it only warns) fails.
         Dim res As RResult = R.Run(
             Data &
             "needs <- list(" & needs.TrimEnd(","c, " "c) & ")" & vbLf &
+            "absent <- c(" & String.Join(", ", NotInDebian.Select(Function(pkg) """" & pkg & """")) & ")" & vbLf &
             "for (f in list.files(""layers"", full.names=TRUE)) {" & vbLf &
             "  key <- sub(""\\.R$"", """", basename(f))" & vbLf &
             "  msg <- tryCatch({" & vbLf &
             "    ex <- parse(file=f)" & vbLf &
             "    pk <- c(unique(regmatches(readLines(f), regexpr(""[A-Za-z0-9.]+(?=::)"", readLines(f), perl=TRUE))), needs[[key]])" & vbLf &
-            "    if (!all(sapply(pk, requireNamespace, quietly=TRUE))) ""parsed"" else withCallingHandlers({" & vbLf &
+            "    miss <- pk[!sapply(pk, requireNamespace, quietly=TRUE)]" & vbLf &
+            "    if (!all(miss %in% absent)) stop(""package missing: "", paste(setdiff(miss, absent), collapse="", ""))" & vbLf &
+            "    if (length(miss)) ""parsed"" else withCallingHandlers({" & vbLf &
             "      for (e in ex) eval(e, globalenv()); ""drawn""" & vbLf &
             "    }, warning=function(w) if (grepl(""Computation failed|Ignoring unknown"", conditionMessage(w))) stop(conditionMessage(w)))" & vbLf &
             "  }, error=function(e) { while (dev.cur() > 1) dev.off(); paste(""ERROR"", gsub(""\\s+"", "" "", conditionMessage(e))) })" & vbLf &
@@ -153,9 +162,9 @@ Public Class LayerTests
         Assert.True(keys.Count > 100 AndAlso drawn > 60, keys.Count & " keys, " & drawn & " drawn")
     End Sub
 
-    ' Layer settings the defaults above never write (issue 11: a stat's weight and height,
-    ' stat_smooth's na.rm; issue 7: geom_aes.SetAESVisibility gives a geom frame/text/ids only on
-    ' an interactive plot, which plotly then reads). R reads back what each setting did.
+    ' Layer settings the defaults above never write: a stat's weight and height, stat_smooth's
+    ' na.rm, and a geom's frame/text/ids, which geom_aes.SetAESVisibility writes only on an
+    ' interactive plot, where plotly reads them. R reads back what each setting did.
     <Fact>
     Public Sub LayerSettingsReachR()
         Dim plot As New DataClass.Plot("lt_set")

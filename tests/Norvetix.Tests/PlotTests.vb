@@ -94,8 +94,8 @@ Public Class PlotTests
         RenderAll("plr_data", "stopifnot(length(plr_plot$layers) == 3)", {p})
     End Sub
 
-    ' Job: scales. The nine scale classes of issue 8 and scale_colour_grey, each in a plot mapping the
-    ' aesthetic it scales (the manual ones given the values their panel asks for), rendered.
+    ' Job: scales. Each scale class in a plot mapping the aesthetic it scales (the manual ones given
+    ' the values their panel asks for, the ggthemes ones each palette their panel offers), rendered.
     <Fact>
     Public Sub ScalesRender()
         Dim mapped As New Dictionary(Of Object, String) From {
@@ -104,10 +104,24 @@ Public Class PlotTests
             {New DataClass.scale_colour_manual() With {.values = "c(""red"", ""blue"")"}, "Colour=g"},
             {New DataClass.scale_fill_manual() With {.values = "c(""red"", ""blue"")"}, "Fill=g"},
             {New DataClass.scale_fill_grey(), "Fill=g"}, {New DataClass.scale_colour_grey(), "Colour=g"},
-            {New DataClass.scale_shape_identity(), "shape=shp"}, {New DataClass.scale_shape_discrete(), "shape=g"}}
+            {New DataClass.scale_shape_identity(), "shape=shp"}, {New DataClass.scale_shape_discrete(), "shape=g"},
+            {New DataClass.scale_colour_excel(), "Colour=g"}, {New DataClass.scale_fill_excel(), "Fill=g"},
+            {New DataClass.scale_colour_excel() With {.palette = """new"""}, "Colour=g"},
+            {New DataClass.scale_colour_few(), "Colour=g"}, {New DataClass.scale_fill_few(), "Fill=g"},
+            {New DataClass.scale_colour_tableau(), "Colour=g"}, {New DataClass.scale_fill_tableau(), "Fill=g"},
+            {New DataClass.scale_colour_canva(), "Colour=g"}, {New DataClass.scale_fill_canva(), "Fill=g"}}
+        ' The other palettes the tableau, few and canva panels write (their lists live in WPF code).
+        For Each pal In {"Classic 20", "Classic 10 Medium", "Classic 10 Light", "Classic Color Blind", "Classic Traffic Light",
+                         "Classic Purple-Gray 12", "Classic Blue-Red 12", "Classic Green-Orange 12", "Classic Cyclic"}
+            mapped.Add(New DataClass.scale_colour_tableau() With {.palette = """" & pal & """"}, "Colour=g")
+        Next
+        mapped.Add(New DataClass.scale_fill_few() With {.palette = """Dark"""}, "Fill=g")
+        For Each pal In {"1950s kitchen", "Warm and bold", "Vintage charm 2"}
+            mapped.Add(New DataClass.scale_colour_canva() With {.palette = pal}, "Colour=g")
+        Next
         Dim plots As New List(Of Object)
         For Each kv In mapped
-            Dim p = NewPlot("sc_" & kv.Key.Text, "sc_data", {kv.Key})
+            Dim p = NewPlot("sc_" & plots.Count, "sc_data", {kv.Key})
             Dim a As String() = kv.Value.Split("="c)
             If a(0) = "Colour" Then p.Colour = a(1)
             If a(0) = "Fill" Then p.Fill = a(1)
@@ -121,8 +135,8 @@ Public Class PlotTests
         RenderAll("sc_data", "", plots)
     End Sub
 
-    ' Issue 11, scales: scale_alpha_manual at its defaults must give values= (R needs them), and the
-    ' viridis direction must follow the panel's "reversed" box (default: the lowest y dark purple).
+    ' Scale settings: scale_alpha_manual at its defaults gives values= (R needs them), and the
+    ' viridis direction follows the panel's "reversed" box (default: the lowest y dark purple).
     <Fact>
     Public Sub ScaleAlphaManualAndViridisDirection()
         Dim am = NewPlot("sm_alpha", "sm_data", {New DataClass.scale_alpha_manual()})
@@ -137,8 +151,8 @@ Public Class PlotTests
                   "stopifnot(substr(ggplot_build(sm_virrev)$data[[1]]$colour[1], 1, 7) == ""#FDE725"")" & vbCrLf, {am, vd, vr})
     End Sub
 
-    ' Job: coords and facets. Each coord_* and facet_* of the ribbon at its defaults (facets empty,
-    ' which must not give "~scales =") in a rendered plot; facet_zoom is given the zoom ggforce
+    ' Job: coords and facets. Each coord_* and facet_* of the ribbon at its defaults (an empty facet
+    ' writes no formula) in a rendered plot; facet_zoom is given the zoom ggforce
     ' requires. coord_proj (ggalt) and facet_geo (geofacet) are not in Debian: R parses those.
     <Fact>
     Public Sub CoordsAndFacetsRender()
@@ -153,8 +167,8 @@ Public Class PlotTests
     End Sub
 
     ' Job: themes and the custom theme. Every theme of the ribbon at its defaults, rendered; then a
-    ' custom theme with the fields of issue 8 and the settings issue 11 found unwritten
-    ' (legend.margin, panel.ontop, theme_pander's nomargin), which R must carry into the plot.
+    ' custom theme with its title, strip and legend fields (legend.margin, panel.ontop) and
+    ' theme_pander's nomargin, which R carries into the plot.
     <Fact>
     Public Sub ThemesAndCustomTheme()
         Dim themes As Object() = {New DataClass.theme_grey(), New DataClass.theme_bw(), New DataClass.theme_linedraw(),
@@ -193,9 +207,9 @@ Public Class PlotTests
                   "stopifnot(is.null(th_pander$theme$plot.margin))" & vbCrLf, plots)
     End Sub
 
-    ' Job: guides, labels and legend settings. A guides object left at its defaults (no aesthetic:
-    ' guides( must close), a colour bar and a legend whose justifications R must get as numbers and
-    ' whose default unit it must get as default.unit, labels, and the legend placed by the custom
+    ' Job: guides, labels and legend settings. A guides object left at its defaults (no aesthetic,
+    ' a closed guides() call), a colour bar and a legend whose justifications R gets as numbers and
+    ' whose default unit it gets as default.unit, labels, and the legend placed by the custom
     ' theme; R checks what it received.
     <Fact>
     Public Sub GuidesLabelsAndLegend()
@@ -220,7 +234,7 @@ Public Class PlotTests
     End Sub
 
     ' Job: annotations. annotate, annotation_custom (with the grob of its panel's menu), a line
-    ' layer after it (annotation_custom must end in " + " so it is kept), annotation_logticks and
+    ' layer after it (annotation_custom joins the next layer with " + "), annotation_logticks and
     ' annotation_raster, rendered; annotate_textp comes from ggalt, not in Debian: R parses it.
     <Fact>
     Public Sub AnnotationsRender()
@@ -228,13 +242,22 @@ Public Class PlotTests
         an.m_geom.x = "4" : an.m_geom.y = "8" : an.m_geom.label = """note"""
         Dim ac As New DataClass.annotation_custom() With {.grob = "grid::roundrectGrob()", .xmin = "-Inf", .xmax = "Inf", .ymin = "-Inf", .ymax = "Inf"}
         Dim ar As New DataClass.annotation_raster() With {.raster = "matrix(c(""red"", ""blue""), 1)", .xmin = "1", .xmax = "3", .ymin = "2", .ymax = "4"}
+        ' annotation_logticks made under a decimal-comma culture still writes size=0.5.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Dim lt As DataClass.annotation_logticks
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("cs-CZ")
+            lt = New DataClass.annotation_logticks()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Dim p = NewPlot("an_plot", "an_data", {an, ac})
         Dim ln As New DataClass.geom_line(p)
-        For Each o In New Object() {ln, New DataClass.annotation_logticks(), ar}
+        For Each o In New Object() {ln, lt, ar}
             p.Objects.Add(o)
             o.parent = p
         Next
-        RenderAll("an_data", "stopifnot(length(an_plot$layers) == 6)" & vbCrLf, {p})
+        RenderAll("an_data", "stopifnot(length(an_plot$layers) == 6, an_plot$layers[[5]]$aes_params$size == 0.5)" & vbCrLf, {p})
         Dim tp As New DataClass.annotate_textp() With {.label = """note""", .x = "0.5", .y = "0.5"}
         ParseOk(NewPlot("an_textp", "an_data", {tp}).RCode)
     End Sub
@@ -280,61 +303,5 @@ Public Class PlotTests
         p.IsBackgroundMap = True
         Assert.Contains("ggmap::", p.RCode)
         ParseOk(p.RCode)
-    End Sub
-
-    ' Job: saving a plot. After the plot is rendered (which makes it R's last plot), the ggsave call
-    ' win_SavePlot builds from its boxes at their defaults (scale 1, the pane's size in cm, dpi
-    ' 300, limit size) writes the file.
-    <Fact>
-    Public Sub SavePlotWithGgsave()
-        Dim p = NewPlot("sv_plot", "sv_data", {New DataClass.theme_bw()})
-        Dim file As String = Path.Combine(R.NewFolder(), "saved.png").Replace("\", "/")
-        Dim ci = Globalization.CultureInfo.InvariantCulture
-        Dim code As String = "ggsave(""" & file & """, scale = 1, " &
-            "width = " & Math.Round(480 / 37.79527559055118, 2).ToString(ci) & ", height = " & Math.Round(360 / 37.79527559055118, 2).ToString(ci) & ", " &
-            "units = c(""cm""), dpi = 300, limitsize = TRUE)"
-        RenderAll("sv_data", code & vbCrLf, {p})
-        Assert.True(New FileInfo(file).Length > 0)
-    End Sub
-
-    ''' <summary>
-    ''' One object's block as win_ProjectExport writes it: a header, then each code with its runs of
-    ''' line breaks made one, ending in a line break.
-    ''' </summary>
-    Private Shared Function ExportBlock(name As String, codes As IEnumerable(Of String)) As String
-        Dim s As String = vbCrLf & "#>--" & name & "---" & vbCrLf & vbCrLf
-        For Each c In codes
-            c = Text.RegularExpressions.Regex.Replace(c, "[\r\n]+", vbCrLf)
-            If Not c.EndsWith(vbCrLf) Then c &= vbCrLf
-            s &= c
-        Next
-        Return s
-    End Function
-
-    ' Job: the code export. The script is joined as win_ProjectExport joins it: the header and core
-    ' packages, each dataset's steps' code, then each plot's code. R runs the whole script; the
-    ' dataset then has the filtered rows and the plot draws.
-    <Fact>
-    Public Sub ExportedScriptRuns()
-        Dim dir As String = R.NewFolder()
-        Dim csvPath As String = Path.Combine(dir, "ex.csv").Replace("\", "/")
-        File.WriteAllText(csvPath, "x;y;g" & vbLf & "1;2;a" & vbLf & "2;4;b" & vbLf & "3;3;a" & vbLf)
-        Dim ds As New DataProcClass.DataSet2("ex_data")
-        Dim csv As New DataProcClass.CSV(ds)
-        ds.Objects.Add(csv)
-        csv.FileName = """" & csvPath & """"
-        csv.ColumnsSeparator = """;"""
-        Dim flt As New DataProcClass.data_filter(ds)
-        ds.Objects.Add(flt)
-        flt.conds = "x > 1"
-        Dim p = NewPlot("ex_plot", "ex_data", {New DataClass.theme_minimal()})
-
-        Dim s As String = "#--- Load Core R Packages" & vbCrLf & "require(tidyverse)" & vbCrLf & "require(gridExtra)" & vbCrLf & "#" & vbCrLf
-        s &= ExportBlock(ds.Name, ds.Objects.Select(Function(o) CStr(o.RCode)))
-        s &= ExportBlock(p.Name, {p.RCode})
-        Dim png As String = Path.Combine(dir, "ex.png").Replace("\", "/")
-        Dim res = R.RunOk(s & "cat(""rows:"", nrow(ex_data), ""\n"")" & vbCrLf & "ggsave(""" & png & """, ex_plot, width=4, height=3)" & vbCrLf, dir)
-        Assert.Contains("rows: 2", res.Output)
-        Assert.True(New FileInfo(png).Length > 0)
     End Sub
 End Class

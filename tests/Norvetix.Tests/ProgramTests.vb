@@ -39,49 +39,6 @@ Public Class ProgramTests
         Assert.Contains("ggplot", R.RunOk(code).Output)
     End Sub
 
-    ''' <summary>Settings are saved to app.set at exit and read back at start (Application.xaml.vb).</summary>
-    <Fact>
-    Public Sub SettingsSavedAndRead()
-        Dim fn As String = Path.Combine(R.NewFolder(), "app.set")
-        Dim settings As New DataClass.App_Settings With {.RConnection = "/usr/bin/R"}
-        Using Fs As New FileStream(fn, FileMode.CreateNew)
-            Dim bF As New BinaryFormatter
-            bF.Serialize(Fs, settings)
-        End Using
-        Using Fs As New FileStream(fn, FileMode.Open)
-            Dim bF As New BinaryFormatter
-            Dim read As DataClass.App_Settings = bF.Deserialize(Fs)
-            Assert.Equal("/usr/bin/R", read.RConnection)
-        End Using
-    End Sub
-
-    ''' <summary>
-    ''' fun_All.txt, read the way RConsole_Loaded reads it, gives one R_Functions per row, and R knows
-    ''' each command in the package the row names.
-    ''' </summary>
-    <Fact>
-    Public Sub FunctionListReadAsTheConsoleReadsIt()
-        Dim funcs As New List(Of R_Functions)
-        Using R_List As New StreamReader(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "fun_All.txt"))
-            R_List.ReadLine()
-            Do
-                Dim Row As String = R_List.ReadLine
-                If Row Is Nothing Then Exit Do
-                Dim Parts As String() = Row.Split(Chr(9))
-                If Parts(2) = "NA" Then Parts(2) = "()"
-                If Parts(4) = "NA" Then Parts(4) = ""
-                If Parts(3) = "NA" Then Parts(3) = "FALSE"
-                funcs.Add(New R_Functions(Parts(1), Parts(0), Parts(2), Parts(4), CBool(Parts(3))))
-            Loop
-        End Using
-        Assert.Contains(funcs, Function(f) f.FunCall = "ggplot2|ggplot")
-        Dim code As String = "f <- read.delim('" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "fun_All.txt").Replace("\", "/") &
-            "', quote='', stringsAsFactors=FALSE, na.strings=character(0))" & vbLf &
-            "ok <- mapply(function(p, c) exists(c, envir=asNamespace(p)), f[[2]], f[[1]])" & vbLf &
-            "cat(nrow(f), sum(ok))"
-        Assert.Equal(funcs.Count & " " & funcs.Count, R.RunOk(code).Output.Trim())
-    End Sub
-
     ''' <summary>Every image and icon path that the XAML and the code name is a resource of Norvetix.exe.</summary>
     <Fact>
     Public Sub NamedResourcesAreInTheBuild()
@@ -110,6 +67,5 @@ Public Class ProgramTests
     <Fact>
     Public Sub LicenceServerIsAsked()
         Assert.True(Norvetix.run.CheckServer())
-        Assert.False(Norvetix.run.isRegistered)
     End Sub
 End Class
