@@ -1417,16 +1417,13 @@ Partial Public Class DataClass
         Private m_aes As geom_aes
         Private m_position As New ggPosition("identity")
         Private m_stat As String = "identity"
-        ''' <summary>
-        ''' Like min_size in the text layers, a numeric literal is assigned to a String field here.
-        ''' </summary>
-        Private m_expand As String = 0.05
-        Private m_s_shape As String = 0.5
+        Private m_expand As String = "0.05"
+        Private m_s_shape As String = "0.5"
         ''' <summary>
         ''' This is the only encircle setting held as a Boolean; the other tuning values are text.
         ''' </summary>
         Private m_s_open As Boolean = false
-        Private m_spread As String = 0.1
+        Private m_spread As String = "0.1"
         Private m_na_rm As Boolean = False
         Private m_show_legend As String = ""
         Private m_inherit_aes As Boolean = True

@@ -1013,10 +1013,9 @@ Partial Public Class DataClass
             End Property
 
             ''' <summary>
-            ''' Held as text so it can be pasted into R. The Double default is converted to text by
-            ''' Visual Basic's implicit conversion when the object is created.
+            ''' Held as text so it can be pasted into R.
             ''' </summary>
-            Private m_spline_shape As String = -0.25
+            Private m_spline_shape As String = "-0.25"
             Public Property spline_shape() As String
                 Get
                     Return m_spline_shape

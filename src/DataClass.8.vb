@@ -1127,7 +1127,7 @@ Partial Public Class DataClass
                 m_segment_colour = value
             End Set
         End Property
-        Private m_segment_size As String = 0.5
+        Private m_segment_size As String = "0.5"
         Public Property segment_size As String
             Get
                 Return m_segment_size

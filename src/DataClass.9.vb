@@ -35,7 +35,7 @@ Partial Public Class DataClass
         '  Size of label border, in mm.
         Private m_segment_colour As String = ""
         '  Colour of label bounding box background. Defaults to white.
-        Private m_segment_size As String = 0.5
+        Private m_segment_size As String = "0.5"
         '  Size of label border, in mm.
         Private m_segment_alpha As String = ""
         '  Alpha of label border, in mm.
