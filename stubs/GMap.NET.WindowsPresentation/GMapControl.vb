@@ -1,8 +1,7 @@
 ' Stand-in for GMap.NET's WPF map control. A map control needs a tile server, which can't be had here,
-' so this control draws no tiles: it keeps the view's state (centre, zoom), draws a plain background with
-' a latitude/longitude grid and the centre coordinates, pans with the drag button, zooms with the wheel,
-' and converts local points to latitude/longitude with the Web-Mercator formulas (256-pixel tiles).
-Imports System.Globalization
+' so this control draws no tiles: it keeps the view's state (centre, zoom), draws a plain background
+' (which also takes the mouse), pans with the drag button, zooms with the wheel, and converts
+' local points to latitude/longitude with the Web-Mercator formulas (256-pixel tiles).
 Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Input
@@ -118,30 +117,9 @@ Namespace GMap.NET.WindowsPresentation
             e.Handled = True
         End Sub
 
-        ''' <summary>Draws the background, a grid of meridians and parallels, a cross at the centre and its coordinates.</summary>
+        ''' <summary>Draws the plain background.</summary>
         Protected Overrides Sub OnRender(dc As DrawingContext)
-            Dim w = ActualWidth, h = ActualHeight
-            dc.DrawRectangle(Background, Nothing, New Rect(0, 0, w, h))
-            Dim pen As New Pen(Brushes.LightSlateGray, 0.5)
-            Dim c = ToPixel(m_Position)
-            Dim left = c.X - w / 2, top = c.Y - h / 2
-            ' A grid step of 360 / 2^(whole zoom + 1) degrees keeps the lines 128 to 256 pixels apart.
-            Dim stepDeg = 360 / Math.Pow(2, Math.Floor(m_Zoom) + 1)
-            Dim nw = ToLatLng(New Point(left, top)), se = ToLatLng(New Point(left + w, top + h))
-            For lng = Math.Floor(nw.Lng / stepDeg) * stepDeg To se.Lng Step stepDeg
-                Dim x = ToPixel(New PointLatLng(0, lng)).X - left
-                dc.DrawLine(pen, New Point(x, 0), New Point(x, h))
-            Next
-            For lat = Math.Ceiling(Math.Max(se.Lat, -MaxLat) / stepDeg) * stepDeg To Math.Min(nw.Lat, MaxLat) Step stepDeg
-                Dim y = ToPixel(New PointLatLng(lat, 0)).Y - top
-                dc.DrawLine(pen, New Point(0, y), New Point(w, y))
-            Next
-            Dim cross As New Pen(Brushes.DarkRed, 1)
-            dc.DrawLine(cross, New Point(w / 2 - 8, h / 2), New Point(w / 2 + 8, h / 2))
-            dc.DrawLine(cross, New Point(w / 2, h / 2 - 8), New Point(w / 2, h / 2 + 8))
-            Dim text = String.Format(CultureInfo.CurrentCulture, "{0:0.000000}, {1:0.000000}  (zoom {2})", m_Position.Lat, m_Position.Lng, m_Zoom)
-            Dim ft As New FormattedText(text, CultureInfo.CurrentCulture, FlowDirection.LeftToRight, New Typeface("Segoe UI"), 12, Brushes.Black, VisualTreeHelper.GetDpi(Me).PixelsPerDip)
-            dc.DrawText(ft, New Point(w / 2 + 6, h / 2 + 6))
+            dc.DrawRectangle(Background, Nothing, New Rect(0, 0, ActualWidth, ActualHeight))
         End Sub
     End Class
 End Namespace

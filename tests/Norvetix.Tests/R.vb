@@ -1,6 +1,10 @@
 ' Runs the R code that the program writes in a real R (Rscript from Debian's packages).
 Imports System.IO
 
+' One test at a time: Debian's mono (6.8) can crash when several test threads compile tests that
+' load the program's types at the same moment.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class RResult
     Public ExitCode As Integer
     Public Output As String
