@@ -36,7 +36,6 @@ Namespace GMap.NET.WindowsPresentation
 
         Public Sub New()
             Background = New SolidColorBrush(Color.FromRgb(&HE8, &HEE, &HF2))
-            ClipToBounds = True
             Focusable = True
         End Sub
 
@@ -48,7 +47,6 @@ Namespace GMap.NET.WindowsPresentation
                 value = Math.Max(MinZoom, Math.Min(MaxZoom, value))
                 If value = m_Zoom Then Return
                 m_Zoom = value
-                InvalidateVisual()
                 RaiseEvent OnMapZoomChanged()
             End Set
         End Property
@@ -61,7 +59,6 @@ Namespace GMap.NET.WindowsPresentation
                 value = New PointLatLng(Math.Max(-MaxLat, Math.Min(MaxLat, value.Lat)), ((value.Lng + 180) Mod 360 + 360) Mod 360 - 180)
                 If value.Lat = m_Position.Lat AndAlso value.Lng = m_Position.Lng Then Return
                 m_Position = value
-                InvalidateVisual()
                 RaiseEvent OnPositionChanged(value)
             End Set
         End Property
