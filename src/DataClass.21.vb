@@ -786,7 +786,7 @@ Partial Public Class DataClass
 
         ''' <summary>
         ''' This is empty by default, so no method argument is written and ggplot2 chooses the
-        ''' smoother itself. When set, it is quoted like the quantile method.
+        ''' smoother itself. When set, it is quoted like the quantile method, except rlm (see RCode).
         ''' </summary>
         Private m_method As String = ""
         Public Property method As String
@@ -919,7 +919,11 @@ Partial Public Class DataClass
                 'position
                 str &= position.RCode
 
-                If (method <> "") Then
+                ' rlm lives in MASS, which the session doesn't attach, so it is written
+                ' namespace-qualified, as geom_smooth writes it (method=MASS::rlm).
+                If (method = "rlm") Then
+                    str &= "method=MASS::rlm, "
+                ElseIf (method <> "") Then
                     str &= "method=""" & method & """, "
                 End If
 

@@ -71,10 +71,11 @@ Partial Public Class DataProcClass
                             ' "unit.price","unit.price.1" -> "unit_price","unit_price_1".
                             cmd = cmd & vbCrLf & "names(" & Name & ") <- gsub(""\\."", ""\\_"", make.names(names(" & Name & "), unique=TRUE))" & vbCrLf
                             cmd = cmd & "if (is.data.frame(" & m_Name & ")){" & vbCrLf
-                            ' Collects one class name per column. sapply gives the classes, the
-                            ' transpose turns each dataset column into a row, and the last column
-                            ' of that matrix is taken. toString below joins them with ", ".
-                            cmd = cmd & "stgr_x<-t(as.data.frame((as.list(sapply(" & m_Name & ",class)))))" & vbCrLf
+                            ' Collects one class name per column, the last of its classes (POSIXt
+                            ' for a date-time, factor for an ordered factor). The transpose turns
+                            ' each dataset column into a row, and the last column of that matrix is
+                            ' taken. toString below joins them with ", ".
+                            cmd = cmd & "stgr_x<-t(as.data.frame((as.list(sapply(" & m_Name & ",function(x) tail(class(x),1))))))" & vbCrLf
                             cmd = cmd & "stgr_x<-paste(toString(stgr_x[,ncol(stgr_x)]),sep="","")" & vbCrLf
                             ' Report line format, fields separated by ":" and names by "|".
                             ' Example: a 10-row dataset d with numeric a and character b, 1248

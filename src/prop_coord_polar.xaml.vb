@@ -17,7 +17,9 @@ Public Class prop_coord_polar
 
 
     Private Sub txt_start_TextChanged(ByVal sender As Object, ByVal e As TextChangedEventArgs)
-
+        If Not firstLoad Then
+            CurrentObject.start = txt_start.Text
+        End If
     End Sub
 
     ''' <summary>

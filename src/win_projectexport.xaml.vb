@@ -125,6 +125,10 @@ Public Class win_ProjectExport
                             ' its own line. Empty code becomes a single blank line.
                             If themykode.EndsWith(vbCrLf) = False Then themykode = themykode & vbCrLf
                             myEditor.InsertText(themykode)
+                            ' The program renames the columns after each step as DataSet2.RCode does,
+                            ' and the later steps and the plots use those names, so the script does too.
+                            Dim dsName As String = My.Application.lst_DataSets(a).Name
+                            myEditor.InsertText("names(" & dsName & ") <- gsub(""\\."", ""\\_"", make.names(names(" & dsName & "), unique=TRUE))" & vbCrLf)
                         Next
                     Next
                 End If

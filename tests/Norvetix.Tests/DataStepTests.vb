@@ -242,7 +242,8 @@ Public Class DataStepTests
 
     ' Dates: each step writes a new column, read from the preview; the first steps are date_add
     ' (a period of months) and date_update (lubridate's update methods). date_parse also runs at
-    ' its defaults the formats whose functions lack some of its arguments (yq, hms, hm, ms).
+    ' its defaults the formats whose functions lack some of its arguments (yq, hms, hm, ms), in a
+    ' dataset with a date-time column.
     <Fact>
     Public Sub Dates()
         Const Days As String = "data.frame(s=c(""15/03/2021"",""10/01/2020""), d0=as.Date(c(""2021-03-15"",""2020-01-10"")), stringsAsFactors=FALSE)"
@@ -257,16 +258,22 @@ Public Class DataStepTests
             New P.date_ceiling(d) With {.col = "dt", .colNAme = "ce", .unit = """month"""},
             New P.date_rollback(d) With {.col = "dt", .colNAme = "rb"},
             New P.date_set_timezone(d) With {.col = "mk", .colNAme = "tk", .tzone = """Asia/Tokyo"""})
-        Dim f As P.DataSet2 = Src("dt_f", "data.frame(q=c(""2021.1"",""2020.4""), t=c(""12:30:15"",""1:02:03""), h=c(""12:30"",""1:02""), stringsAsFactors=FALSE)")
+        Dim f As P.DataSet2 = Src("dt_f", "data.frame(q=c(""2021.1"",""2020.4""), t=c(""12:30:15"",""1:02:03""), h=c(""12:30"",""1:02""), " &
+            "w=as.POSIXct(c(""2021-01-01 10:00"",""2021-01-02 11:00""), tz=""UTC""), stringsAsFactors=FALSE)")
         Add(f, New P.date_parse(f) With {.col = "q", .colNAme = "yq", .format = "yq"}, New P.date_parse(f) With {.col = "t", .colNAme = "hms", .format = "hms"},
             New P.date_parse(f) With {.col = "h", .colNAme = "hm", .format = "hm"}, New P.date_parse(f) With {.col = "h", .colNAme = "ms", .format = "ms"})
-        R.RunOk(d.RCode(True) & f.RCode(True))
+        ' Only two-name classes (a date-time and an ordered factor).
+        Dim g As P.DataSet2 = Src("dt_g", "data.frame(w=as.POSIXct(""2021-01-01"", tz=""UTC""), o=factor(""a"", ordered=TRUE))")
+        R.RunOk(d.RCode(True) & f.RCode(True) & g.RCode(True))
 
         Expect(Prw(f), "yq=2021-01-01|2020-10-01", "hms=12H 30M 15S|1H 2M 3S", "hm=12H 30M 0S|1H 2M 0S", "ms=12M 30S|1M 2S")
         Expect(Prw(d), "ad=2021-04-17|2020-02-12", "up=2000-03-15|2000-01-10", "dt=2021-03-15|2020-01-10", "yr=2021|2020",
                "mk=2020-02-29 12:00:00|2020-02-29 12:00:00", "rd=2021-03-01|2020-01-01", "fl=2021-01-01|2020-01-01",
                "ce=2021-04-01|2020-02-01", "rb=2021-02-28|2019-12-31", "tk=2020-02-29 21:00:00|2020-02-29 21:00:00")
         Assert.Equal("Date", R.Report(d)(8).Split(","c)(4).Trim())
+        ' The report gives one class per column, the last of its classes.
+        Assert.Equal("character, character, character, POSIXt, Date, Period, Period, Period", R.Report(f)(8))
+        Assert.Equal("POSIXt, factor", R.Report(g)(8))
     End Sub
 
     ' Numeric steps, each into a new column; cut in its basic and width modes.

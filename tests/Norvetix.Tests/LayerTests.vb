@@ -185,6 +185,10 @@ Public Class LayerTests
         Dim point As New DataClass.geom_point(plot)
         plot.Objects.Add(point) : point.parent = plot
         point.aes.y = "y" : point.aes.itext = "g" : point.aes.g_isAES_text = True
+        ' stat_smooth with method rlm, which lives in MASS, a package the session doesn't attach.
+        Dim robust As New DataClass.stat_smooth()
+        plot.Objects.Add(robust) : robust.parent = plot
+        robust.y = "y" : robust.method = "rlm" : robust.na_rm = True
         Dim before As String = plot.RCode
         plot.IsInteractive = True
         Dim code As String = plot.RCode
@@ -200,11 +204,13 @@ Public Class LayerTests
             "cat(""heights:"", unique(na.omit(round(ld[[2]]$ymax - ld[[2]]$ymin, 3))), ""\n"")" & vbLf &
             "invisible(layer_data(lt_set, 3))" & vbLf &
             "tips <- unlist(lapply(plotly::plotly_build(plotly::ggplotly(lt_set, tooltip=""text""))$x$data, function(t) t$text))" & vbLf &
-            "cat(""tooltips:"", intersect(tips, d$g), ""\n"")" & vbLf)
+            "cat(""tooltips:"", intersect(tips, d$g), ""\n"")" & vbLf &
+            "cat(""rlm rows:"", nrow(suppressWarnings(layer_data(lt_set, 5))) > 0, ""\n"")" & vbLf)
         Assert.Contains("counts: 90", res.Output)
         Assert.Contains("heights: 0.5 " & vbLf, res.Output)
         Assert.DoesNotContain("stat_smooth", res.Errors)
         Assert.Contains("tooltips: a b c", res.Output)
+        Assert.Contains("rlm rows: TRUE", res.Output)
     End Sub
 
 End Class
