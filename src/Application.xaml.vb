@@ -35,8 +35,14 @@ Partial Public Class Application
                 'this exists, we should try to load it
                 Dim bF As New Runtime.Serialization.Formatters.Binary.BinaryFormatter
                 Dim Fs As New IO.FileStream(AppDomain.CurrentDomain.BaseDirectory & "app.set", IO.FileMode.Open)
-                Dim Settings As DataClass.App_Settings = bF.Deserialize(Fs)
-                Fs.Close()
+                Dim Settings As DataClass.App_Settings = Nothing
+                Try
+                    Settings = bF.Deserialize(Fs)
+                Catch
+                    'the settings file could not be read, keep the defaults
+                Finally
+                    Fs.Close()
+                End Try
                 'now check whether Settings is empty
                 If (Not IsNothing(Settings)) Then
                     'well not nothing, we can retrieve the settings
@@ -115,7 +121,7 @@ Partial Public Class Application
                     Next
                     'now shot the R_Dirs
                     Array.Sort(R_Dirs)
-                    Dim Last_DirName As String = R_Dirs(R_Dirs.Length - 1)
+                    Dim Last_DirName As String = If(R_Dirs.Length > 0, R_Dirs(R_Dirs.Length - 1), "")
                     If (Last_DirName <> "") Then
                         Base_PrgF = Base_PrgF & "\" & Last_DirName
                         'well the path exists, awesome, RTerm must be in there too
