@@ -145,6 +145,7 @@ Partial Public Class DataClass
                     Case "dumbbell"
                         g_isUsed_x = True : g_isUsed_y = True : g_isUsed_xend = True : g_isUsed_yend = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_group = True : g_isUsed_linetype = True : g_isUsed_size = True
                     Case "mosaic"
+                        g_isUsed_x = True : g_isUsed_conds = True : g_isUsed_weigth = True : g_isUsed_fill = True : g_isUsed_alpha = True : g_isUsed_color = True : g_isUsed_linetype = True : g_isUsed_size = True
                     Case "treemap"
                         ' The treemap family is positioned by area and subgroup, not by x and y.
                         ' None of the overrides at the end apply to these cases.
