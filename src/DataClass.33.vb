@@ -822,7 +822,7 @@ Partial Public Class DataClass
             End Set
         End Property
         ''' <summary>
-        ''' RCode adds quotes around this value.
+        ''' RCode adds quotes around this value, except NA, which is written as the R missing value.
         ''' </summary>
         Private m_na_value As String = "NA"
 
@@ -852,7 +852,11 @@ Partial Public Class DataClass
                 If position <> "" Then R += "position=" + ChrW(34) + position + ChrW(34) + ", "
                 ' na.translate and drop are always written, whatever the other fields hold.
                 If na_translate = True Then R += "na.translate=TRUE, " Else R += "na.translate=FALSE, "
-                If na_value <> "" Then R += "na.value=" + ChrW(34) + na_value + ChrW(34) + ", "
+                If na_value = "NA" Then
+                    R += "na.value=NA, "
+                ElseIf na_value <> "" Then
+                    R += "na.value=" + ChrW(34) + na_value + ChrW(34) + ", "
+                End If
                 If drop = True Then R += "drop=TRUE, " Else R += "drop=FALSE, "
                 If R.EndsWith(", ") Then R = R.Substring(0, R.Length - 2)
                 R += ") + " + vbCrLf
@@ -1006,7 +1010,11 @@ Partial Public Class DataClass
                 If position <> "" Then R += "position=" + ChrW(34) + position + ChrW(34) + ", "
                 ' na.translate and drop are always written, whatever the other fields hold.
                 If na_translate = True Then R += "na.translate=TRUE, " Else R += "na.translate=FALSE, "
-                If na_value <> "" Then R += "na.value=" + ChrW(34) + na_value + ChrW(34) + ", "
+                If na_value = "NA" Then
+                    R += "na.value=NA, "
+                ElseIf na_value <> "" Then
+                    R += "na.value=" + ChrW(34) + na_value + ChrW(34) + ", "
+                End If
                 If drop = True Then R += "drop=TRUE, " Else R += "drop=FALSE, "
                 If R.EndsWith(", ") Then R = R.Substring(0, R.Length - 2)
                 R += ") + " + vbCrLf
