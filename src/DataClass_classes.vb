@@ -528,7 +528,7 @@ Partial Public Class DataClass
                 End If
 
                 ' Position
-                If nudge_x <> "" And nudge_y <> "" Then
+                If nudge_x = "" And nudge_y = "" Then
                     tmp_text += position.RCode
                 End If
 
@@ -733,7 +733,7 @@ Partial Public Class DataClass
                 End If
 
                 ' Position
-                If nudge_x <> "" And nudge_y <> "" Then
+                If nudge_x = "" And nudge_y = "" Then
                     tmp_text += position.RCode
                 End If
 
