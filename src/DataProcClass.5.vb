@@ -433,6 +433,7 @@ Partial Public Class DataProcClass
             End Get
             Set(value As String)
                 m_Mode = value
+                parent.Updated = True
             End Set
         End Property
 
