@@ -360,7 +360,7 @@ Partial Public Class DataProcClass
 
                 ' Without the file nothing changes and the panels are not refreshed.
                 If File.Exists(FilePath) Then
-                    Dim sr = New StreamReader(FilePath)
+                    Using sr = New StreamReader(FilePath)
 
                     ' Resets every step first, so a step with no matching line ends with no
                     ' columns and zero counts.
@@ -435,7 +435,7 @@ Partial Public Class DataProcClass
                             End If
                         End If
                     Loop
-                    sr.Close()
+                    End Using
 
                     ' Once deleted, a repeated call does nothing until the file is written again.
                     System.IO.File.Delete(FilePath)
