@@ -438,6 +438,7 @@ Partial Module Functions
             myDef.CurrentPlot.Objects(myDef.CurrentPlot.Objects.Count - 1).parent = myDef.CurrentPlot
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
 
         End Try
 
