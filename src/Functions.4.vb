@@ -18,8 +18,8 @@ Partial Module Functions
     ''' marked serializable.
     ''' </summary>
     Function DeepClone(Of T)(ByVal obj As T) As T
-        ' If serializing or reading back throws, the exception is swallowed and this keeps the
-        ' default of T (Nothing for reference types). Callers must be ready for that.
+        ' If serializing or reading back throws, the exception is passed on to the caller and
+        ' no copy is returned. Callers must be ready for that.
         Dim objResult As T
         Try
             Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
@@ -31,7 +31,7 @@ Partial Module Functions
             ms.Position = 0
             objResult = CType(bf.Deserialize(ms), T)
         Catch ex As Exception
-
+            Throw
         End Try
         Return objResult
     End Function
