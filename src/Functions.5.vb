@@ -23,11 +23,11 @@ Partial Module Functions
     ''' </summary>
     ''' <param name="GeomType"></param>
     Public Sub AddProcToDataset(ByVal GeomType As String)
-        ' Any exception thrown inside this block is caught below and no message is shown to the
+        ' Any exception thrown inside this block is caught below and its message is shown to the
         ' user.
         Try
             ' The cast assumes the application's main window is MainWindow. Any other window type
-            ' raises an exception, which the Catch absorbs.
+            ' raises an exception, which the Catch reports.
             Dim plot As cPlotDefinition = CType(My.Application.MainWindow, MainWindow).myPlotDefinition
             ' Without a selected dataset, the user gets a message and nothing is added or redrawn.
             If IsNothing(plot.currentDataSet) = True Then
@@ -252,7 +252,7 @@ Partial Module Functions
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
 
