@@ -13,12 +13,12 @@ Partial Public Class win_PairsPlot_Panel
     ''' </summary>
     Private Sub MenuItem_Click_1(sender As Object, e As RoutedEventArgs)
         ' Any exception from building the element, adding it or refreshing the panel is caught and
-        ' dropped, so a failed choice shows no message. If the failure comes before Add,
+        ' shown in a message box. If the failure comes before Add,
         ' CurrentPlot is unchanged. If it comes from RefreshPanel, the element is already added
         ' but the panel is not redrawn.
         Try
             ' sender is typed as Object, so Tag is read by late binding. A sender without a Tag
-            ' member raises an exception that the Catch below swallows. The match is against the
+            ' member raises an exception that the Catch below reports. The match is against the
             ' exact Tag text set on the menu item. A tag changed on the menu side must be changed
             ' here too, or the entry silently does nothing. A tag that matches no Case adds
             ' nothing but still reaches RefreshPanel.
@@ -640,7 +640,7 @@ Partial Public Class win_PairsPlot_Panel
             CurrentPlot.Objects(CurrentPlot.Objects.Count - 1).parent = CurrentPlot
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
 
