@@ -486,6 +486,12 @@ Class MainWindow
                     ProjectToOpen = ""
                 End If
 
+                Dim formatter As New BinaryFormatter()
+                Dim datDet As DataClass.App_Project
+                Using stream As New FileStream(.FileName, FileMode.Open)
+                    datDet = CType(formatter.Deserialize(stream), DataClass.App_Project)
+                End Using
+
                 If isRegistered Then
                     Me.Title = Path.GetFileNameWithoutExtension(.FileName) & " - Norvetix 2.1 Professional"
                 Else
@@ -501,12 +507,6 @@ Class MainWindow
 
                 cWind.myPlotDefinition.ClearPanel()
                 cWind.myLog.txt.Text = ""
-
-                Dim formatter As New BinaryFormatter()
-                Dim stream As New FileStream(.FileName, FileMode.Open)
-
-                Dim datDet As DataClass.App_Project = CType(formatter.Deserialize(stream), DataClass.App_Project)
-                stream.Close()
 
                 If Not IsNothing(datDet) Then
                     My.Application.lst_DataSets.AddRange(datDet.DataSets)
@@ -577,7 +577,7 @@ Class MainWindow
             End With
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Open Project", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
 
@@ -640,12 +640,15 @@ Class MainWindow
                 .Filter = "Norvetix Project (.stgr)|*.stgr"
 
                 If (.ShowDialog() = Forms.DialogResult.OK) Then
-                    If File.Exists(.FileName) Then File.Delete(.FileName)
-
-                    Dim stream As New FileStream(.FileName, FileMode.CreateNew)
                     Dim bfFormatter As New BinaryFormatter
-                    bfFormatter.Serialize(stream, curr)
-                    stream.Close()
+                    Using ms As New MemoryStream()
+                        bfFormatter.Serialize(ms, curr)
+                        If File.Exists(.FileName) Then File.Delete(.FileName)
+
+                        Using stream As New FileStream(.FileName, FileMode.CreateNew)
+                            ms.WriteTo(stream)
+                        End Using
+                    End Using
 
                     Dim pjTemp As MainWindow.Filesy
                     Dim ixRec As Integer
@@ -674,7 +677,7 @@ Class MainWindow
                 End If
             End With
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Save Project", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
 
@@ -698,6 +701,12 @@ Class MainWindow
                 If MessageBox.Show("Do you really want to open the selected Norvetix project file: " & System.IO.Path.GetFileNameWithoutExtension(strFn) & "?",
                                    "Question", MessageBoxButton.YesNo, MessageBoxImage.Question) <> MessageBoxResult.Yes Then Return
 
+                Dim formatter As New BinaryFormatter()
+                Dim datDet As DataClass.App_Project
+                Using stream As New FileStream(strFn, FileMode.Open)
+                    datDet = CType(formatter.Deserialize(stream), DataClass.App_Project)
+                End Using
+
                 If isRegistered Then
                     Me.Title = Path.GetFileNameWithoutExtension(strFn) & " - Norvetix 2.1 Professional"
                 Else
@@ -712,12 +721,6 @@ Class MainWindow
                 ActivePlot = Nothing : ActiveConsole = Nothing : ActiveDataTable = Nothing
                 cWind.myLog.txt.Text = ""
                 cWind.myPlotDefinition.ClearPanel()
-
-                Dim formatter As New BinaryFormatter()
-                Dim stream As New FileStream(strFn, FileMode.Open)
-
-                Dim datDet As DataClass.App_Project = CType(formatter.Deserialize(stream), DataClass.App_Project)
-                stream.Close()
 
                 If Not IsNothing(datDet) Then
                     My.Application.lst_DataSets.AddRange(datDet.DataSets)
@@ -787,7 +790,7 @@ Class MainWindow
                 itm_recent_list.ItemsSource = RecentFiles
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Open Project", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
 
     End Sub
@@ -837,7 +840,7 @@ Class MainWindow
             If e.Document.Content.GetType() Is GetType(RConsole) Then
                 ActiveConsole = Nothing
             ElseIf e.Document.Content.GetType() Is GetType(cPlotDocument) Then
-                ActivePlot = Nothing
+                If e.Document.Content Is ActivePlot Then ActivePlot = Nothing
             ElseIf e.Document.Content.GetType() Is GetType(cTable_Grid) Then
                 ActiveDataTable = Nothing
             End If
@@ -980,10 +983,10 @@ Class MainWindow
 
                 If (.ShowDialog() = Forms.DialogResult.OK) Then
                     Dim formatter As New BinaryFormatter()
-                    Dim stream As New FileStream(.FileName, FileMode.Open)
-
-                    Dim datDet As DataClass.App_Project = CType(formatter.Deserialize(stream), DataClass.App_Project)
-                    stream.Close()
+                    Dim datDet As DataClass.App_Project
+                    Using stream As New FileStream(.FileName, FileMode.Open)
+                        datDet = CType(formatter.Deserialize(stream), DataClass.App_Project)
+                    End Using
 
                     Dim win_Partial As New win_PartialSave
 
