@@ -51,15 +51,15 @@ Public Class RConsole
                 ' fun_All.txt is tab separated with a header row. Column 0 is the command, 1 the
                 ' package, 2 the parameters, 3 a TRUE/FALSE flag and 4 the description.
                 If IO.File.Exists(My.Application.Info.DirectoryPath & "\fun_All.txt") Then
-                    Dim R_List As System.IO.StreamReader = New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
+                    Using R_List As System.IO.StreamReader = New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
                     ' Skips the header row.
                     R_List.ReadLine()
                     Do
                         Dim Row As String = R_List.ReadLine
                         If Row Is Nothing Then Exit Do
-                        ' Every row needs at least five fields. A shorter row throws, and the
-                        ' outer Catch then skips the rest of the file, FirstConsoleStart and
-                        ' Load_Editor.
+                        ' Every row needs at least five fields. A shorter row, or a flag CBool
+                        ' cannot read, throws and that row is skipped.
+                        Try
                         Dim Parts As String() = Row.Split(Chr(9))
                         ' "NA" values are replaced first because CBool cannot convert "NA" and
                         ' would throw. Missing parameters become "()", so tooltips and F1 still
@@ -71,7 +71,10 @@ Public Class RConsole
                         ' are swapped here.
                         Dim ToAdd As New R_Functions(Parts(1), Parts(0), Parts(2), Parts(4), CBool(Parts(3)))
                         My.Application.R_Func.Add(ToAdd)
+                        Catch ex As Exception
+                        End Try
                     Loop
+                    End Using
                 End If
                 ' Cleared only after the whole file has been read, so a failed read is tried again
                 ' on the next Loaded.
@@ -167,7 +170,7 @@ Public Class RConsole
             End Select
 
             _colormedia = Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_KnownFunctions_ForeColor)
-            FunctionStyle.ForeBrush = New SolidBrush(Color.Coral)
+            FunctionStyle.ForeBrush = New SolidBrush(Color.FromArgb(_colormedia.A, _colormedia.R, _colormedia.G, _colormedia.B))
 
             _colormedia = Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_KnownFunctions_BackColor)
             FunctionStyle.BackgroundBrush = New SolidBrush(Color.FromArgb(_colormedia.A, _colormedia.R, _colormedia.G, _colormedia.B))
@@ -316,7 +319,7 @@ Public Class RConsole
             ' Clears every style on the changed lines before reapplying, so edited text never
             ' keeps a style it no longer matches.
             e.ChangedRange.ClearStyle()
-            e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", RegexOptions.Singleline)
+            e.ChangedRange.SetStyle(CommentStyle, "#.*$", RegexOptions.Multiline)
 
 
             e.ChangedRange.SetStyle(StringStyle, """(.*?)""", RegexOptions.Singleline)
@@ -441,12 +444,12 @@ Public Class RConsole
                 Dim Char_Start As Integer = e.Place.iChar
                 Dim Str_Selected As String = myEditor.GetLine(Str_Start).Text.ToString
                 Dim _string As String
-                Dim Char_End As Integer = -1
+                Dim Char_End As Integer = Char_Start + 1
                 Dim Output As Integer = -1
                 Dim Found_Double As Boolean = False
 
                 ' Walks left while the character before i is not a delimiter. Char_End ends as the
-                ' 1-based start of the word, or -1 if iChar is the word's first character.
+                ' 1-based start of the word, or iChar + 1 if iChar is the word's first character.
                 For i As Integer = Char_Start To 1 Step -1
                     _string = Str_Selected.Substring(i - 1, 1)
                     Found_Double = False
@@ -840,7 +843,7 @@ Public Class RConsole
                 Dim Char_Start As Integer = e.Place.iChar
                 Dim Str_Selected As String = myEditor2.GetLine(Str_Start).Text.ToString
                 Dim _string As String
-                Dim Char_End As Integer = -1
+                Dim Char_End As Integer = Char_Start + 1
                 Dim Output As Integer = -1
                 Dim Found_Double As Boolean = False
 
