@@ -31,6 +31,7 @@ Public Class Table
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show("Cannot open file." & vbCrLf & ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
 
         End Try
     End Sub
@@ -51,6 +52,7 @@ Public Class Table
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show("Cannot save file." & vbCrLf & ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
 
         End Try
     End Sub
