@@ -595,6 +595,9 @@ Partial Public Class cPlotDefinition
             If lbl_TextName.Content.ToString.Contains("_") Then
                 lbl_TextName.Content = lbl_TextName.Content.ToString.Replace("_", "__")
             End If
+            If lbl_TextParagraphName.Content.ToString.Contains("_") Then
+                lbl_TextParagraphName.Content = lbl_TextParagraphName.Content.ToString.Replace("_", "__")
+            End If
         Catch ex As Exception
         End Try
     End Sub
