@@ -165,7 +165,7 @@ Partial Public Class cPlotDefinition
             End If
 
         Catch ex As Exception
-
+            System.Windows.MessageBox.Show("The dataset could not be saved: " & ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
 
