@@ -18,12 +18,10 @@ Public Class cTable_Grid
     ''' Converts a file that contains data separeted by tabs, to a dataTable
     ''' </summary>
     Public Shared Function ConvertCSVtoDataTable(ByVal strFilePath As String) As DataTable
-        ' Any failure is swallowed here and the function returns Nothing. This includes an
-        ' empty file, where the first ReadLine returns Nothing and Split throws. The caller
-        ' must cope with a Nothing result.
-        Try
+        ' Any failure is thrown to the caller, whose Catch shows it. This includes an empty
+        ' file, where the first ReadLine returns Nothing and Split throws.
             Dim dt As New DataTable
-            Dim sr As New IO.StreamReader(strFilePath)
+            Using sr As New IO.StreamReader(strFilePath)
             'read the first line and create datatable columns
             Dim line As String = sr.ReadLine
             'support for files that use TAB
@@ -45,7 +43,7 @@ Public Class cTable_Grid
                 ' The header row fixes the column count for every data row.
                 For i = 0 To strArray.Length - 1
                     ' A data line with fewer fields than the header throws
-                    ' IndexOutOfRangeException, so the whole load returns Nothing. Extra
+                    ' IndexOutOfRangeException, so the whole load fails. Extra
                     ' fields beyond the header count are dropped.
                     dr(i) = strArray1(i)
                 Next
@@ -53,13 +51,12 @@ Public Class cTable_Grid
             Loop
             'close StreamReader
             sr.Close()
+            End Using
             ' The preview file is consumed on a successful read. A second call for the same
             ' dataset finds no file and leaves the grid unchanged. If an exception occurs, the
-            ' file stays on disk and the reader is not closed.
+            ' file stays on disk and the reader is closed.
             IO.File.Delete(strFilePath)
             Return dt
-        Catch ex As Exception
-        End Try
 
     End Function
 
