@@ -17,7 +17,7 @@ Partial Public Class c_geom
     ''' lists before applying the current flags.
     ''' </summary>
     Sub RefreshGUI()
-        ' Any exception ends the refresh at the step that threw, with no message. Every control
+        ' Any exception ends the refresh at the step that threw and shows its message. Every control
         ' handled after that step keeps the state it had before this call.
         Try
 
@@ -624,6 +624,7 @@ Partial Public Class c_geom
             cb_scale.ItemsSource = Nothing
             cb_rel_min_height.ItemsSource = Nothing
             cb_min_height.ItemsSource = Nothing
+            cb_min_width.ItemsSource = Nothing
             cb_area.ItemsSource = Nothing
             cb_subgroup.ItemsSource = Nothing
             cb_conds.ItemsSource = Nothing
@@ -710,6 +711,7 @@ Partial Public Class c_geom
                             cb_scale.ItemsSource = AESarray
                             cb_rel_min_height.ItemsSource = AESarray
                             cb_min_height.ItemsSource = AESarray
+                            cb_min_width.ItemsSource = AESarray
                             cb_area.ItemsSource = AESarray
                             cb_subgroup.ItemsSource = AESarray
                             cb_conds.ItemsSource = AESarray
@@ -788,6 +790,7 @@ Partial Public Class c_geom
                             cb_scale.ItemsSource = AESarray
                             cb_rel_min_height.ItemsSource = AESarray
                             cb_min_height.ItemsSource = AESarray
+                            cb_min_width.ItemsSource = AESarray
                             cb_area.ItemsSource = AESarray
                             cb_subgroup.ItemsSource = AESarray
                             cb_conds.ItemsSource = AESarray
@@ -961,6 +964,7 @@ Partial Public Class c_geom
             End If
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
 End Class
