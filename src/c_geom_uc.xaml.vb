@@ -78,7 +78,6 @@ Partial Public Class c_geom
                 lst_tip_geoma.Add("treemap_text")
                 lst_tip_geoma.Add("treemap_subgroup_border")
                 lst_tip_geoma.Add("treemap_subgroup_text")
-                lst_tip_geoma.Add("mosaic")
                 lst_tip_geoma.Add("encircle")
                 lst_tip_geoma.Add("lollipop")
                 lst_tip_geoma.Add("dumbbell")
