@@ -2,6 +2,8 @@ Imports System.Windows
 
 Class cLog
 
+    Private mpl As System.Windows.Media.MediaPlayer
+
     Private Sub MenuItem_Click(sender As Object, e As RoutedEventArgs)
         Try
             txt.Text = ""
@@ -18,10 +20,13 @@ Class cLog
                                      txt.Text = txt.Text & Text & vbNewLine
                                      'Ton Log bei Meldung
                                      If My.Application.Norvetix_settings.Sound_Log Then
-                                         ' A new player is made for each message while Sound_Log
-                                         ' is on.
-                                         Dim mpl As New System.Windows.Media.MediaPlayer
-                                         mpl.Open(New Uri(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "beep-Log.wav")))
+                                         ' One player is kept and reused for each message while
+                                         ' Sound_Log is on.
+                                         If mpl Is Nothing Then
+                                             mpl = New System.Windows.Media.MediaPlayer
+                                             mpl.Open(New Uri(System.IO.Path.Combine(My.Application.Info.DirectoryPath, "beep-Log.wav")))
+                                         End If
+                                         mpl.Position = System.TimeSpan.Zero
                                          mpl.Play()
                                      End If
 
