@@ -8,8 +8,8 @@ Partial Public Class cPlotDefinition
     ''' Opens the property editor for the one element selected in lst_PlotObjects by placing a new
     ''' editor control in cProperties. The editor is chosen from the selected object's type name, so
     ''' each element class needs its own Case here. A class with no Case can still be selected, but
-    ''' the editor area stays empty. Every exception in this handler is swallowed, so a failure in
-    ''' an editor's constructor or CurrentObject setter shows only as an empty editor area.
+    ''' the editor area stays empty. An exception in this handler, such as a failure in an
+    ''' editor's constructor or CurrentObject setter, leaves the editor area empty and shows a message.
     ''' </summary>
     Private Sub lst_PlotObjects_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
         Try
@@ -1278,6 +1278,7 @@ Partial Public Class cPlotDefinition
                 End Select
             End If
         Catch ee As Exception
+            MessageBox.Show(ee.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
 
