@@ -260,7 +260,7 @@ Public Class prop_Plot
             tempTooltippList.Add("linetype") : tempTooltippList.Add("family") : tempTooltippList.Add("fontface")
             tempTooltippList.Add("hjust") : tempTooltippList.Add("vjust") : tempTooltippList.Add("angle")
 
-            tempTooltippList.Add("weigth") : tempTooltippList.Add("width") : tempTooltippList.Add("radius")
+            tempTooltippList.Add("weight") : tempTooltippList.Add("width") : tempTooltippList.Add("radius")
             tempTooltippList.Add("text") : tempTooltippList.Add("frame") : tempTooltippList.Add("ids")
             tempTooltippList.Sort()
             cb_tooltip.ItemsSource = tempTooltippList
