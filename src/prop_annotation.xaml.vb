@@ -87,13 +87,13 @@ Public Class prop_annotation
                     item.Icon = img
                     AddHandler item.Click, AddressOf VisualClick2
                     mnu_Add_1.Items.Add(item)
-                    item2.Icon = img
+                    item2.Icon = New Image With {.Source = img.Source}
                     AddHandler item2.Click, AddressOf VisualClick3
                     mnu_Add_2.Items.Add(item2)
-                    item3.Icon = img
+                    item3.Icon = New Image With {.Source = img.Source}
                     AddHandler item3.Click, AddressOf VisualClick4
                     mnu_Add_3.Items.Add(item3)
-                    item4.Icon = img
+                    item4.Icon = New Image With {.Source = img.Source}
                     AddHandler item4.Click, AddressOf VisualClick5
                     mnu_Add_4.Items.Add(item4)
                 End If
