@@ -105,7 +105,7 @@ Public Class prop_data_arrange
     Private Sub CheckBox_Unchecked(sender As Object, e As RoutedEventArgs)
         ' Here numbering starts at 1, and the clicked column is still ticked when renumbered.
         ' Example: A=0, B=1, C=2, unticking B gives A=1, C=3, B=0.
-        Dim sorted = From x In Cols Order By x.ArrangeID
+        Dim sorted = (From x In Cols Order By x.ArrangeID).ToList()
         Dim LastArrID As Integer = 0
         For X = 0 To sorted.Count - 1
             If sorted(X).Checked Then
@@ -164,13 +164,14 @@ Public Class prop_data_arrange
     End Sub
 
     ''' <summary>
-    ''' Only the flag changes; order and saved list are not rebuilt.
+    ''' Only the flag changes; the order is not rebuilt.
     ''' </summary>
     Private Sub funText_Checked(sender As Object, e As RoutedEventArgs)
 
         For Each x In Cols
             If x.Name = sender.Tag Then
                 x.Desc = True
+                NacitajGatherCols()
                 Exit For
             End If
         Next
@@ -180,6 +181,7 @@ Public Class prop_data_arrange
         For Each x In Cols
             If x.Name = sender.Tag Then
                 x.Desc = False
+                NacitajGatherCols()
                 Exit For
             End If
         Next
