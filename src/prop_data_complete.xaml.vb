@@ -167,6 +167,7 @@ Public Class prop_data_complete
             ' name is updated.
             If c.Name = sender.Tag Then
                 c.Fun = sender.Text
+                NacitajGatherCols()
                 Exit For
             End If
         Next
