@@ -139,6 +139,7 @@ Public Class prop_data_gather
     ''' copied to all selected rows.
     ''' </summary>
     Private Sub CheckBox_Checked(sender As Object, e As System.Windows.RoutedEventArgs)
+        If firstLoad = True Then Exit Sub
         For Each item As DataProcClass.CheckedColumn In cb_gather.SelectedItems
             item.Checked = True
         Next
@@ -151,6 +152,7 @@ Public Class prop_data_gather
     End Sub
 
     Private Sub CheckBox_Unchecked(sender As Object, e As System.Windows.RoutedEventArgs)
+        If firstLoad = True Then Exit Sub
         For Each item As DataProcClass.CheckedColumn In cb_gather.SelectedItems
             item.Checked = False
         Next
