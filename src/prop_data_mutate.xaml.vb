@@ -75,7 +75,7 @@ Public Class prop_data_mutate
             'Load Functions Memory
             If FirstConsoleStart = True Then
                 If File.Exists(My.Application.Info.DirectoryPath & "\fun_All.txt") Then
-                    Dim sr As New StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
+                    Using sr As New StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
                     ' The first line is a header and is skipped.
                     sr.ReadLine()
                     Dim line As String
@@ -106,6 +106,7 @@ Public Class prop_data_mutate
 
                         My.Application.R_Func.Add(fc)
                     Loop
+                    End Using
 
                 End If
                 ' Cleared even when the file is missing, so the function list is read at most once
@@ -386,9 +387,10 @@ Public Class prop_data_mutate
             End If
 
             If e.KeyCode = Windows.Forms.Keys.F5 Then
+                Dim selCode As String = myEditor.SelectedText.ToString
                 myEditor.GoEnd()
-                myEditor.InsertText(myEditor.SelectedText.ToString & vbNewLine, True)
-                StreamInput(myEditor.SelectedText.ToString & vbNewLine)
+                myEditor.InsertText(selCode & vbNewLine, True)
+                StreamInput(selCode & vbNewLine)
                 StreamInput(vbNewLine)
             ElseIf e.KeyCode = Windows.Forms.Keys.F1 Then
                 Dim strcommand As String = ""
@@ -471,7 +473,7 @@ Public Class prop_data_mutate
                 ' Every style is stripped from the changed range before restyling, so deleted
                 ' quotes or brackets leave no stale colouring.
                 e.ChangedRange.ClearStyle()
-                e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", System.Text.RegularExpressions.RegexOptions.Singleline)
+                e.ChangedRange.SetStyle(CommentStyle, "#.*$", System.Text.RegularExpressions.RegexOptions.Multiline)
                 e.ChangedRange.SetStyle(OutPutStyle, "^\>.+", System.Text.RegularExpressions.RegexOptions.Singleline)
                 e.ChangedRange.SetStyle(StringStyle, """(.*?)""", System.Text.RegularExpressions.RegexOptions.Singleline)
                 e.ChangedRange.SetStyle(FunctionStyle2, "[[]|[]]|[(]|[)]|[{]|[}]|[=]|[!]|[%]|[/]|[\]|[|]|[*]|[-]|[,]|[+]|[~]|[:]|[<]|[>]|[@]|[$]|[']|[?]", System.Text.RegularExpressions.RegexOptions.Singleline)
@@ -510,7 +512,7 @@ Public Class prop_data_mutate
                 Dim cl_char As Integer = e.Place.iChar
                 Dim currentline As String = myEditor.GetLine(cl_line).Text.ToString
                 Dim ch As String
-                Dim str_start As Integer = -1
+                Dim str_start As Integer = cl_char + 1
                 Dim str_end As Integer = -1
                 Dim cont As Boolean = False
 
@@ -578,9 +580,8 @@ Public Class prop_data_mutate
 
                 Next
 
-                ' Both ends must be found. A caret at the start of a word leaves str_start at -1,
-                ' and a caret at the end of the line leaves str_end at -1; either way only the
-                ' hovered word is shown.
+                ' Both ends must be found. A caret on a delimiter or at the end of the line leaves
+                ' str_end at -1, and only the hovered word is shown.
                 If str_end > -1 And str_start > -1 Then
                     ' The left scan leaves str_start as the 1-based position of the word's first
                     ' character, and the right scan leaves str_end as the 0-based index of its
