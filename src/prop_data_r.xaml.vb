@@ -29,7 +29,7 @@ Partial Public Class prop_data_r
             ' is set. Later panels reuse that list without opening the file.
             If FirstConsoleStart = True Then
                 If IO.File.Exists(My.Application.Info.DirectoryPath & "\fun_All.txt") Then
-                    Dim MyStreamReader As New IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
+                    Using MyStreamReader As New IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
                     ' Skips the header line.
                     MyStreamReader.ReadLine()
                     While True
@@ -38,12 +38,11 @@ Partial Public Class prop_data_r
                             Exit While
                         End If
                         ' Every catalogue line needs at least five tab-separated fields. A shorter
-                        ' line throws here, and the Catch ends the whole read before
-                        ' FirstConsoleStart is cleared, leaving the entries added so far in
-                        ' R_Func. Fields reach R_Functions in the order 1, 0, 2, 4, 3; the F1
+                        ' line is skipped. Fields reach R_Functions in the order 1, 0, 2, 4, 3; the F1
                         ' lookup builds the same type from Library, Command and Parameters in that
                         ' order.
                         Dim sp As String() = Str.Split(ControlChars.Tab)
+                        If sp.Length < 5 Then Continue While
                         ' "NA" marks an empty field. Parameters default to "()" because they are
                         ' appended straight after the command, so a function without them still
                         ' reads "ls()" in tooltips.
@@ -54,13 +53,15 @@ Partial Public Class prop_data_r
                             sp(4) = ""
                         End If
                         ' CBool needs Boolean or numeric text, so a missing flag becomes "FALSE".
-                        ' Any other value throws and stops the read as above.
+                        ' Any other value throws, and the Catch ends the whole read before
+                        ' FirstConsoleStart is cleared, leaving the entries added so far in R_Func.
                         If sp(3) = "NA" Then
                             sp(3) = "FALSE"
                         End If
                         Dim showParamData As New R_Functions(sp(1), sp(0), sp(2), sp(4), CBool(sp(3)))
                         My.Application.R_Func.Add(showParamData)
                     End While
+                    End Using
                 End If
                 FirstConsoleStart = False
             End If
@@ -257,12 +258,13 @@ Partial Public Class prop_data_r
             If e.KeyCode = Windows.Forms.Keys.L And e.Modifiers = Windows.Forms.Keys.Control Then
                 myEditor.Text = ""
             End If
-            ' GoEnd runs before SelectedText is read. StreamInput is then called twice: first with
+            ' SelectedText is read before GoEnd. StreamInput is then called twice: first with
             ' the selection text and a line break, then with a bare CRLF.
             If e.KeyCode = Windows.Forms.Keys.F5 Then
+                Dim mySelectedText As String = myEditor.SelectedText.ToString
                 myEditor.GoEnd()
-                myEditor.InsertText(myEditor.SelectedText.ToString & vbCrLf, True)
-                StreamInput(myEditor.SelectedText.ToString & ControlChars.NewLine)
+                myEditor.InsertText(mySelectedText & vbCrLf, True)
+                StreamInput(mySelectedText & ControlChars.NewLine)
                 StreamInput(vbCrLf)
             ElseIf e.KeyCode = Windows.Forms.Keys.F1 Then
                 Dim myText As String = ""
@@ -366,9 +368,7 @@ Partial Public Class prop_data_r
                 e.ChangedRange.ClearFoldingMarkers()
                 e.ChangedRange.SetFoldingMarkers("{", "}")
                 e.ChangedRange.ClearStyle()
-                ' The pattern requires a line break after the comment, so a "#" comment with no
-                ' line break after it in the changed text stays unstyled.
-                e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", Text.RegularExpressions.RegexOptions.Singleline)
+                e.ChangedRange.SetStyle(CommentStyle, "#.*$", Text.RegularExpressions.RegexOptions.Multiline)
                 ' With Singleline, "." also matches line breaks, so ".+" runs from ">" to the end
                 ' of the changed text.
                 e.ChangedRange.SetStyle(OutPutStyle, "^\>.+", Text.RegularExpressions.RegexOptions.Singleline)
@@ -411,13 +411,13 @@ Partial Public Class prop_data_r
                 Dim current_ColumnNumber As Integer = e.Place.iChar
                 Dim currentLine As String = myEditor.GetLine(myLine).Text.ToString
                 Dim myLastCar As String
-                Dim myStart As Integer = -1
+                Dim myStart As Integer = current_ColumnNumber + 1
                 Dim myEnd As Integer = -1
                 Dim continuecollect As Boolean = False
                 ' Walks left from the hovered column, and myStart ends at the 1-based column of
                 ' the word's first character. If the hover is at column 0, or the character just
-                ' before it is a delimiter, myStart stays -1. In that case no catalogue lookup
-                ' happens, so hovering the first letter of a word shows only the hovered word.
+                ' before it is a delimiter, myStart stays current_ColumnNumber + 1, the hovered
+                ' character itself.
                 For n As Integer = current_ColumnNumber To 1 Step -1
                     myLastCar = currentLine.Substring(n - 1, 1)
                     continuecollect = False
