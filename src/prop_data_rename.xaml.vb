@@ -107,6 +107,7 @@ Public Class prop_data_rename
             ' Text is bound OneTime, so this handler is the only path that writes a new name back.
             If col.Name = sender.Tag Then
                 col.Fun = sender.Text
+                NacitajGatherCols()
                 Exit For
             End If
         Next
