@@ -44,8 +44,7 @@ Public Class prop_data_summarize
                 ' at least five fields. Field 1 is passed as the library and field 0 as the
                 ' command, in the same argument order the F1 lookup uses.
                 If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\fun_All.txt") Then
-                    Dim myStreamReader As System.IO.StreamReader
-                    myStreamReader = New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
+                    Using myStreamReader As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
                     Dim Cline As String
                     'Skip first line, i.e. headers
                     Cline = myStreamReader.ReadLine
@@ -64,7 +63,7 @@ Public Class prop_data_summarize
                         addFun = New R_Functions(Vals(1), Vals(0), Vals(2), Vals(4), CBool(Vals(3)))
                         My.Application.R_Func.Add(addFun)
                     Loop
-                    myStreamReader.Close()
+                    End Using
 
                 End If
                 ' R_Func is application wide, so the file is read once per run and not again for
@@ -416,9 +415,10 @@ Public Class prop_data_summarize
             ' F5 moves to the end of the text and passes the selected text plus line breaks to
             ' Functions.StreamInput.
             If e.KeyCode = Keys.F5 Then
+                Dim selCode As String = myEditor.SelectedText.ToString
                 myEditor.GoEnd()
-                myEditor.InsertText(myEditor.SelectedText.ToString & vbCrLf, True)
-                Functions.StreamInput(myEditor.SelectedText.ToString & vbCrLf)
+                myEditor.InsertText(selCode & vbCrLf, True)
+                Functions.StreamInput(selCode & vbCrLf)
                 Functions.StreamInput(vbCrLf)
 
             End If
@@ -517,9 +517,8 @@ Public Class prop_data_summarize
                 e.ChangedRange.ClearFoldingMarkers()
                 e.ChangedRange.SetFoldingMarkers("{", "}")
                 e.ChangedRange.ClearStyle()
-                ' The lazy match ends at the first line feed, so a comment covers only the rest of
-                ' its own line.
-                e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", RegexOptions.Singleline) 'Comments with #, ending with an Enter
+                ' A comment covers only the rest of its own line.
+                e.ChangedRange.SetStyle(CommentStyle, "#.*$", RegexOptions.Multiline) 'Comments with #
                 e.ChangedRange.SetStyle(OutPutStyle, "^\>.+", RegexOptions.Singleline) 'Output Styles
                 e.ChangedRange.SetStyle(StringStyle, """(.*?)""", RegexOptions.Singleline) 'Strings between ""
                 e.ChangedRange.SetStyle(FunctionStyle2, "[[]|[]]|[(]|[)]|[{]|[}]|[=]|[!]|[%]|[/]|[\]|[|]|[*]|[-]|[,]|[+]|[~]|[:]|[<]|[>]|[@]|[$]|[']|[?]", RegexOptions.Singleline) 'Formatting symbols styles
