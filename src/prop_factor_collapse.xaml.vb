@@ -105,7 +105,7 @@ Public Class prop_factor_collapse
                 If FirstConsoleStart = True Then
 
                     If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\fun_All.txt") Then
-                        Dim reader As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
+                        Using reader As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
                         ' The first line of the file is a header and is skipped.
                         reader.ReadLine()
                         Do
@@ -132,6 +132,7 @@ Public Class prop_factor_collapse
                             My.Application.R_Func.Add(v)
 
                         Loop
+                        End Using
                     End If
                     FirstConsoleStart = False
                 End If
@@ -367,9 +368,10 @@ Public Class prop_factor_collapse
             ' F5 moves to the end, inserts the selected text with a newline, passes it to
             ' StreamInput, and then sends one more bare newline.
             If e.KeyCode = Keys.F5 Then
+                Dim selText As String = myEditor.SelectedText.ToString
                 myEditor.GoEnd()
-                myEditor.InsertText(myEditor.SelectedText.ToString & vbNewLine, True)
-                StreamInput(myEditor.SelectedText.ToString & vbNewLine)
+                myEditor.InsertText(selText & vbNewLine, True)
+                StreamInput(selText & vbNewLine)
                 StreamInput(vbNewLine)
 
 
@@ -451,7 +453,7 @@ Public Class prop_factor_collapse
                 '=========================
                 'Syntax highlighting
                 '=========================
-                e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", RegexOptions.Singleline)
+                e.ChangedRange.SetStyle(CommentStyle, "#.*$", RegexOptions.Multiline)
                 e.ChangedRange.SetStyle(OutPutStyle, "^\>.+", RegexOptions.Singleline)
                 e.ChangedRange.SetStyle(StringStyle, """(.*?)""", RegexOptions.Singleline)
 
@@ -490,7 +492,7 @@ Public Class prop_factor_collapse
                 Dim select_start_line As Integer = CInt(e.Place.iLine)
                 Dim select_start_col As Integer = CInt(e.Place.iChar)
                 Dim mylinetext As String = myEditor.GetLine(select_start_line).Text.ToString
-                Dim last_Stop1 As Integer = -1
+                Dim last_Stop1 As Integer = select_start_col + 1
                 Dim last_Stop2 As Integer = -1
 
                 Dim tx As String
@@ -528,8 +530,8 @@ Public Class prop_factor_collapse
 
                 Next
 
-                ' Both scans must find a character. Hovering the first letter of a word leaves
-                ' last_Stop1 at -1, and only the hovered word is shown as the title.
+                ' The forward scan must find a character. Hovering a delimiter or the end of the
+                ' line leaves last_Stop2 at -1, and only the hovered word is shown as the title.
                 If last_Stop2 > -1 And last_Stop1 > -1 Then
                     ' The backward scan reads the characters before the hovered column and the
                     ' forward scan reads from it on. The word therefore runs from last_Stop1 - 1
