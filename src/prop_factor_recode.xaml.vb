@@ -81,7 +81,7 @@ Partial Public Class prop_factor_recode
                 ' cleared even when the file is missing, so later panels do not retry.
                 If FirstConsoleStart = True Then
                     If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\fun_All.txt") Then
-                        Dim sr As New StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
+                        Using sr As New StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
                         ' The first line is a header and is skipped.
                         sr.ReadLine()
                         Do
@@ -99,6 +99,7 @@ Partial Public Class prop_factor_recode
                             Dim rfun As New R_Functions(arr(1), arr(0), arr(2), arr(4), CBool(arr(3)))
                             My.Application.R_Func.Add(rfun)
                         Loop
+                        End Using
                     End If
                     FirstConsoleStart = False
                 End If
@@ -325,10 +326,10 @@ Partial Public Class prop_factor_recode
             ' TextChanged, which saves empty code.
             If e.KeyCode = Keys.L And e.Modifiers = Keys.Control Then myEditor.Text = ""
             If e.KeyCode = Keys.F5 Then
-                ' GoEnd runs first, so SelectedText is read after the caret has moved to the end.
+                Dim selCode As String = myEditor.SelectedText.ToString
                 myEditor.GoEnd()
-                myEditor.InsertText(myEditor.SelectedText.ToString & vbCrLf, True)
-                StreamInput(myEditor.SelectedText.ToString & vbCrLf)
+                myEditor.InsertText(selCode & vbCrLf, True)
+                StreamInput(selCode & vbCrLf)
                 StreamInput(vbCrLf)
             ElseIf e.KeyCode = Keys.F1 Then
                 Dim col As String = ""
@@ -390,8 +391,7 @@ Partial Public Class prop_factor_recode
                 e.ChangedRange.ClearFoldingMarkers()
                 e.ChangedRange.SetFoldingMarkers("{", "}")
                 e.ChangedRange.ClearStyle()
-                ' The comment pattern needs a line break after the text within the changed range.
-                e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", RegexOptions.Singleline)
+                e.ChangedRange.SetStyle(CommentStyle, "#.*$", RegexOptions.Multiline)
 
                 e.ChangedRange.SetStyle(OutPutStyle, "^\>.+", RegexOptions.Singleline)
 
@@ -446,7 +446,7 @@ Partial Public Class prop_factor_recode
 
                 Dim line As String = myEditor.GetLine(line_no).Text.ToString
                 Dim ch As String
-                Dim StartID As Integer = -1
+                Dim StartID As Integer = line_char + 1
                 Dim EndID As Integer = -1
                 Dim donze = False
 
@@ -482,9 +482,8 @@ Partial Public Class prop_factor_recode
                 Next
 
 
-                ' Both scans must have found a character. Hovering on the first letter of a word
-                ' (a delimiter just before it), or on a delimiter itself, keeps the editor's own
-                ' hovered word as the title.
+                ' The right scan must have found a character. Hovering on a delimiter, or past the
+                ' end of the line, keeps the editor's own hovered word as the title.
                 If EndID > -1 And StartID > -1 Then
 
 
