@@ -66,6 +66,11 @@ Public Class prop_guide_legend
             txt_default_unit.Text = CurrentObject.default_unit
             txt_override_aes.Text = CurrentObject.override_aes
 
+            txt_Title_hjust.Text = CurrentObject.title_hjust
+            txt_Title_vjust.Text = CurrentObject.title_vjust
+            txt_label_hjust.Text = CurrentObject.label_hjust
+            txt_label_vjust.Text = CurrentObject.label_vjust
+
             txt_ncol.Text = CurrentObject.ncol
             txt_nrow.Text = CurrentObject.nrow
             txt_order.Text = CurrentObject.order
