@@ -137,7 +137,8 @@ Public Class prop_labs
             ' CurrentObject.x.
             txt_x.Text = "expression(" & win.ReturnCode & ")"
             ' An expression must not be quoted as text, so AsCharX and the highlight are cleared.
-            ' The handler is called directly, so IsChecked itself is left as it was.
+            ' The box is unchecked as well, so its shown state matches AsCharX.
+            chb_x.IsChecked = False
             chb_x_Unchecked(Nothing, Nothing)
         End If
     End Sub
@@ -150,6 +151,7 @@ Public Class prop_labs
         win.ShowDialog()
         If win.IsApply And win.myeditor.Text <> "" Then
             txt_y.Text = "expression(" & win.ReturnCode & ")"
+            chb_y.IsChecked = False
             chb_y_Unchecked(Nothing, Nothing)
         End If
     End Sub
