@@ -47,9 +47,9 @@ Public Class prop_Pairs
             If mdiag.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 Dim readPiece As DataClass._Pairs
                 Dim myBinaryFormatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-                Dim newPointStream As New System.IO.FileStream(mdiag.FileName, System.IO.FileMode.Open)
-                readPiece = CType(myBinaryFormatter.Deserialize(newPointStream), DataClass._Pairs)
-                newPointStream.Close()
+                Using newPointStream As New System.IO.FileStream(mdiag.FileName, System.IO.FileMode.Open)
+                    readPiece = CType(myBinaryFormatter.Deserialize(newPointStream), DataClass._Pairs)
+                End Using
                 If IsNothing(readPiece) = False Then
                     CurrentPairs.Alpha = readPiece.Alpha
                     CurrentPairs.axisLabels = readPiece.axisLabels
@@ -297,6 +297,10 @@ Public Class prop_Pairs
                 cb_Diag_NA.IsChecked = False
                 btn_Diag_NA.Visibility = Windows.Visibility.Collapsed
             End If
+
+            txt_title.Text = CurrentPairs.title
+            txt_xlab.Text = CurrentPairs.xlab
+            txt_ylab.Text = CurrentPairs.ylab
 
             If CurrentPairs.IsThemeApplied = True Then
                 cb_IsThemeApplied.IsChecked = CurrentPairs.IsThemeApplied
@@ -733,6 +737,7 @@ Public Class prop_Pairs
             Dim diag As New win_PairsPlot_Panel
             diag.ObjParent = CurrentPairs
             diag.CurrentPlot = CurrentPairs.m_IsUpper_Continuous_Plot
+            diag.RefreshPanel()
             diag.Mode = "Upper_Continuous"
             diag.Show()
         Else
