@@ -53,11 +53,11 @@ Public Class prop_scale_x_date
                 s_list.Add("left")
                 s_list.Add("right")
                 cb_position.ItemsSource = s_list
-                ' Any stored value other than "left" selects "right".
-                If CurrentObject.position = "left" Then
-                    cb_position.SelectedIndex = 0
-                Else
+                ' Any stored value other than "right", including an empty one, selects "left".
+                If CurrentObject.position = "right" Then
                     cb_position.SelectedIndex = 1
+                Else
+                    cb_position.SelectedIndex = 0
                 End If
             End If
 
@@ -68,6 +68,8 @@ Public Class prop_scale_x_date
                 img_timezone.Visibility = Windows.Visibility.Collapsed
                 lbl_timezone.Visibility = Windows.Visibility.Collapsed
                 txt_timezone.Visibility = Windows.Visibility.Collapsed
+            Else
+                txt_timezone.Text = CurrentObject.timezone
             End If
 
             ' This must stay last. Filling the boxes above raises TextChanged, and the handlers
