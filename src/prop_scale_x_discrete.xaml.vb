@@ -46,10 +46,10 @@ Class prop_scale_x_discrete
                 s.Add("left")
                 s.Add("right")
                 cb_position.ItemsSource = s
-                If CurrentObject.position = "left" Then
-                    cb_position.SelectedIndex = 0
-                Else
+                If CurrentObject.position = "right" Then
                     cb_position.SelectedIndex = 1
+                Else
+                    cb_position.SelectedIndex = 0
                 End If
             End If
 
