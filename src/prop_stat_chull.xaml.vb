@@ -71,6 +71,8 @@ Public Class prop_stat_chull
                         For iCol As Integer = 0 To My.Application.lst_DataSets(iDS).Columns.Count - 1
                             toCombo2.Add(My.Application.lst_DataSets(iDS).Columns(iCol))
                         Next
+                        Me.cb_X.ItemsSource = Nothing
+                        Me.cb_X.ItemsSource = toCombo2
                         Me.cb_y.ItemsSource = Nothing
                         Me.cb_y.ItemsSource = toCombo2
                         Exit For
