@@ -34,8 +34,8 @@ Public Class prop_stat_cor
             txt_X.Text = CurrentObject.x
             txt_y.Text = CurrentObject.y
             ' Both column lists are first filled from the parent's dataset. The block below then
-            ' replaces only the y list when the layer has its own Data, so the x list always keeps
-            ' the parent's columns. These two blocks must stay in this order.
+            ' replaces both lists when the layer has its own Data. These two blocks must stay in
+            ' this order.
             If CurrentObject.parent.Data <> "" Then
                 For i As Integer = 0 To My.MyWpfExtension.Application.lst_DataSets.Count - 1
                     If My.MyWpfExtension.Application.lst_DataSets(i).Name = CurrentObject.parent.Data Then
@@ -66,6 +66,8 @@ Public Class prop_stat_cor
                         For j As Integer = 0 To My.MyWpfExtension.Application.lst_DataSets(i).Columns.Count - 1
                             lst_data_y.Add(My.MyWpfExtension.Application.lst_DataSets(i).Columns(j))
                         Next
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = lst_data_y
                         cb_y.ItemsSource = Nothing
                         cb_y.ItemsSource = lst_data_y
                         Exit For
