@@ -27,8 +27,8 @@ Public Class prop_stat_ecdf
 
             txt_X.Text = CurrentObject.x
 
-            ' The x column choices come from the parent's data set, not from this layer's own
-            ' Data.
+            ' The x column choices come from the parent's data set, unless this layer has its own
+            ' Data, which replaces them below.
             If CurrentObject.parent.Data <> "" Then
                 For i = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(i).Name = CurrentObject.parent.Data Then
@@ -58,6 +58,8 @@ Public Class prop_stat_ecdf
                         For v = 0 To My.Application.lst_DataSets(i).Columns.Count - 1
                             v_values.Add(My.Application.lst_DataSets(i).Columns(v))
                         Next
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = v_values
                         Exit For
                     End If
                 Next
