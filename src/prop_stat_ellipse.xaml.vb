@@ -60,7 +60,7 @@ Public Class prop_stat_ellipse
             End If
 
 
-            ' When the layer names its own data set, its columns replace only the y picker's list.
+            ' When the layer names its own data set, its columns replace both pickers' lists.
             If CurrentObject.Data <> "" Then
                 For i = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(i).Name = CurrentObject.Data Then
@@ -69,6 +69,8 @@ Public Class prop_stat_ellipse
                         For ii = 0 To My.Application.lst_DataSets(i).Columns.Count - 1
                             lst2.Add(My.Application.lst_DataSets(i).Columns(ii))
                         Next
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = lst2
                         cb_y.ItemsSource = Nothing
                         cb_y.ItemsSource = lst2
                         Exit For
