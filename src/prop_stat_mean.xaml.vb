@@ -62,8 +62,8 @@ Public Class prop_stat_mean
                 Next
             End If
 
-            ' When the layer has its own data, only the y list is replaced with that set's
-            ' columns. The x list keeps the parent's columns.
+            ' When the layer has its own data, both the x and y lists are replaced with that
+            ' set's columns.
             If CurrentObject.Data <> "" Then
                 For i = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets.Item(i).Name = CurrentObject.Data Then
@@ -74,6 +74,9 @@ Public Class prop_stat_mean
                         For j = 0 To My.Application.lst_DataSets.Item(i).Columns.Count - 1
                             lst_colname.Add(My.Application.lst_DataSets.Item(i).Columns(j))
                         Next
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = lst_colname
+
                         cb_y.ItemsSource = Nothing
                         cb_y.ItemsSource = lst_colname
                         Exit For
