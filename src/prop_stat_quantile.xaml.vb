@@ -59,8 +59,7 @@ Public Class prop_stat_quantile
                 Next
             End If
 
-            ' If the layer names its own dataset, only the y list is replaced, so x keeps offering
-            ' the parent's columns.
+            ' If the layer names its own dataset, the x and y lists are replaced with its columns.
             If CurrentObject.Data <> "" Then
                 For j = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(j).Name = CurrentObject.Data Then
@@ -69,6 +68,9 @@ Public Class prop_stat_quantile
                         For i = 0 To My.Application.lst_DataSets(j).Columns.Count - 1
                             tmp1.Add(My.Application.lst_DataSets(j).Columns(i))
                         Next
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = tmp1
+
                         cb_y.ItemsSource = Nothing
                         cb_y.ItemsSource = tmp1
                         Exit For
