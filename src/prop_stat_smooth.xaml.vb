@@ -35,7 +35,7 @@ Public Class prop_stat_smooth
 			txt_y.Text = CurrentObject.y
 
 			' Both x and y lists start from the parent plot's columns. If the layer has its own
-			' data, the next block replaces only the y list, so x keeps the parent's columns.
+			' data, the next block replaces both lists with that dataset's columns.
 			If CurrentObject.parent.Data <> "" Then
 				For i = 0 To My.Application.lst_DataSets.Count - 1
 					If My.Application.lst_DataSets(i).Name = CurrentObject.parent.Data Then
@@ -68,6 +68,9 @@ Public Class prop_stat_smooth
 						For n As Integer = 0 To My.Application.lst_DataSets(i).Columns.Count - 1
 							lst_temp.Add(My.Application.lst_DataSets(i).Columns(n))
 						Next
+						cb_X.ItemsSource = Nothing
+						cb_X.ItemsSource = lst_temp
+
 						cb_y.ItemsSource = Nothing
 						cb_y.ItemsSource = lst_temp
 						Exit For
