@@ -48,7 +48,7 @@ Public Class prop_stat_stars
             txt_y.Text = CurrentObject.y
 
             ' The parent's dataset fills both column lists. The layer's own dataset, handled next,
-            ' then replaces only the y list, so x keeps offering the parent's columns.
+            ' then replaces both lists with its own columns.
             If Not CurrentObject.parent.Data = "" Then
                 For i = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(i).Name = CurrentObject.parent.Data Then
@@ -89,6 +89,8 @@ Public Class prop_stat_stars
 
                         Next
 
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = lst_
                         cb_y.ItemsSource = Nothing
                         cb_y.ItemsSource = lst_
 
