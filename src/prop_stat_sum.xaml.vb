@@ -34,7 +34,7 @@ Public Class prop_stat_sum
 
 
             ' The parent's data set fills both column lists first. If the layer has its own data
-            ' set, only cb_y is replaced below, so cb_X keeps the parent's columns.
+            ' set, both lists are replaced below with that data set's columns.
             If CurrentObject.parent.Data <> "" Then
                 For i = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(i).Name = CurrentObject.parent.Data Then
@@ -61,6 +61,8 @@ Public Class prop_stat_sum
                         For j As Integer = 0 To (My.Application.lst_DataSets(i).Columns.Count - 1)
                             data_list_.Add(My.Application.lst_DataSets(i).Columns(j))
                         Next
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = data_list_
                         cb_y.ItemsSource = Nothing
                         cb_y.ItemsSource = data_list_
                         Exit For
