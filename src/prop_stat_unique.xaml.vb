@@ -52,7 +52,7 @@ Partial Public Class prop_stat_unique
 
 
             ' The parent's data set feeds both the x and y column lists. The layer's own data set,
-            ' handled below, replaces only the y list, so x keeps the parent's columns.
+            ' handled below, replaces both lists.
             If CurrentObject.parent.Data <> "" Then
                 For i = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(i).Name = CurrentObject.parent.Data Then
@@ -87,6 +87,9 @@ Partial Public Class prop_stat_unique
                         For j = 0 To My.Application.lst_DataSets(i).Columns.Count - 1
                             lst_Layers.Add(My.Application.lst_DataSets(i).Columns(j))
                         Next
+
+                        Me.cb_X.ItemsSource = Nothing
+                        Me.cb_X.ItemsSource = lst_Layers
 
                         Me.cb_y.ItemsSource = Nothing
                         Me.cb_y.ItemsSource = lst_Layers
@@ -145,7 +148,7 @@ Partial Public Class prop_stat_unique
     Private Sub cb_Data_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
         If Not firstLoad Then
             If cb_Data.SelectedIndex > -1 Then
-                ' Picking a data set here refills both the x and y lists, unlike the load step.
+                ' Picking a data set here refills both the x and y lists.
                 Me.txt_Data.txt_T.Text = cb_Data.SelectedItem
 
                 Dim lst_Layers As New List(Of String)
