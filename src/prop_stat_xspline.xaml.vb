@@ -63,8 +63,8 @@ Partial Public Class prop_stat_xspline
                 Next
             End If
 
-            ' Runs after the parent block: a layer with its own data keeps x columns from the
-            ' parent's dataset but replaces the y list with its own dataset's columns.
+            ' Runs after the parent block: a layer with its own data replaces both the x and y
+            ' lists with its own dataset's columns.
             If CurrentObject.Data <> "" Then
                 For i = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(i).Name = CurrentObject.Data Then
@@ -76,6 +76,8 @@ Partial Public Class prop_stat_xspline
                             lst_X_y.Add(My.Application.lst_DataSets(i).Columns(k))
                         Next
 
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = lst_X_y
                         cb_y.ItemsSource = Nothing
                         cb_y.ItemsSource = lst_X_y
                         Exit For
