@@ -595,8 +595,12 @@ Public Class prop_theme
 
                 Dim f As New BinaryFormatter
                 Dim s As New FileStream(odlg.FileName, FileMode.Open)
-                Dim loadedTheme = CType(f.Deserialize(s), DataClass.CustomTheme)
-                s.Close()
+                Dim loadedTheme As DataClass.CustomTheme = Nothing
+                Try
+                    loadedTheme = CType(f.Deserialize(s), DataClass.CustomTheme)
+                Finally
+                    s.Close()
+                End Try
                 If Not IsNothing(loadedTheme) Then
                     ' The plot holds CurrentObject itself, so the loaded settings are copied into it
                     ' (parent is a field and stays as it is).
