@@ -17,6 +17,8 @@ Partial Public Class prop_theme_pander
             txt_fc.Mode = "fc"
             txt_fc.txt_T.Text = CurrentObject.fc
 
+            If CurrentObject.nomargin Then chb_nomargin.IsChecked = True Else chb_nomargin.IsChecked = False
+
             ' Setting IsChecked raises Checked or Unchecked, and those handlers ignore it while
             ' firstLoad is True.
             If CurrentObject.gM_ Then chb_gM_.IsChecked = True Else chb_gM_.IsChecked = False
@@ -26,7 +28,7 @@ Partial Public Class prop_theme_pander
 
             txt_gc.Obj = CurrentObject
             txt_gc.Mode = "gc"
-            txt_gc.txt_T.Text = CurrentObject.fc
+            txt_gc.txt_T.Text = CurrentObject.gc
 
             txt_gl.Obj = CurrentObject
             txt_gl.mode = "gl"
