@@ -1,6 +1,7 @@
 Imports System.Windows
 Imports System.Windows.Controls
 Imports System.Windows.Media
+Imports System.Windows.Threading
 
 ''' <summary>
 ''' Dialog that lists named colours and builds a vector expression from the chosen names. After the
@@ -136,8 +137,9 @@ Public Class win_ColorSelection
     End Sub
 
     ''' <summary>
-    ''' ActualHeight only holds the laid-out size once layout has run, which is why the clamp waits
-    ''' for Loaded. It checks the height from that layout pass.
+    ''' ActualHeight only holds the laid-out size once layout has run, which is why the clamp is
+    ''' queued from Loaded to run after the list is filled and laid out. It checks the height from
+    ''' that layout pass.
     ''' </summary>
     Private Sub win_ColorSelection_Loaded(sender As Object, e As RoutedEventArgs) Handles MyBase.Loaded
         Try
@@ -145,12 +147,14 @@ Public Class win_ColorSelection
                 ' With SizeToContent="Height", the window grows to fit every row of the list.
                 ' Beyond 500 it stops following its content, and the ListView's star-sized row
                 ' then gets the remaining space and scrolls.
-                If Me.ActualHeight > 500 Then
-                    ' This must come before setting Height. While SizeToContent is Height, the
-                    ' window keeps sizing itself to content and an explicit Height would not hold.
-                    Me.SizeToContent = Windows.SizeToContent.Manual
-                    Me.Height = 500
-                End If
+                Dispatcher.BeginInvoke(DispatcherPriority.Loaded, New Action(Sub()
+                    If Me.ActualHeight > 500 Then
+                        ' This must come before setting Height. While SizeToContent is Height, the
+                        ' window keeps sizing itself to content and an explicit Height would not hold.
+                        Me.SizeToContent = Windows.SizeToContent.Manual
+                        Me.Height = 500
+                    End If
+                End Sub))
                 ' Cleared whether or not the clamp applied, so a later Loaded never resizes the
                 ' window again.
                 FirstLoad = False
