@@ -65,15 +65,16 @@ Public Class win_DataFilter
             My.Application.R_Func.Clear()
             ' Without fun_All.txt, R_Func holds only the column names added below.
             If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\fun_All.txt") Then
-                Dim sr As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
+                Using sr As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
                 ' The first line is skipped as a header.
                 sr.ReadLine()
                 Do While True
                     Dim data As String = sr.ReadLine
                     If data Is Nothing Then Exit Do
                     ' Fields are tab-separated: 0 command, 1 package, 2 parameters, 3 the fifth
-                    ' constructor value, 4 description. A line with fewer than five fields throws,
-                    ' and the Catch below then also skips the column list and the editor setup.
+                    ' constructor value, 4 description. A line with fewer than five fields, or a
+                    ' flag that cannot be read as Boolean, throws and that line is skipped.
+                    Try
                     Dim res() As String = data.Split(vbTab)
                     ' "NA" fields get defaults, so a function without a signature shows as
                     ' "name()" in tooltips.
@@ -82,7 +83,10 @@ Public Class win_DataFilter
                     If res(3) = "NA" Then res(3) = "FALSE"
                     Dim a As New R_Functions(res(1), res(0), res(2), res(4), res(3))
                     My.Application.R_Func.Add(a)
+                    Catch ex As Exception
+                    End Try
                 Loop
+                End Using
             End If
 
             If IsNothing(ObjData) = False Then
@@ -179,7 +183,7 @@ Public Class win_DataFilter
             End Select
 
             c = CType(System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_KnownFunctions_ForeColor), System.Windows.Media.Color)
-            FunctionStyle.ForeBrush = New System.Drawing.SolidBrush(System.Drawing.Color.Coral)
+            FunctionStyle.ForeBrush = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(c.A, c.R, c.G, c.B))
 
             c = CType(System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_KnownFunctions_BackColor), System.Windows.Media.Color)
             FunctionStyle.BackgroundBrush = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(c.A, c.R, c.G, c.B))
@@ -274,10 +278,10 @@ Public Class win_DataFilter
             End Select
 
             c = CType(System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Output_ForeColor), System.Windows.Media.Color)
-            OutPutStyle.ForeBrush = New System.Drawing.SolidBrush(System.Drawing.Color.Red)
+            OutPutStyle.ForeBrush = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(c.A, c.R, c.G, c.B))
 
             c = CType(System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_Output_BackColor), System.Windows.Media.Color)
-            OutPutStyle.BackgroundBrush = New System.Drawing.SolidBrush(System.Drawing.Color.LightCoral)
+            OutPutStyle.BackgroundBrush = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(c.A, c.R, c.G, c.B))
 
             Select Case My.Application.Faster_Settings.Console_Syntax_Output_FontStyle.ToString
                 Case "System.Windows.Controls.ComboBoxItem: Bold"
@@ -313,10 +317,11 @@ Public Class win_DataFilter
 
                 ' The caret moves to the end first, so the inserted text goes after everything
                 ' already typed.
+                Dim sel As String = myEditor.SelectedText.ToString
                 myEditor.GoEnd()
-                myEditor.InsertText(myEditor.SelectedText.ToString & vbCrLf, True)
+                myEditor.InsertText(sel & vbCrLf, True)
 
-                Functions.StreamInput(myEditor.SelectedText.ToString & vbCrLf)
+                Functions.StreamInput(sel & vbCrLf)
                 Functions.StreamInput(vbCrLf)
 
             ElseIf e.KeyCode = System.Windows.Forms.Keys.F1 Then
@@ -437,7 +442,7 @@ Public Class win_DataFilter
 
                 Dim TMP As String = myEditor.GetLine(LineStart).Text.ToString
                 Dim TMPC As String
-                Dim TMPI As Integer = -1
+                Dim TMPI As Integer = ColStart + 1
                 Dim TMPE As Integer = -1
                 Dim brk As Boolean = False
                 Dim Words As String
@@ -499,9 +504,8 @@ Public Class win_DataFilter
                     If brk = True Then TMPE = i Else Exit For
                 Next
 
-                ' Both scans must find a word character. Hovering a delimiter, column 0 or the
-                ' first character of a word leaves one index at -1, and only the hovered word
-                ' becomes the title.
+                ' Both scans must find a word character. Hovering a delimiter leaves TMPE at -1,
+                ' and only the hovered word becomes the title.
                 If TMPE > -1 And TMPI > -1 Then
 
                     ' The word is cut from both scans. Example: in "x(mean)" hovered at iChar 3,
