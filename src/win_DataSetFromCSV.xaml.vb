@@ -37,8 +37,8 @@ Public Class win_DataSetFromCSV
                     ' being read as escapes.
                     Dim sourceFile As String = open_dlg.FileName.ToString.Replace("\", "/")
                     txt_FileName.Text = sourceFile
-                    ' Setting Text in code does not raise LostFocus, so this name is not stripped
-                    ' of special characters until the box loses focus.
+                    ' Setting Text in code does not raise LostFocus, so this name is stripped of
+                    ' special characters when the box loses focus or when OK is clicked.
                     txt_DatasetName.Text = sourceName
             End Select
         Catch ex As Exception
@@ -55,6 +55,7 @@ Public Class win_DataSetFromCSV
     ''' </summary>
     Private Sub Button_Click_1(sender As Object, e As RoutedEventArgs)
         Try
+            If txt_DatasetName.Text <> "" Then txt_DatasetName_LostFocus(sender, e)
             Dim newName As String = txt_DatasetName.Text.ToString()
 
             If newName = "" Then
@@ -84,8 +85,9 @@ Public Class win_DataSetFromCSV
             Next
 
             Dim ds As New DataSet2(newName)
-            ' The dataset is listed before the import runs; any later exception is swallowed, the
-            ' dataset stays listed and the window stays open.
+            ' The dataset is listed before the import runs. ExecuteInR only sends the script to R:
+            ' an R error shows in the Log panel and the dataset stays listed, so its step can be
+            ' fixed and run again.
             My.Application.lst_DataSets.Add(ds)
 
             Dim csvFile As New CSV(ds)
@@ -116,8 +118,7 @@ Public Class win_DataSetFromCSV
     End Sub
 
     ''' <summary>
-    ''' Enter activates the default OK button without moving focus, so this cleanup may not have run
-    ''' on a typed name.
+    ''' Enter activates the default OK button without moving focus, so OK runs this cleanup too.
     ''' </summary>
     Private Sub txt_DatasetName_LostFocus(sender As Object, e As RoutedEventArgs) Handles txt_DatasetName.LostFocus
         Try
