@@ -49,11 +49,18 @@ Public Class win_DataSetFromDBF
 
 
     ''' <summary>
-    ''' There is no empty-name check here; an empty name is caught only by the LostFocus handler.
+    ''' Runs the LostFocus cleanup first, as a name set by the file dialog or confirmed with Enter
+    ''' never lost focus. An empty name is rejected here as well as by the LostFocus handler.
     ''' </summary>
     Private Sub Button_Click_1(sender As Object, e As RoutedEventArgs)
         Try
+            If txt_DatasetName.Text <> "" Then txt_DatasetName_LostFocus(sender, e)
             Dim newName As String = txt_DatasetName.Text.ToString()
+            If newName = "" Then
+                MessageBox.Show("Define new dataset name.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+                txt_DatasetName.Focus()
+                Return
+            End If
 
             For Each item In My.Application.lst_DataSets
                 If item.Name = newName Then
@@ -75,8 +82,8 @@ Public Class win_DataSetFromDBF
             Next
 
             Dim ds As New DataSet2(newName)
-            ' The dataset is listed before the import; if anything below throws, the exception is
-            ' swallowed and the dataset stays listed.
+            ' The dataset is listed before the import. ExecuteInR only sends the script to R: an R
+            ' error shows in the Log panel and the dataset stays listed, so its step can be fixed.
             My.Application.lst_DataSets.Add(ds)
 
             Dim dbfFile As New dbf(ds)
