@@ -96,8 +96,8 @@ Public Class win_DataSetFromODBC
             Next
 
             ' The dataset is added to lst_DataSets before the connection and query are attached
-            ' and run. If ExecuteInR throws, the new entry stays in the list and the window stays
-            ' open.
+            ' and run. ExecuteInR only sends the script to R: an R error (a wrong connection string)
+            ' shows in the Log panel and the entry stays listed, so its step can be fixed.
             Dim sourceDataSet As New DataProcClass.DataSet2(newDatasetName)
             My.Application.lst_DataSets.Add(sourceDataSet)
 
@@ -360,11 +360,11 @@ Public Class win_DataSetFromODBC
 
             Dim regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software")
             If regKey IsNot Nothing Then
-                regKey = regKey.OpenSubKey("ODBC")
+                regKey = OpenSubKeyAndClose(regKey, "ODBC")
                 If regKey IsNot Nothing Then
-                    regKey = regKey.OpenSubKey("ODBCINST.INI")
+                    regKey = OpenSubKeyAndClose(regKey, "ODBCINST.INI")
                     If regKey IsNot Nothing Then
-                        regKey = regKey.OpenSubKey("ODBC Drivers")
+                        regKey = OpenSubKeyAndClose(regKey, "ODBC Drivers")
                         If regKey IsNot Nothing Then
                             For Each driver In regKey.GetValueNames()
                                 result.Add(driver)
@@ -394,13 +394,13 @@ Public Class win_DataSetFromODBC
 
             Dim regKey As RegistryKey = Registry.LocalMachine.OpenSubKey("Software")
             If regKey IsNot Nothing Then
-                regKey = regKey.OpenSubKey("Wow6432Node")
+                regKey = OpenSubKeyAndClose(regKey, "Wow6432Node")
                 If regKey IsNot Nothing Then
-                    regKey = regKey.OpenSubKey("ODBC")
+                    regKey = OpenSubKeyAndClose(regKey, "ODBC")
                     If regKey IsNot Nothing Then
-                        regKey = regKey.OpenSubKey("ODBCINST.INI")
+                        regKey = OpenSubKeyAndClose(regKey, "ODBCINST.INI")
                         If regKey IsNot Nothing Then
-                            regKey = regKey.OpenSubKey("ODBC Drivers")
+                            regKey = OpenSubKeyAndClose(regKey, "ODBC Drivers")
                             If regKey IsNot Nothing Then
                                 For Each driver In regKey.GetValueNames()
                                     result.Add(driver)
@@ -419,6 +419,17 @@ Public Class win_DataSetFromODBC
 
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' Opens the named subkey of parent and closes parent.
+    ''' </summary>
+    Private Shared Function OpenSubKeyAndClose(parent As RegistryKey, name As String) As RegistryKey
+        Try
+            Return parent.OpenSubKey(name)
+        Finally
+            parent.Close()
+        End Try
     End Function
 
     ''' <summary>
@@ -542,8 +553,12 @@ Public Class win_DataSetFromODBC
                 Dim str As FileStream = New FileStream(fileDialog.FileName, FileMode.Open)
                 ' Deserialize returns Object, which is converted to ODCBconn here; the binder has
                 ' already rejected any other type.
-                Dim ODCBconn As ODCBconn = binary.Deserialize(str)
-                str.Close()
+                Dim ODCBconn As ODCBconn
+                Try
+                    ODCBconn = binary.Deserialize(str)
+                Finally
+                    str.Close()
+                End Try
 
                 If Not IsNothing(ODCBconn) Then
                     ' Only fields that are not Nothing overwrite the current text. An empty string
