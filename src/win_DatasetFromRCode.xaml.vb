@@ -79,17 +79,16 @@ Public Class win_DatasetFromRCode
         Try
             If FirstConsoleStart Then
                 If System.IO.File.Exists(My.Application.Info.DirectoryPath + "\fun_All.txt") Then
-                    Dim sr As New IO.StreamReader(My.Application.Info.DirectoryPath + "\fun_All.txt")
+                    Using sr As New IO.StreamReader(My.Application.Info.DirectoryPath + "\fun_All.txt")
                     sr.ReadLine() 'skips the header
                     Do
                         Dim lineOutput = sr.ReadLine()
                         If lineOutput Is Nothing Then Exit Do
                         ' Each row is tab-separated with at least five cells: command, package,
                         ' parameters, then the fourth and fifth constructor values in swapped
-                        ' order. A shorter row throws, and the outer Catch then leaves
-                        ' FirstConsoleStart True. The next window then reads the file again on top
-                        ' of the rows already added.
+                        ' order. A shorter row is skipped.
                         Dim Subs As String() = lineOutput.Split(vbTab)
+                        If Subs.Length < 5 Then Continue Do
                         ' Cells reading "NA" are replaced. Empty parameters become "()" so Command
                         ' + Parameters always reads as a call, e.g. "ls()".
                         If Subs(2) = "NA" Then Subs(2) = "()"
@@ -98,6 +97,7 @@ Public Class win_DatasetFromRCode
                         Dim acfun As New R_Functions(Subs(1), Subs(0), Subs(2), Subs(4), Subs(3))
                         My.Application.R_Func.Add(acfun)
                     Loop
+                    End Using
                 End If
                 ' FirstConsoleStart is shared, so the file is read into My.Application.R_Func once
                 ' for all windows.
@@ -311,9 +311,10 @@ Public Class win_DatasetFromRCode
             End If
 
             If e.KeyCode = Forms.Keys.F5 Then
+                Dim stSelected As String = myEditor.SelectedText.ToString()
                 myEditor.GoEnd()
-                myEditor.InsertText(myEditor.SelectedText.ToString() + vbCrLf, True)
-                StreamInput(myEditor.SelectedText.ToString() + vbCrLf)
+                myEditor.InsertText(stSelected + vbCrLf, True)
+                StreamInput(stSelected + vbCrLf)
                 StreamInput(vbCrLf)
             ElseIf e.KeyCode = Forms.Keys.F1 Then
             Dim stFunction As String = ""
@@ -380,9 +381,7 @@ Public Class win_DatasetFromRCode
                 ' The whole changed range is cleared and restyled on every edit, with the styles
                 ' set in the order below.
                 e.ChangedRange.ClearStyle()
-                ' The pattern needs a line break after the comment text, so a comment on the final
-                ' line without one stays unstyled.
-                e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", RegexOptions.Singleline)
+                e.ChangedRange.SetStyle(CommentStyle, "#.*$", RegexOptions.Multiline)
                 e.ChangedRange.SetStyle(OutPutStyle, "^\>.+", RegexOptions.Singleline)
                 e.ChangedRange.SetStyle(StringStyle, """(.*?)""", RegexOptions.Singleline)
                 e.ChangedRange.SetStyle(FunctionStyle2, "[[]|[]]|[(]|[)]|[{]|[}]|[=]|[!]|[%]|[/]|[\]|[|]|[*]|[-]|[,]|[+]|[~]|[:]|[<]|[>]|[@]|[$]|[']|[?]", RegexOptions.Singleline)
@@ -425,12 +424,12 @@ Public Class win_DatasetFromRCode
                 Dim stLineText As String = myEditor.GetLine(iLine).Text.ToString
                 Dim FoundChar As String
                 Dim iPosEnd As Integer = -1
-                Dim iPosStart As Integer = -1
+                Dim iPosStart As Integer = iChar + 1
                 Dim found As Boolean = False
 
                 ' Walks left from the hovered position over characters outside the delimiter set.
-                ' iPosStart ends as the 1-based index of the word's first character, or stays -1
-                ' when iChar is 0.
+                ' iPosStart ends as the 1-based index of the word's first character, or stays
+                ' iChar + 1 when iChar is 0 or the word's first character.
                 For i As Integer = iChar To 1 Step -1
                     FoundChar = stLineText.Substring(i - 1, 1)
                     found = False
@@ -517,9 +516,9 @@ Public Class win_DatasetFromRCode
                 End If
             Next
         
-            ' The dataset joins lst_DataSets before R runs. If ExecuteInR throws, the Catch
-            ' swallows it, the window stays open and dt stays in the list, so retrying with the
-            ' same name is rejected as a duplicate.
+            ' The dataset joins lst_DataSets before R runs. ExecuteInR only sends the script to R:
+            ' an R error shows in the Log panel and dt stays listed, so its step can be fixed and
+            ' run again.
             Dim dt As New DataProcClass.DataSet2(DatasetName)
             My.Application.lst_DataSets.Add(dt)
             Dim clp As New DataProcClass.custom(dt)
