@@ -12,14 +12,14 @@ Partial Public Class win_PairsPlot_Panel
     ''' </summary>
     Private Sub lst_PlotObjects_SelectionChanged(sender As Object, e As SelectionChangedEventArgs)
 
-        ' Any exception raised while building or binding an editor ends the handler silently. A
+        ' Any exception raised while building or binding an editor ends the handler with a message. A
         ' failed CType cast is one such exception. Because the panel is cleared before any branch
         ' runs, it then stays empty rather than showing a partly built editor.
         Try
 
-            ' The handler returns before the panel is cleared. When the selection becomes empty,
-            ' for example after the selected item is removed, the last editor therefore stays on
-            ' screen and stays bound to its element.
+            ' The handler returns before the panel is cleared, so an empty selection leaves the last
+            ' editor on screen. A removal empties the selection through RefreshPanel, which then
+            ' replaces that editor.
             If IsNothing(lst_PlotObjects.SelectedItem) Then Exit Sub
 
 
@@ -2430,7 +2430,7 @@ Partial Public Class win_PairsPlot_Panel
 
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
 
 
