@@ -58,7 +58,12 @@ Public Class win_DataSetFromXL
             Dim DataSetName As String = txt_DatasetName.Text.ToString
 
             ' The name must not match any dataset or plot name. The match is exact and
-            ' case-sensitive, and an empty name is not refused.
+            ' case-sensitive. An empty name is refused.
+            If DataSetName = "" Then
+                MessageBox.Show("Define a name for your new dataset.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+                txt_DatasetName.Focus()
+                Exit Sub
+            End If
             For Each ds As Object In My.Application.lst_DataSets
                 If ds.Name = DataSetName Then
                     MessageBox.Show("Your new dataset must have unique name.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
@@ -79,13 +84,14 @@ Public Class win_DataSetFromXL
 
             If txt_Sheet.Text = "" Then
                 MessageBox.Show("Define sheet name or index from that you want to read your data.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
-                txt_DatasetName.Focus()
-                txt_DatasetName.SelectAll()
+                txt_Sheet.Focus()
+                txt_Sheet.SelectAll()
                 Exit Sub
             End If
 
-            ' The dataset is added to lst_DataSets before ExecuteInR runs. If that call throws,
-            ' the empty Catch leaves the dataset listed and the window open.
+            ' The dataset is added to lst_DataSets before ExecuteInR runs, which only sends the
+            ' script to R: an R error shows in the Log panel and the dataset stays listed, so its
+            ' step can be fixed and run again.
             Dim ds1 As New DataSet2(DataSetName)
             My.Application.lst_DataSets.Add(ds1)
             Dim exc As New excel(ds1)
