@@ -182,8 +182,8 @@ Public Class win_Geofacet_definition
                         mrow.Add(irow)
                         mcol.Add(icol)
                         ' Code and name are wrapped in double quotes to form R string literals.
-                        mcode.Add("""" & icode & """")
-                        mname.Add("""" & iname & """")
+                        mcode.Add("""" & icode.Replace("\", "\\").Replace("""", "\""") & """")
+                        mname.Add("""" & iname.Replace("\", "\\").Replace("""", "\""") & """")
                     Else
                         ' The message uses the 1-based sheet row.
                         MessageBox.Show("Missing data in row " & (i + 1) & ".", "Error")
