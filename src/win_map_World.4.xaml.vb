@@ -508,9 +508,9 @@ Partial Public Class win_Map_World
                     Exit Sub
                 End If
 
-                ' The dataset is registered before its map object is built and rendered. An
-                ' exception after this point leaves it in lst_DataSets under the new name, so
-                ' retrying with that name fails the uniqueness check.
+                ' The dataset is registered before its map object is built and rendered.
+                ' ExecuteInR only sends the script to R: an R error shows in the Log panel and the
+                ' dataset stays listed, so its step can be fixed and run again.
                 Dim ds2 As New DataProcClass.DataSet2(new_name)
                 My.Application.lst_DataSets.Add(ds2)
 
