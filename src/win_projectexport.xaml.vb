@@ -65,13 +65,14 @@ Public Class win_ProjectExport
             ' only after the file has been read without error.
             If FirstConsoleStart = True Then
                 If System.IO.File.Exists(My.Application.Info.DirectoryPath + "\fun_All.txt") = True Then
-                    Dim myreader As System.IO.StreamReader = New System.IO.StreamReader(My.Application.Info.DirectoryPath + "\fun_All.txt")
+                    Using myreader As System.IO.StreamReader = New System.IO.StreamReader(My.Application.Info.DirectoryPath + "\fun_All.txt")
                     ' The first line is a header and is skipped.
                     myreader.ReadLine()
                     Do
                         Dim ro As R_Functions
                         Dim line As String = myreader.ReadLine
                         If line Is Nothing Then Exit Do
+                        Try
                         Dim raid() As String = line.Split(vbTab)
                         ' "NA" is replaced so CBool gets "FALSE" instead of failing, and
                         ' parameters always have at least "()" to append after the command.
@@ -79,11 +80,14 @@ Public Class win_ProjectExport
                         If raid(4) = "NA" Then raid(4) = ""
                         If raid(3) = "NA" Then raid(3) = "FALSE"
                         ' Columns are 0 command, 1 library, 2 parameters, 3 flag, 4 description. A
-                        ' line with fewer than five tab fields throws here, which ends the whole
-                        ' Loaded handler. No script is inserted and FirstConsoleStart stays True.
+                        ' line with fewer than five tab fields, or a flag CBool cannot read,
+                        ' throws here and that line is skipped.
                         ro = New R_Functions(raid(1), raid(0), raid(2), raid(4), CBool(raid(3)))
                         My.Application.R_Func.Add(ro)
+                        Catch exLine As Exception
+                        End Try
                     Loop
+                    End Using
                 End If
                 FirstConsoleStart = False
             End If
@@ -348,11 +352,12 @@ Public Class win_ProjectExport
             If e.KeyCode = System.Windows.Forms.Keys.F5 Then
                 ' The caret moves to the end first, so the inserted text is appended after the
                 ' script and not inside it.
+                Dim SelectedCode As String = myEditor.SelectedText.ToString
                 myEditor.GoEnd() 'GoEnd
 
                 'Buil SelectText
-                myEditor.InsertText(myEditor.SelectedText.ToString + vbCrLf, True)
-                StreamInput(myEditor.SelectedText.ToString + vbCrLf)
+                myEditor.InsertText(SelectedCode + vbCrLf, True)
+                StreamInput(SelectedCode + vbCrLf)
                 StreamInput(vbCrLf)
 
 
@@ -448,7 +453,7 @@ Public Class win_ProjectExport
 
                 ''''Colorcode
 
-                e.changedRange.SetStyle(CommentStyle, "#(.*?)[\n]", System.Text.RegularExpressions.RegexOptions.Singleline) 'Comments
+                e.changedRange.SetStyle(CommentStyle, "#.*$", System.Text.RegularExpressions.RegexOptions.Multiline) 'Comments
                 e.changedRange.SetStyle(OutPutStyle, "^\>.+", System.Text.RegularExpressions.RegexOptions.Singleline) 'Output
                 ' Only double-quoted strings are matched, and the lazy match stops at the next
                 ' quote.
@@ -513,7 +518,7 @@ Public Class win_ProjectExport
                 Dim FoundetString As String
 
                 'LowestPosition Left
-                For i = TmpPos To 1 Step -1
+                For i = Math.Min(TmpPos + 1, YourLine.Length) To 1 Step -1
                     LowestLetter = YourLine.Substring(i - 1, 1)
                     LetterFoundet = False
                     Select Case LowestLetter
