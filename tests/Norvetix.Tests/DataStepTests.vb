@@ -130,6 +130,10 @@ Public Class DataStepTests
         ' {1,2,3,4,6} against {3,4,5}: 3,4 | 1..6 | 8 rows | 1,2,6 | 5.
         Assert.Equal({"2", "6", "8", "3", "1"}, sets.Select(Function(d) R.Report(d)(6)).ToArray())
         Assert.Equal("5", Prw(sets(4))("a"))
+        ' Switching setdiff's order marks its dataset for a rerun, as a run marks it done.
+        sets(3).Updated = False
+        sets(3).Objects(1).Mode = "yx"
+        Assert.True(sets(3).Updated)
 
         ' With no y, "yx" writes the same call as "xy": R misses y, not the dataset.
         Dim e As P.DataSet2 = Src("js_e", "data.frame(a=1)")

@@ -189,6 +189,18 @@ Public Class LayerTests
         Dim robust As New DataClass.stat_smooth()
         plot.Objects.Add(robust) : robust.parent = plot
         robust.y = "y" : robust.method = "rlm" : robust.na_rm = True
+        ' geom_label with a position and no nudges: the position is written. geom_text with both
+        ' nudges: the nudges alone (R rejects a position beside them).
+        Dim lbl As New DataClass.geom_label(plot)
+        plot.Objects.Add(lbl) : lbl.parent = plot
+        lbl.aes.y = "y" : lbl.aes.label = """L""" : lbl.position.position = "nudge" : lbl.position.Pos_Nudge_x = "0.5"
+        Dim txt As New DataClass.geom_text(plot)
+        plot.Objects.Add(txt) : txt.parent = plot
+        txt.aes.y = "y" : txt.aes.label = """T""" : txt.nudge_x = "2" : txt.nudge_y = "1"
+        ' A stat drawn with the mosaic geometry offers ggmosaic's aesthetics (not in Debian: code only).
+        Dim mosaic As New DataClass.stat_identity()
+        mosaic.m_geom.Name = "mosaic" : mosaic.m_geom.fill = "g" : mosaic.m_geom.g_isAES_fill = True
+        Assert.Contains("aes(fill=g)", mosaic.RCode)
         Dim before As String = plot.RCode
         plot.IsInteractive = True
         Dim code As String = plot.RCode
@@ -205,12 +217,14 @@ Public Class LayerTests
             "invisible(layer_data(lt_set, 3))" & vbLf &
             "tips <- unlist(lapply(plotly::plotly_build(plotly::ggplotly(lt_set, tooltip=""text""))$x$data, function(t) t$text))" & vbLf &
             "cat(""tooltips:"", intersect(tips, d$g), ""\n"")" & vbLf &
-            "cat(""rlm rows:"", nrow(suppressWarnings(layer_data(lt_set, 5))) > 0, ""\n"")" & vbLf)
+            "cat(""rlm rows:"", nrow(suppressWarnings(layer_data(lt_set, 5))) > 0, ""\n"")" & vbLf &
+            "cat(""label/text x from:"", min(layer_data(lt_set, 6)$x), min(layer_data(lt_set, 7)$x), ""\n"")" & vbLf)
         Assert.Contains("counts: 90", res.Output)
         Assert.Contains("heights: 0.5 " & vbLf, res.Output)
         Assert.DoesNotContain("stat_smooth", res.Errors)
         Assert.Contains("tooltips: a b c", res.Output)
         Assert.Contains("rlm rows: TRUE", res.Output)
+        Assert.Contains("label/text x from: 1.5 3 " & vbLf, res.Output)
     End Sub
 
 End Class

@@ -135,8 +135,9 @@ Public Class PlotTests
         RenderAll("sc_data", "", plots)
     End Sub
 
-    ' Scale settings: scale_alpha_manual at its defaults gives values= (R needs them), and the
-    ' viridis direction follows the panel's "reversed" box (default: the lowest y dark purple).
+    ' Scale settings: scale_alpha_manual at its defaults gives values= (R needs them), the
+    ' viridis direction follows the panel's "reversed" box (default: the lowest y dark purple), and
+    ' the discrete x and y scales at their defaults keep R's missing value as na.value.
     <Fact>
     Public Sub ScaleAlphaManualAndViridisDirection()
         Dim am = NewPlot("sm_alpha", "sm_data", {New DataClass.scale_alpha_manual()})
@@ -145,10 +146,13 @@ Public Class PlotTests
         vd.Colour = "y"
         Dim vr = NewPlot("sm_virrev", "sm_data", {New DataClass.scale_colour_viridis() With {.direction = "True"}})
         vr.Colour = "y"
+        Dim dc = NewPlot("sm_disc", "sm_data", {New DataClass.scale_x_discrete(), New DataClass.scale_y_discrete()})
+        dc.x = "g" : dc.y = "g"
         ' Row 1 has the lowest y.
         RenderAll("sm_data", "stopifnot(identical(sort(unique(ggplot_build(sm_alpha)$data[[1]]$alpha)), c(0.1, 1)))" & vbCrLf &
                   "stopifnot(substr(ggplot_build(sm_vir)$data[[1]]$colour[1], 1, 7) == ""#440154"")" & vbCrLf &
-                  "stopifnot(substr(ggplot_build(sm_virrev)$data[[1]]$colour[1], 1, 7) == ""#FDE725"")" & vbCrLf, {am, vd, vr})
+                  "stopifnot(substr(ggplot_build(sm_virrev)$data[[1]]$colour[1], 1, 7) == ""#FDE725"")" & vbCrLf &
+                  "stopifnot(is.na(sm_disc$scales$get_scales(""x"")$na.value), is.na(sm_disc$scales$get_scales(""y"")$na.value))" & vbCrLf, {am, vd, vr, dc})
     End Sub
 
     ' Job: coords and facets. Each coord_* and facet_* of the ribbon at its defaults (an empty facet
