@@ -642,7 +642,6 @@ Public Class prop_Table
         Try
             Dim curDialog As System.Windows.Forms.OpenFileDialog = New System.Windows.Forms.OpenFileDialog
             Dim curFormatter As System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-            Dim curStream As System.IO.FileStream
             Dim curTable As DataClass.Table
 
 
@@ -655,9 +654,9 @@ Public Class prop_Table
 
             If curDialog.ShowDialog = Forms.DialogResult.OK Then
                 curFormatter = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-                curStream = New System.IO.FileStream(curDialog.FileName, IO.FileMode.Open)
-                curTable = CType(curFormatter.Deserialize(curStream), DataClass.Table)
-                curStream.Close()
+                Using curStream As New System.IO.FileStream(curDialog.FileName, IO.FileMode.Open)
+                    curTable = CType(curFormatter.Deserialize(curStream), DataClass.Table)
+                End Using
 
                 If Not IsNothing(curTable) Then
                     ' Load Properties
