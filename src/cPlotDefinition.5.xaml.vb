@@ -26,8 +26,8 @@ Partial Public Class cPlotDefinition
     ''' </summary>
     Private Sub lst_DataObjects_SelectionChanged(sender As Object, e As Controls.SelectionChangedEventArgs)
 
-        ' A failed CType or a throwing panel constructor ends up in the empty Catch before Child
-        ' is assigned. The panel stays cleared and nothing is reported to the user.
+        ' A failed CType or a throwing panel constructor ends up in the Catch before Child is
+        ' assigned, which shows the message. The panel stays cleared.
         Try
 
             ' This returns before the panel is cleared, so with nothing selected the current child
@@ -480,7 +480,7 @@ Partial Public Class cPlotDefinition
                 End Select
             End If
         Catch ex As Exception
-
+            System.Windows.MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
 
