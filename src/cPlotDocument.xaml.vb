@@ -18,6 +18,7 @@ Public Class cPlotDocument
     Private ScallingFactor As Double = 1
     Private Resolution As Integer = 96
     Public pnl 'AvalonDoc
+    Private st As MediaPlayer
 
     Sub New()
 
@@ -179,8 +180,11 @@ Public Class cPlotDocument
                                   ' notice below.
                                   File.Delete(FileName)
                                   If My.Application.Norvetix_settings.Sound_Plot Then
-                                      Dim st As New MediaPlayer
-                                      st.Open(New System.Uri(Path.Combine(My.Application.Info.DirectoryPath, "beep-Dataset.wav")))
+                                      If st Is Nothing Then
+                                          st = New MediaPlayer
+                                          st.Open(New System.Uri(Path.Combine(My.Application.Info.DirectoryPath, "beep-Dataset.wav")))
+                                      End If
+                                      st.Position = TimeSpan.Zero
                                       st.Play()
                                   End If
                                   Me.Cursor = Cursors.Arrow
