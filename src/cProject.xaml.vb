@@ -16,6 +16,7 @@ Public Class cProject
     ''' handlers do nothing.
     ''' </summary>
     Dim FirstLoad As Boolean = True
+    Private player As MediaPlayer
     ''' <summary>
     ''' Row item for the columns list. Name and Format are bound directly, while Img and Color are
     ''' derived from Format.
@@ -140,8 +141,11 @@ Public Class cProject
                                      ' The sound file is looked up in the application directory
                                      ' and played only when Sound_Dataset is on.
                                      If My.Application.Norvetix_settings.Sound_Dataset Then
-                                         Dim player As New MediaPlayer
-                                         player.Open(New Uri(IO.Path.Combine(My.Application.Info.DirectoryPath, "beep-Dataset.wav")))
+                                         If player Is Nothing Then
+                                             player = New MediaPlayer
+                                             player.Open(New Uri(IO.Path.Combine(My.Application.Info.DirectoryPath, "beep-Dataset.wav")))
+                                         End If
+                                         player.Position = TimeSpan.Zero
                                          player.Play()
                                      End If
 
