@@ -239,10 +239,10 @@ Public Class prop_csv
         ' One handler serves several menu items. The class name comes from the clicked item's Tag.
         Dim newClass = ""
         newClass = """" & sender.Tag & """"
-        ' If the text is already a c(...) list, the new class is added before the closing
+        ' If the text is already a non-empty c(...) list, the new class is added before the closing
         ' parenthesis. For example, c("numeric") becomes c("numeric", "character"). Any other text
         ' is replaced by a new one-item list.
-        If txt_col_classes.Text.StartsWith("c(") And txt_col_classes.Text.EndsWith(")") Then
+        If txt_col_classes.Text.StartsWith("c(") AndAlso txt_col_classes.Text.EndsWith(")") AndAlso txt_col_classes.Text.Substring(2, txt_col_classes.Text.Length - 3).Trim() <> "" Then
             txt_col_classes.Text = txt_col_classes.Text.Substring(0, txt_col_classes.Text.Length - 1) & ", " & newClass & ")"
         Else
             txt_col_classes.Text = "c(" & newClass & ")"
