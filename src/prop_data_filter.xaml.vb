@@ -80,7 +80,7 @@ Public Class prop_data_filter
                 ' load. FirstConsoleStart is cleared even when the file is absent.
                 If FirstConsoleStart = True Then
                     If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\fun_All.txt") Then
-                        Dim fun_IDs As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
+                        Using fun_IDs As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
                         ' The first line is a header and is skipped.
                         fun_IDs.ReadLine()
                         Dim str As String
@@ -91,8 +91,9 @@ Public Class prop_data_filter
 
                             ' Fields are tab-separated: 0 command, 1 package, 2 parameters, 3 a
                             ' TRUE/FALSE flag, 4 description. The constructor takes the package
-                            ' first. A line with fewer than five fields throws, which ends the
-                            ' load through the outer Catch.
+                            ' first. A line with fewer than five fields, or a flag CBool cannot
+                            ' read, throws and that line is skipped.
+                            Try
                             Dim myargument() As String = str.Split(vbTab)
 
                             ' "NA" marks a missing value. It is replaced so the parameters always
@@ -104,8 +105,11 @@ Public Class prop_data_filter
 
                             Dim FunctionObject As New R_Functions(myargument(1), myargument(0), myargument(2), myargument(4), CBool(myargument(3)))
                             My.Application.R_Func.Add(FunctionObject)
+                            Catch ex As Exception
+                            End Try
 
                         Loop
+                        End Using
 
                     End If
                     FirstConsoleStart = False
@@ -410,10 +414,11 @@ Public Class prop_data_filter
 
             If e.KeyCode = System.Windows.Forms.Keys.F5 Then
 
+                Dim selCode As String = myEditor.SelectedText.ToString
                 myEditor.GoEnd()
-                myEditor.InsertText(myEditor.SelectedText.ToString & vbCrLf, True)
+                myEditor.InsertText(selCode & vbCrLf, True)
 
-                StreamInput(myEditor.SelectedText.ToString & vbCrLf)
+                StreamInput(selCode & vbCrLf)
                 StreamInput(vbCrLf)
 
             ElseIf e.KeyCode = System.Windows.Forms.Keys.F1 Then
@@ -510,9 +515,7 @@ Public Class prop_data_filter
 
                 e.ChangedRange.ClearStyle()
 
-                ' The pattern needs a line break after the comment text. A comment on the range's
-                ' last line without one stays unstyled.
-                e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", RegexOptions.Singleline)
+                e.ChangedRange.SetStyle(CommentStyle, "#.*$", RegexOptions.Multiline)
                 ' Without Multiline, ^ matches only at the start of the changed range. Singleline
                 ' lets .+ run across line breaks to the range's end.
                 e.ChangedRange.SetStyle(OutPutStyle, "^\>.+", RegexOptions.Singleline)
