@@ -44,11 +44,11 @@ Partial Public Class prop_scale_x_continuous
                 positions.Add("left")
                 positions.Add("right")
                 cb_position.ItemsSource = positions
-                ' Any value other than "left" selects "right".
-                If (CurrentObject.position = "left") Then
-                    cb_position.SelectedIndex = 0
-                Else
+                ' Any value other than "right", including an empty one, selects "left".
+                If (CurrentObject.position = "right") Then
                     cb_position.SelectedIndex = 1
+                Else
+                    cb_position.SelectedIndex = 0
                 End If
             End If
 
