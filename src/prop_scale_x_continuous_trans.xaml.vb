@@ -45,10 +45,10 @@ Class prop_scale_x_continuous_trans
                 al.Add("left")
                 al.Add("right")
                 cb_position.ItemsSource = al
-                If CurrentObject.position = "left" Then
-                    cb_position.SelectedIndex = 0
-                Else
+                If CurrentObject.position = "right" Then
                     cb_position.SelectedIndex = 1
+                Else
+                    cb_position.SelectedIndex = 0
                 End If
             End If
 
