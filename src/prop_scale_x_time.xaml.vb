@@ -50,12 +50,12 @@ Class prop_scale_x_time
                 cblist.Add("right")
                 cb_position.ItemsSource = cblist
 
-                ' Any value other than "left" selects "right". If the type matches neither branch,
-                ' the combo box stays empty.
-                If CurrentObject.position = "left" Then
-                    cb_position.SelectedIndex = 0
-                Else
+                ' Any value other than "right", including an empty one, selects "left". If the type
+                ' matches neither branch, the combo box stays empty.
+                If CurrentObject.position = "right" Then
                     cb_position.SelectedIndex = 1
+                Else
+                    cb_position.SelectedIndex = 0
                 End If
 
             End If
