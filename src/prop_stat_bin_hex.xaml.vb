@@ -57,8 +57,7 @@ Public Class prop_stat_bin_hex
 
 
             End If
-            ' When the layer has its own dataset, only the y list is rebuilt from it; x keeps the
-            ' columns of the parent's dataset.
+            ' When the layer has its own dataset, both lists are rebuilt from it.
             If Not CurrentObject.Data = "" Then
                 For i As Integer = 0 To My.Application.lst_DataSets.Count - 1
 
@@ -70,6 +69,8 @@ Public Class prop_stat_bin_hex
                         For cc As Integer = 0 To My.Application.lst_DataSets(i).Columns.Count - 1
                             lstC.Add(My.Application.lst_DataSets(i).Columns(cc))
                         Next
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = lstC
 
                         cb_y.ItemsSource = Nothing
                         cb_y.ItemsSource = lstC
