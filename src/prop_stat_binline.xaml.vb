@@ -57,20 +57,21 @@ Public Class prop_stat_binline
             End If
 
 
-            ' This must run after the parent block: a layer dataset replaces only the y column
-            ' list, while x keeps the parent's columns.
+            ' This must run after the parent block: a layer dataset replaces both column lists.
             If CurrentObject.Data <> "" Then
                 For i As Integer = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(i).Name = CurrentObject.Data Then
                         If IsNothing(My.Application.lst_DataSets(i).Columns) Then
                             Exit For
                         Else
-                            'Columns list for Y
+                            'Columns list for X and Y
                             Dim temp_list As New List(Of String)
                             For j As Integer = 0 To My.Application.lst_DataSets(i).Columns.Count - 1
                                 temp_list.Add(My.Application.lst_DataSets(i).Columns(j))
                             Next
 
+                            cb_X.ItemsSource = Nothing
+                            cb_X.ItemsSource = temp_list
                             cb_y.ItemsSource = Nothing
                             cb_y.ItemsSource = temp_list
 
