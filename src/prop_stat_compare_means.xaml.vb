@@ -63,7 +63,7 @@ Public Class prop_stat_compare_means
                 'get dataset
                 For i = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(i).Name = CurrentObject.Data Then
-                        'set cb_y to the column of that dataset
+                        'set cb_X and cb_y to the columns of that dataset
                         If IsNothing(My.Application.lst_DataSets(i).Columns) = True Then
                             Exit For
                         End If
@@ -72,6 +72,8 @@ Public Class prop_stat_compare_means
                         For y = 0 To My.Application.lst_DataSets(i).Columns.Count - 1
                             cb_list.Add(My.Application.lst_DataSets(i).Columns(y))
                         Next
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = cb_list
                         cb_y.ItemsSource = Nothing
                         cb_y.ItemsSource = cb_list
 
