@@ -49,8 +49,7 @@ Public Class prop_stat_identity
                     End If
                 Next
             End If
-            ' When the layer names its own data set, its columns replace the parent's in the Y
-            ' list.
+            ' When the layer names its own data set, its columns replace the parent's in both lists.
             If CurrentObject.Data <> "" Then
                 For K As Integer = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(K).Name = CurrentObject.Data Then
@@ -59,6 +58,8 @@ Public Class prop_stat_identity
                         For L As Integer = 0 To My.Application.lst_DataSets(K).Columns.Count - 1
                             temp2.Add(My.Application.lst_DataSets(K).Columns(L))
                         Next
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = temp2
                         cb_y.ItemsSource = Nothing
                         cb_y.ItemsSource = temp2
                         Exit For
