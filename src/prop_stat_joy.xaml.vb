@@ -78,6 +78,8 @@ Public Class prop_stat_joy
                         For j = 0 To My.Application.lst_DataSets(i).Columns.Count - 1
                             li_stringx.Add(My.Application.lst_DataSets(i).Columns(j))
                         Next
+                        cb_X.ItemsSource = Nothing
+                        cb_X.ItemsSource = li_stringx
 
                         cb_y.ItemsSource = Nothing
                         cb_y.ItemsSource = li_stringx
