@@ -65,8 +65,7 @@ Public Class prop_stat_ydensity
             End If
 
 
-            ' This runs after the parent block, so the layer's own data set replaces the x column
-            ' list. The y list keeps the parent's columns.
+            ' This runs after the parent block, so the layer's own data set replaces both column lists.
             If CurrentObject.Data = "" = False Then
                 For i = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(i).Name = CurrentObject.Data Then
@@ -79,6 +78,8 @@ Public Class prop_stat_ydensity
                         Next
                         cb_X.ItemsSource = Nothing
                         cb_X.ItemsSource = lst_c
+                        cb_y.ItemsSource = Nothing
+                        cb_y.ItemsSource = lst_c
                         Exit For
                     End If
                 Next
