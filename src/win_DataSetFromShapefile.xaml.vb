@@ -40,6 +40,11 @@ Public Class win_DataSetFromShapefile
   Private Sub Button_Click_1(sender As Object, e As RoutedEventArgs)
     Try
       Dim newName As String = txt_DatasetName.Text.ToString()
+      If newName = "" Then
+        MessageBox.Show("Define new dataset name.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+        txt_DatasetName.Focus()
+        Return
+      End If
 
       ' Datasets and plots share one name space.
       If Not IsNameUnique(newName) Then
