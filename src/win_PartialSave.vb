@@ -34,10 +34,13 @@ Public Class win_PartialSave
                     Dim myProject As New DataClass.App_Project()
                     myProject.DataSets.AddRange(myDataSetList.SelectedItems)
                     myProject.Plots.AddRange(myPlotsList.SelectedItems)
-                    Dim Str_Save As New IO.FileStream(SaveFile, IO.FileMode.Create)
                     Dim Writer As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-                    Writer.Serialize(Str_Save, myProject)
-                    Str_Save.Close()
+                    Using Ms As New IO.MemoryStream()
+                        Writer.Serialize(Ms, myProject)
+                        Using Str_Save As New IO.FileStream(SaveFile, IO.FileMode.Create)
+                            Ms.WriteTo(Str_Save)
+                        End Using
+                    End Using
 
                     'Update the recent file list
                     Dim win As MainWindow = CType(My.Application.MainWindow, MainWindow)
@@ -163,7 +166,7 @@ Public Class win_PartialSave
                 MessageBox.Show("Select at least one dataset or visual", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
             End If
         Catch ex As System.Exception
-
+            MessageBox.Show(ex.Message, "Error", MessageBoxButton.OK, MessageBoxImage.Error)
         End Try
     End Sub
 
