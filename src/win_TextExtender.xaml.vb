@@ -53,16 +53,16 @@ Public Class win_TextExtender
             ' not picked up.
             If FirstConsoleStart = True Then
                 If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\fun_All.txt") = True Then
-                    Dim tStream As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
+                    Using tStream As New System.IO.StreamReader(My.Application.Info.DirectoryPath & "\fun_All.txt")
                     ' Skips the header row.
                     tStream.ReadLine()
 
                     While True
                         Dim t As String = tStream.ReadLine
                         If t Is Nothing = True Then Exit While
-                        ' Tab-separated. A line with fewer than five columns throws here, and the
-                        ' outer Catch then skips the remaining lines, the FirstConsoleStart reset
-                        ' and Load_Editor.
+                        ' Tab-separated. A line with fewer than five columns, or a flag CBool
+                        ' cannot read, throws here and that line is skipped.
+                        Try
                         Dim b = t.Split(vbTab)
                         ' An "NA" parameter list becomes "()", so a tooltip still shows a call
                         ' such as "mean()".
@@ -72,7 +72,10 @@ Public Class win_TextExtender
                         If b(3) = "NA" Then b(3) = "FALSE"
                         Dim R_Functions As New R_Functions(b(1), b(0), b(2), b(4), CBool(b(3)))
                         My.Application.R_Func.Add(R_Functions)
+                        Catch ex As Exception
+                        End Try
                     End While
+                    End Using
                 End If
 
                 FirstConsoleStart = False
@@ -143,7 +146,7 @@ Public Class win_TextExtender
             End Select
 
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_KnownFunctions_ForeColor)
-            FunctionStyle.ForeBrush = (New System.Drawing.SolidBrush(System.Drawing.Color.Coral))
+            FunctionStyle.ForeBrush = (New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(Col.A, Col.R, Col.G, Col.B)))
             Col = System.Windows.Media.ColorConverter.ConvertFromString(My.Application.Faster_Settings.Console_Syntax_KnownFunctions_BackColor)
             FunctionStyle.BackgroundBrush = (New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(Col.A, Col.R, Col.G, Col.B)))
 
@@ -288,9 +291,7 @@ Public Class win_TextExtender
             ' Clears every style in the range, including link styling, which the delayed handler
             ' then reapplies.
             e.ChangedRange.ClearStyle()
-            ' The match must end at a newline, so a "#" comment with no line break after it in the
-            ' range is not coloured.
-            e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", RegexOptions.Singleline)
+            e.ChangedRange.SetStyle(CommentStyle, "#.*$", RegexOptions.Multiline)
             ' Lazy matching keeps two strings on one line separate. Singleline lets a string span
             ' lines. Single quotes are not matched here; the apostrophe is in the operator list
             ' below.
