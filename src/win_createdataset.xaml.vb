@@ -234,7 +234,13 @@ Public Class win_CreateDataSet
 
     Private Sub btn_Apply_Click(sender As Object, e As RoutedEventArgs) Handles btn_Apply.Click
         Try
+            If txt_DataSetName.Text <> "" Then txt_DataSetName_LostFocus(sender, e)
             Dim NewName As String = txt_DataSetName.Text.ToString
+            If NewName = "" Then
+                MessageBox.Show("Define new dataset name.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+                txt_DataSetName.Focus()
+                Exit Sub
+            End If
 
             ' The name must differ from every existing dataset and plot. The comparison is
             ' case-sensitive.
