@@ -75,10 +75,7 @@ Public Class win_PlotMath
                 ' Clears the old styles from the changed range before restyling it, so text that
                 ' no longer matches a pattern loses its colour.
                 e.ChangedRange.ClearStyle(New FastColoredTextBoxNS.Style() {})
-                ' The lazy match stops at the first line break, so a comment is styled only when a
-                ' newline follows it. A comment on the last line with no trailing newline stays
-                ' unstyled.
-                e.ChangedRange.SetStyle(CommentStyle, "#(.*?)[\n]", RegexOptions.Singleline)
+                e.ChangedRange.SetStyle(CommentStyle, "#.*$", RegexOptions.Multiline)
                 ' Singleline lets a quoted string run across lines. The lazy match pairs each
                 ' opening quote with the next one. For example, group("(",list(a, b),"]") yields
                 ' the strings "(" and "]".
