@@ -414,7 +414,7 @@ Public Class prop_data_filter
 
             If e.KeyCode = System.Windows.Forms.Keys.F5 Then
 
-                Dim selCode As String = myEditor.SelectedText.ToString
+                Dim selCode As String = myEditor.SelectedText
                 myEditor.GoEnd()
                 myEditor.InsertText(selCode & vbCrLf, True)
 

@@ -387,7 +387,7 @@ Public Class prop_data_mutate
             End If
 
             If e.KeyCode = Windows.Forms.Keys.F5 Then
-                Dim selCode As String = myEditor.SelectedText.ToString
+                Dim selCode As String = myEditor.SelectedText
                 myEditor.GoEnd()
                 myEditor.InsertText(selCode & vbNewLine, True)
                 StreamInput(selCode & vbNewLine)

@@ -261,7 +261,7 @@ Partial Public Class prop_data_r
             ' SelectedText is read before GoEnd. StreamInput is then called twice: first with
             ' the selection text and a line break, then with a bare CRLF.
             If e.KeyCode = Windows.Forms.Keys.F5 Then
-                Dim mySelectedText As String = myEditor.SelectedText.ToString
+                Dim mySelectedText As String = myEditor.SelectedText
                 myEditor.GoEnd()
                 myEditor.InsertText(mySelectedText & vbCrLf, True)
                 StreamInput(mySelectedText & ControlChars.NewLine)

@@ -136,6 +136,6 @@ Public Class prop_data_separate_rows
         End If
         mysubform.myEditor.Text = Temp
         mysubform.ShowDialog()
-        If mysubform.isApply Then Me.txt_sep.Text = """" & Functions.RecodeRegEx(mysubform.myEditor.Text.ToString().Replace(vbNewLine, " ")) & """"
+        If mysubform.isApply Then Me.txt_sep.Text = """" & Functions.RecodeRegEx(mysubform.myEditor.Text.Replace(vbNewLine, " ")) & """"
     End Sub
 End Class

@@ -415,7 +415,7 @@ Public Class prop_data_summarize
             ' F5 moves to the end of the text and passes the selected text plus line breaks to
             ' Functions.StreamInput.
             If e.KeyCode = Keys.F5 Then
-                Dim selCode As String = myEditor.SelectedText.ToString
+                Dim selCode As String = myEditor.SelectedText
                 myEditor.GoEnd()
                 myEditor.InsertText(selCode & vbCrLf, True)
                 Functions.StreamInput(selCode & vbCrLf)

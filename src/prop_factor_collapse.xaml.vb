@@ -368,7 +368,7 @@ Public Class prop_factor_collapse
             ' F5 moves to the end, inserts the selected text with a newline, passes it to
             ' StreamInput, and then sends one more bare newline.
             If e.KeyCode = Keys.F5 Then
-                Dim selText As String = myEditor.SelectedText.ToString
+                Dim selText As String = myEditor.SelectedText
                 myEditor.GoEnd()
                 myEditor.InsertText(selText & vbNewLine, True)
                 StreamInput(selText & vbNewLine)

@@ -326,7 +326,7 @@ Partial Public Class prop_factor_recode
             ' TextChanged, which saves empty code.
             If e.KeyCode = Keys.L And e.Modifiers = Keys.Control Then myEditor.Text = ""
             If e.KeyCode = Keys.F5 Then
-                Dim selCode As String = myEditor.SelectedText.ToString
+                Dim selCode As String = myEditor.SelectedText
                 myEditor.GoEnd()
                 myEditor.InsertText(selCode & vbCrLf, True)
                 StreamInput(selCode & vbCrLf)

@@ -317,7 +317,7 @@ Public Class win_DataFilter
 
                 ' The caret moves to the end first, so the inserted text goes after everything
                 ' already typed.
-                Dim sel As String = myEditor.SelectedText.ToString
+                Dim sel As String = myEditor.SelectedText
                 myEditor.GoEnd()
                 myEditor.InsertText(sel & vbCrLf, True)
 

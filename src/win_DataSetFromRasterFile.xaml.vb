@@ -54,7 +54,7 @@ Public Class win_DataSetFromRasterFile
     ''' </summary>
     Private Sub Button_Click_1(sender As Object, e As RoutedEventArgs)
         Try
-            Dim newName As String = txt_DatasetName.Text.ToString()
+            Dim newName As String = txt_DatasetName.Text
             If newName = "" Then
                 MessageBox.Show("Define new dataset name.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
                 txt_DatasetName.Focus()

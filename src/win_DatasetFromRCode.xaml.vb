@@ -311,7 +311,7 @@ Public Class win_DatasetFromRCode
             End If
 
             If e.KeyCode = Forms.Keys.F5 Then
-                Dim stSelected As String = myEditor.SelectedText.ToString()
+                Dim stSelected As String = myEditor.SelectedText
                 myEditor.GoEnd()
                 myEditor.InsertText(stSelected + vbCrLf, True)
                 StreamInput(stSelected + vbCrLf)

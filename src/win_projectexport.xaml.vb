@@ -352,7 +352,7 @@ Public Class win_ProjectExport
             If e.KeyCode = System.Windows.Forms.Keys.F5 Then
                 ' The caret moves to the end first, so the inserted text is appended after the
                 ' script and not inside it.
-                Dim SelectedCode As String = myEditor.SelectedText.ToString
+                Dim SelectedCode As String = myEditor.SelectedText
                 myEditor.GoEnd() 'GoEnd
 
                 'Buil SelectText

@@ -52,8 +52,7 @@ Public Class win_switch_geometry
         Try
             If lst_Geoms.SelectedIndex < 0 Then Exit Sub
             Dim myDef As cPlotDefinition = CType(My.Application.MainWindow, MainWindow).myPlotDefinition
-            Dim t As Type = GetType(DataClass).GetNestedType(lst_Geoms.SelectedItem.ToString)
-            newGeom = Activator.CreateInstance(t, New Object() {myDef.CurrentPlot})
+            newGeom = Activator.CreateInstance(GetType(DataClass).GetNestedType(lst_Geoms.SelectedItem.ToString), New Object() {myDef.CurrentPlot})
             Try
                 newGeom.aes.Data = oldGeom.aes.Data
                 newGeom.aes.DataFilter = oldGeom.aes.DataFilter
