@@ -446,13 +446,13 @@ Public Class RConsole
                 Dim _string As String
                 Dim Char_End As Integer = Char_Start + 1
                 Dim Output As Integer = -1
-                Dim Found_Double As Boolean = False
+                Dim isWordChar As Boolean = False
 
                 ' Walks left while the character before i is not a delimiter. Char_End ends as the
                 ' 1-based start of the word, or iChar + 1 if iChar is the word's first character.
                 For i As Integer = Char_Start To 1 Step -1
                     _string = Str_Selected.Substring(i - 1, 1)
-                    Found_Double = False
+                    isWordChar = False
                     Select Case _string
                         Case " "
                         Case "="
@@ -473,19 +473,19 @@ Public Class RConsole
                         Case "~"
                         Case "^"
                         Case Else
-                            Found_Double = True
+                            isWordChar = True
                     End Select
-                    If Not Found_Double Then
+                    If Not isWordChar Then
                         Exit For
                     End If
                     Char_End = i
                 Next
-                Found_Double = False
+                isWordChar = False
                 ' Walks right from iChar. Output ends as the 0-based index of the word's last
                 ' character, or -1 if iChar is on a delimiter or past the line end.
                 For i As Integer = Char_Start To Str_Selected.Length - 1 Step 1
                     _string = Str_Selected.Substring(i, 1)
-                    Found_Double = False
+                    isWordChar = False
                     Select Case _string
                         Case " "
                         Case "="
@@ -506,9 +506,9 @@ Public Class RConsole
                         Case "~"
                         Case "^"
                         Case Else
-                            Found_Double = True
+                            isWordChar = True
                     End Select
-                    If Not Found_Double Then
+                    If Not isWordChar Then
                         Exit For
                     End If
                     Output = i
@@ -774,13 +774,13 @@ Public Class RConsole
                 Dim str_Selected As String = myEditor2.GetLineText(Line_Selected).ToString
                 Dim _string As String
                 Dim Char_Start As Integer = 0
-                Dim Found_Double As Boolean = False
+                Dim isWordChar As Boolean = False
                 ' Walks left from the caret while the character before i is not a delimiter.
                 ' Char_Start ends as the 1-based start, or 0 if the caret follows a delimiter or
                 ' sits at column 0.
                 For i As Integer = Char_Selected To 1 Step -1
                     _string = str_Selected.Substring(i - 1, 1)
-                    Found_Double = False
+                    isWordChar = False
                     Select Case _string
                         Case " "
                         Case "="
@@ -801,9 +801,9 @@ Public Class RConsole
                         Case "~"
                         Case "^"
                         Case Else
-                            Found_Double = True
+                            isWordChar = True
                     End Select
-                    If Not Found_Double Then
+                    If Not isWordChar Then
                         Exit For
                     End If
                     Char_Start = i
@@ -845,11 +845,11 @@ Public Class RConsole
                 Dim _string As String
                 Dim Char_End As Integer = Char_Start + 1
                 Dim Output As Integer = -1
-                Dim Found_Double As Boolean = False
+                Dim isWordChar As Boolean = False
 
                 For i As Integer = Char_Start To 1 Step -1
                     _string = Str_Selected.Substring(i - 1, 1)
-                    Found_Double = False
+                    isWordChar = False
                     Select Case _string
                         Case " "
                         Case "="
@@ -870,17 +870,17 @@ Public Class RConsole
                         Case "~"
                         Case "^"
                         Case Else
-                            Found_Double = True
+                            isWordChar = True
                     End Select
-                    If Not Found_Double Then
+                    If Not isWordChar Then
                         Exit For
                     End If
                     Char_End = i
                 Next
-                Found_Double = False
+                isWordChar = False
                 For i As Integer = Char_Start To Str_Selected.Length - 1 Step 1
                     _string = Str_Selected.Substring(i, 1)
-                    Found_Double = False
+                    isWordChar = False
                     Select Case _string
                         Case " "
                         Case "="
@@ -901,9 +901,9 @@ Public Class RConsole
                         Case "~"
                         Case "^"
                         Case Else
-                            Found_Double = True
+                            isWordChar = True
                     End Select
-                    If Not Found_Double Then
+                    If Not isWordChar Then
                         Exit For
                     End If
                     Output = i

@@ -438,13 +438,13 @@ Public Class prop_data_summarize
                 Dim current As String
                 Dim last_found = 0
 
-                Dim control As Boolean = False
+                Dim isWordChar As Boolean = False
 
                 ' The scan goes left from the caret until it meets a delimiter. "." and ":" are
                 ' not delimiters, so names like na.omit or dplyr::first are read as one word.
                 For i As Integer = i_char To 1 Step -1
                     current = temp_str.Substring(i - 1, 1)
-                    control = False
+                    isWordChar = False
                     Select Case current
                         Case " "
                         Case "="
@@ -464,10 +464,10 @@ Public Class prop_data_summarize
                         Case "\"
                         Case "~"
                         Case "^"
-                        Case Else : control = True
+                        Case Else : isWordChar = True
                     End Select
 
-                    If control = False Then
+                    If isWordChar = False Then
                         Exit For
                     End If
 
@@ -562,11 +562,11 @@ Public Class prop_data_summarize
                 Dim current As String
                 Dim last_found = -1
 
-                Dim control As Boolean = False
+                Dim isWordChar As Boolean = False
 
                 For i As Integer = i_char To 1 Step -1
                     current = temp_str.Substring(i - 1, 1)
-                    control = False
+                    isWordChar = False
                     Select Case current
                         Case " "
                         Case "="
@@ -586,10 +586,10 @@ Public Class prop_data_summarize
                         Case "\"
                         Case "~"
                         Case "^"
-                        Case Else : control = True
+                        Case Else : isWordChar = True
                     End Select
 
-                    If control = False Then
+                    If isWordChar = False Then
                         Exit For
                     End If
 
@@ -599,13 +599,13 @@ Public Class prop_data_summarize
 
                 Dim next_found = -1
 
-                control = False
+                isWordChar = False
 
                 ' next_found stays -1 when the character at the hover point is itself a delimiter,
                 ' and then no package tooltip is shown.
                 For i As Integer = i_char To temp_str.Length - 1
                     current = temp_str.Substring(i, 1)
-                    control = False
+                    isWordChar = False
                     Select Case current
                         Case " "
                         Case "="
@@ -625,10 +625,10 @@ Public Class prop_data_summarize
                         Case "\"
                         Case "~"
                         Case "^"
-                        Case Else : control = True
+                        Case Else : isWordChar = True
                     End Select
 
-                    If control = False Then
+                    If isWordChar = False Then
                         Exit For
                     End If
 

@@ -382,19 +382,19 @@ Public Class prop_factor_collapse
                 Dim mylinetext As String = myEditor.GetLineText(currRowPos).ToString
                 Dim last_Stop As Integer = 0
                 Dim tx As String
-                Dim flag_stop As Boolean = False
+                Dim isWordChar As Boolean = False
                 ' With the caret at column 0 the loop does not run, selcmd stays empty and nothing
                 ' is inserted.
                 For index As Integer = currColPos To 1 Step -1
 
                     tx = mylinetext.Substring(index - 1, 1)
-                    flag_stop = False
+                    isWordChar = False
                     Select Case tx
                         Case " ", "=", "(", ")", ",", "+", "-", "/", "*", "[", "]", "{", "}", "#", "|", "\", "~", "^"
                         Case Else
-                            flag_stop = True
+                            isWordChar = True
                     End Select
-                    If flag_stop = False Then
+                    If isWordChar = False Then
                         Exit For
                     End If
                     last_Stop = index
@@ -496,34 +496,34 @@ Public Class prop_factor_collapse
                 Dim last_Stop2 As Integer = -1
 
                 Dim tx As String
-                Dim flag_stop As Boolean = False
+                Dim isWordChar As Boolean = False
 
                 For index As Integer = select_start_col To 1 Step -1
                     tx = mylinetext.Substring(index - 1, 1)
-                    flag_stop = False
+                    isWordChar = False
                     Select Case tx
                         Case " ", "=", "(", ")", ",", "+", "-", "/", "*", "[", "]", "{", "}", "#", "|", "\", "~", "^"
                         Case Else
-                            flag_stop = True
+                            isWordChar = True
                     End Select
-                    If flag_stop = False Then
+                    If isWordChar = False Then
                         Exit For
                     End If
                     last_Stop1 = index
 
                 Next
-                flag_stop = False
+                isWordChar = False
 
                 For index As Integer = select_start_col To mylinetext.Length - 1
 
                     tx = mylinetext.Substring(index, 1)
-                    flag_stop = False
+                    isWordChar = False
                     Select Case tx
                         Case " ", "=", "(", ")", ",", "+", "-", "/", "*", "[", "]", "{", "}", "#", "|", "\", "~", "^"
                         Case Else
-                            flag_stop = True
+                            isWordChar = True
                     End Select
-                    If flag_stop = False Then
+                    If isWordChar = False Then
                         Exit For
                     End If
                     last_Stop2 = index

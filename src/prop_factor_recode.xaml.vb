@@ -339,19 +339,19 @@ Partial Public Class prop_factor_recode
                 Dim ch As String
                 Dim StartID As Integer = 0
 
-                Dim donze = False
+                Dim isWordChar = False
                 ' StartID ends as the 1-based position where the word starts. For "x = mean(" with
                 ' the caret before "(" (iChar 8), StartID is 5 and col becomes "mean".
                 For i As Integer = line_char To 1 Step -1
                     ch = line.Substring(i - 1, 1)
-                    donze = False
+                    isWordChar = False
 
                     Select Case ch
                         Case " ", "=", "(", ")", ",", "+", "-", "/", "*", "[", "]", "{", "}", "#", "|", "\", "~", "^"
                         Case Else
-                            donze = True
+                            isWordChar = True
                     End Select
-                    If donze = False Then Exit For
+                    If isWordChar = False Then Exit For
                     StartID = i
                 Next
                 ' StartID stays 0 when the caret is at the line start or right after a delimiter,
@@ -448,36 +448,36 @@ Partial Public Class prop_factor_recode
                 Dim ch As String
                 Dim StartID As Integer = line_char + 1
                 Dim EndID As Integer = -1
-                Dim donze = False
+                Dim isWordChar = False
 
 
                 ' Walks left from the hover position over non-delimiter characters. Dots, quotes
                 ' and letters all count as word characters, so "stats.median" stays one word.
                 For i As Integer = line_char To 1 Step -1
                     ch = line.Substring(i - 1, 1)
-                    donze = False
+                    isWordChar = False
 
                     Select Case ch
                         Case " ", "=", "(", ")", ",", "+", "-", "/", "*", "[", "]", "{", "}", "#", "|", "\", "~", "^"
                         Case Else
-                            donze = True
+                            isWordChar = True
                     End Select
-                    If donze = False Then Exit For
+                    If isWordChar = False Then Exit For
                     StartID = i
                 Next
 
 
-                donze = False
+                isWordChar = False
                 For i As Integer = line_char To line.Length - 1
                     ch = line.Substring(i, 1)
-                    donze = False
+                    isWordChar = False
 
                     Select Case ch
                         Case " ", "=", "(", ")", ",", "+", "-", "/", "*", "[", "]", "{", "}", "#", "|", "\", "~", "^"
                         Case Else
-                            donze = True
+                            isWordChar = True
                     End Select
-                    If donze = False Then Exit For
+                    If isWordChar = False Then Exit For
                     EndID = i
                 Next
 

@@ -334,13 +334,13 @@ Public Class win_DataFilter
                 Dim TMP As String = myEditor.GetLineText(LineStart).ToString
                 Dim TMPC As String
                 Dim TMPI As Integer = 0
-                Dim brk As Boolean = False
+                Dim inWord As Boolean = False
                 ' This scans left from the caret and stops at the first delimiter listed below.
                 ' ".", "$", "<", ">", "!", "&", ":" and quotes are not delimiters, so "as.Date" or
                 ' "df$x" is read as one word.
                 For i As Integer = ColStart To 1 Step -1
                     TMPC = TMP.Substring(i - 1, 1)
-                    brk = False
+                    inWord = False
                     Select Case TMPC
                         Case " "
                         Case "="
@@ -361,9 +361,9 @@ Public Class win_DataFilter
                         Case "~"
                         Case "^"
                         Case Else
-                            brk = True
+                            inWord = True
                     End Select
-                    If brk = True Then TMPI = i Else Exit For
+                    If inWord = True Then TMPI = i Else Exit For
                 Next
 
                 ' TMPI is the 1-based column of the word's first character, so the length is
@@ -444,12 +444,12 @@ Public Class win_DataFilter
                 Dim TMPC As String
                 Dim TMPI As Integer = ColStart + 1
                 Dim TMPE As Integer = -1
-                Dim brk As Boolean = False
+                Dim inWord As Boolean = False
                 Dim Words As String
                 'get start
                 For i As Integer = ColStart To 1 Step -1
                     TMPC = TMP.Substring(i - 1, 1)
-                    brk = False
+                    inWord = False
                     Select Case TMPC
                         Case " "
                         Case "="
@@ -470,15 +470,15 @@ Public Class win_DataFilter
                         Case "~"
                         Case "^"
                         Case Else
-                            brk = True
+                            inWord = True
                     End Select
-                    If brk = True Then TMPI = i Else Exit For
+                    If inWord = True Then TMPI = i Else Exit For
                 Next
                 'get end
-                brk = False
+                inWord = False
                 For i As Integer = ColStart To TMP.Length - 1
                     TMPC = TMP.Substring(i, 1)
-                    brk = False
+                    inWord = False
                     Select Case TMPC
                         Case " "
                         Case "="
@@ -499,9 +499,9 @@ Public Class win_DataFilter
                         Case "~"
                         Case "^"
                         Case Else
-                            brk = True
+                            inWord = True
                     End Select
-                    If brk = True Then TMPE = i Else Exit For
+                    If inWord = True Then TMPE = i Else Exit For
                 Next
 
                 ' Both scans must find a word character. Hovering a delimiter leaves TMPE at -1,
