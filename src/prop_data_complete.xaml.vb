@@ -31,15 +31,15 @@ Public Class prop_data_complete
     Private Sub prop_data_complete_Loaded(sender As Object, e As RoutedEventArgs) Handles MyBase.Loaded
 
         If firstLoad Then
-            Dim found As Integer = 0
-            found = CurrentObject.parent.Objects.IndexOf(CurrentObject)
-            ' A found value of 0 (first step) or -1 (not in the list) means there is no earlier
+            Dim currentIndex As Integer = 0
+            currentIndex = CurrentObject.parent.Objects.IndexOf(CurrentObject)
+            ' A currentIndex of 0 (first step) or -1 (not in the list) means there is no earlier
             ' step, so both lists stay empty.
-            If found > 0 Then
+            If currentIndex > 0 Then
                 Dim neviem As Integer
                 ' Walk backwards to the nearest enabled step that produced columns; disabled or
                 ' empty steps are skipped.
-                For i As Integer = found - 1 To 0 Step -1
+                For i As Integer = currentIndex - 1 To 0 Step -1
                     If CurrentObject.parent.Objects(i).IsEnabled And CurrentObject.parent.Objects(i).Info.Final_Columns.Count > 0 Then
                         neviem = i
                         Exit For

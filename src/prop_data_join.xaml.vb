@@ -86,24 +86,25 @@ Public Class prop_data_join
             'y variables
             '--Find x datasource
             Dim lst_xvariables As New List(Of String)
-            Dim _xsource_index As Integer = 0
+            Dim currentIndex As Integer = 0
 
             ' Columns for the x side come from the nearest earlier step that is enabled and has
             ' final columns. If this step is first (0) or not in the list (-1), cb_x_id gets no
             ' items.
-            _xsource_index = CurrentObject.parent.Objects.IndexOf(CurrentObject)
-            If _xsource_index > 0 Then
-                Dim ycheck As Integer = 0
-                ' If no earlier step qualifies, ycheck stays 0 and step 0's columns are listed.
-                For y = _xsource_index - 1 To 0 Step -1
+            currentIndex = CurrentObject.parent.Objects.IndexOf(CurrentObject)
+            If currentIndex > 0 Then
+                Dim xSourceIndex As Integer = 0
+                ' If no earlier step qualifies, xSourceIndex stays 0 and step 0's columns are
+                ' listed.
+                For y = currentIndex - 1 To 0 Step -1
                     If CurrentObject.parent.Objects(y).IsEnabled And CurrentObject.parent.Objects(y).Info.Final_Columns.Count > 0 Then
-                        ycheck = y
+                        xSourceIndex = y
                         Exit For
                     Else
                     End If
                 Next
-                For i As Integer = 0 To CurrentObject.parent.Objects(ycheck).Info.Final_Columns.count - 1
-                    lst_xvariables.Add(CurrentObject.parent.Objects(ycheck).Info.Final_Columns(i))
+                For i As Integer = 0 To CurrentObject.parent.Objects(xSourceIndex).Info.Final_Columns.count - 1
+                    lst_xvariables.Add(CurrentObject.parent.Objects(xSourceIndex).Info.Final_Columns(i))
                 Next
                 cb_x_id.ItemsSource = lst_xvariables
             End If

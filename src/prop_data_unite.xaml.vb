@@ -24,27 +24,27 @@ Public Class prop_data_unite
                 Me.chb_remove.IsChecked = False
             End If
 
-            Dim C As Integer = 0
-            C = Me.CurrentObject.parent.Objects.IndexOf(Me.CurrentObject)
-            Dim po As Integer
+            Dim currentIndex As Integer = 0
+            currentIndex = Me.CurrentObject.parent.Objects.IndexOf(Me.CurrentObject)
+            Dim sourceIndex As Integer
             ' For the first step there is no earlier step, so the list stays empty.
-            If C > 0 Then
+            If currentIndex > 0 Then
 
                 'zistujem previous objects
-                For I As Integer = C - 1 To 0 Step -1
+                For I As Integer = currentIndex - 1 To 0 Step -1
                     If Me.CurrentObject.parent.Objects(I).IsEnabled And Me.CurrentObject.parent.Objects(I).Info.Final_Columns.Count > 0 Then
-                        po = I
+                        sourceIndex = I
                         Exit For
                     End If
                 Next
 
                 'pridavam gather headingy
-                For I As Integer = 0 To Me.CurrentObject.parent.Objects(po).Info.Final_Columns.count - 1
+                For I As Integer = 0 To Me.CurrentObject.parent.Objects(sourceIndex).Info.Final_Columns.count - 1
                     ' Final_Columns and Final_ColumnsDef are read by the same index, so they must
                     ' stay parallel.
-                    Me.Cols.Add(New DataProcClass.CheckedColumn(Me.CurrentObject.parent.Objects(po).Info.Final_Columns(I), Me.CurrentObject.parent.Objects(po).Info.Final_ColumnsDef(I)))
+                    Me.Cols.Add(New DataProcClass.CheckedColumn(Me.CurrentObject.parent.Objects(sourceIndex).Info.Final_Columns(I), Me.CurrentObject.parent.Objects(sourceIndex).Info.Final_ColumnsDef(I)))
                     For J As Integer = 0 To Me.CurrentObject.cols.Count - 1
-                        If Me.CurrentObject.cols(J) = Me.CurrentObject.parent.Objects(po).Info.Final_Columns(I) Then
+                        If Me.CurrentObject.cols(J) = Me.CurrentObject.parent.Objects(sourceIndex).Info.Final_Columns(I) Then
                             Me.Cols(Me.Cols.Count - 1).Checked = True
                         End If
                     Next

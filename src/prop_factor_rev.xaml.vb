@@ -24,22 +24,23 @@ Public Class prop_factor_rev
 
 
             Dim lst As New List(Of String)
-            Dim edge As Integer = 0
+            Dim currentIndex As Integer = 0
 
-            edge = CurrentObject.parent.Objects.IndexOf(CurrentObject)
+            currentIndex = CurrentObject.parent.Objects.IndexOf(CurrentObject)
             ' The first step, or one not in the list, gets no variables.
-            If edge > 0 Then
-                Dim ee As Integer
-                ' Uses the nearest earlier enabled step that has columns; otherwise ee stays 0.
-                For u As Integer = edge - 1 To 0 Step -1
+            If currentIndex > 0 Then
+                Dim sourceIndex As Integer
+                ' Uses the nearest earlier enabled step that has columns; otherwise sourceIndex
+                ' stays 0.
+                For u As Integer = currentIndex - 1 To 0 Step -1
                     If CurrentObject.parent.Objects(u).IsEnabled And CurrentObject.parent.Objects(u).Info.Final_Columns.Count > 0 Then
-                        ee = u
+                        sourceIndex = u
                         Exit For
                     End If
                 Next
 
-                For u As Integer = 0 To CurrentObject.parent.Objects(ee).Info.Final_Columns.count - 1
-                    lst.Add(CurrentObject.parent.Objects(ee).Info.Final_Columns(u))
+                For u As Integer = 0 To CurrentObject.parent.Objects(sourceIndex).Info.Final_Columns.count - 1
+                    lst.Add(CurrentObject.parent.Objects(sourceIndex).Info.Final_Columns(u))
                 Next
 
                 cb_variable.ItemsSource = lst

@@ -30,21 +30,21 @@ Partial Public Class prop_factor_shuffle
             txt_col_name.Text = CurrentObject.colNAme
             Dim myList As New List(Of String)
             Dim myIndex As Integer = 0
-            Dim lastCol As Integer
+            Dim sourceIndex As Integer
 
             ' Columns come from the nearest earlier enabled step that has final columns. If no
-            ' such step exists, lastCol stays 0 and the first step's columns are used. A first
+            ' such step exists, sourceIndex stays 0 and the first step's columns are used. A first
             ' step (index 0) or an absent one gets an empty list.
             myIndex = CurrentObject.parent.Objects.IndexOf(CurrentObject)
             If myIndex > 0 Then
                 For k As Integer = myIndex - 1 To 0 Step -1
                     If CurrentObject.parent.Objects(k).IsEnabled And CurrentObject.parent.Objects(k).Info.Final_Columns.Count > 0 Then
-                        lastCol = k
+                        sourceIndex = k
                         Exit For
                     End If
                 Next
-                For j As Integer = 0 To CurrentObject.parent.Objects(lastCol).Info.Final_Columns.count - 1
-                    myList.Add(CurrentObject.parent.Objects(lastCol).Info.Final_Columns(j))
+                For j As Integer = 0 To CurrentObject.parent.Objects(sourceIndex).Info.Final_Columns.count - 1
+                    myList.Add(CurrentObject.parent.Objects(sourceIndex).Info.Final_Columns(j))
                 Next
 
                 cb_variable.ItemsSource = myList

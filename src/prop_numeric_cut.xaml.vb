@@ -88,16 +88,16 @@ Public Class prop_numeric_cut
             End If
 
             Dim FinalColumns = New List(Of String)()
-            Dim prevColIndex As Integer = 0
-            prevColIndex = CurrentObject.parent.Objects.IndexOf(CurrentObject)
+            Dim currentIndex As Integer = 0
+            currentIndex = CurrentObject.parent.Objects.IndexOf(CurrentObject)
             Dim lastRelevant As Integer
             ' The first step (index 0), or a step not found in its parent (-1), gets no column
             ' list, and its stored col is left as it is.
-            If (prevColIndex > 0) Then
+            If (currentIndex > 0) Then
                 ' Walks back to the nearest enabled earlier step that has final columns.
                 ' lastRelevant starts at 0, so when no earlier step qualifies, step 0's columns
                 ' are used.
-                For i As Integer = prevColIndex - 1 To 0 Step -1
+                For i As Integer = currentIndex - 1 To 0 Step -1
 
                     If (CurrentObject.parent.Objects(i).IsEnabled And CurrentObject.parent.Objects(i).Info.Final_Columns.Count > 0) Then
                         lastRelevant = i

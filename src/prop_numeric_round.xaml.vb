@@ -22,16 +22,16 @@ Public Class prop_numeric_round
 
             'update the numeric variables from the previous tabs
             Dim ColList As New List(Of String)
-            Dim counter = 0
-            counter = CurrentObject.parent.Objects.IndexOf(CurrentObject)
+            Dim currentIndex = 0
+            currentIndex = CurrentObject.parent.Objects.IndexOf(CurrentObject)
             ' Index 0 (the first step) or -1 (not found) gets no column list.
-            If counter > 0 Then
+            If currentIndex > 0 Then
                 ' Stays 0 when no earlier step is enabled with columns, so the first step's
                 ' columns are listed instead.
                 Dim lastboxtoread As Integer
                 ' Walks backwards so the nearest earlier step that is enabled and has columns
                 ' wins.
-                For i = counter - 1 To 0 Step -1
+                For i = currentIndex - 1 To 0 Step -1
                     If CurrentObject.parent.Objects(i).IsEnabled And CurrentObject.parent.Objects(i).Info.Final_Columns.Count > 0 Then
                         lastboxtoread = i
                         Exit For

@@ -45,19 +45,19 @@ Public Class prop_string_trunc
             ' IndexOf gives -1 when the step is not in the list, and 0 for the first step. Either
             ' way no column list is built.
             globa_index = CurrentObject.parent.Objects.IndexOf(CurrentObject)
-            Dim ind_disabled As Integer
+            Dim lastEnabled As Integer
             If globa_index > 0 Then
                 ' Walk back to the nearest earlier step that is enabled and has output columns. If
-                ' none qualifies, ind_disabled keeps its default 0 and step 0's columns are
+                ' none qualifies, lastEnabled keeps its default 0 and step 0's columns are
                 ' listed.
                 For i = globa_index - 1 To 0 Step -1
                     If CurrentObject.parent.Objects(i).IsEnabled And CurrentObject.parent.Objects(i).Info.Final_Columns.Count > 0 Then
-                        ind_disabled = i
+                        lastEnabled = i
                         Exit For
                     End If
                 Next
-                For i As Integer = 0 To CurrentObject.parent.Objects(ind_disabled).Info.Final_Columns.count - 1
-                    var_list.Add(CurrentObject.parent.Objects(ind_disabled).Info.Final_Columns(i))
+                For i As Integer = 0 To CurrentObject.parent.Objects(lastEnabled).Info.Final_Columns.count - 1
+                    var_list.Add(CurrentObject.parent.Objects(lastEnabled).Info.Final_Columns(i))
                 Next
                 cb_variable.ItemsSource = var_list
 

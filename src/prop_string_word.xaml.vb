@@ -29,19 +29,19 @@ Public Class prop_string_word
             Dim var_list As New List(Of String)
             Dim globa_index As Integer = 0
             globa_index = CurrentObject.parent.Objects.IndexOf(CurrentObject)
-            Dim ind_disabled As Integer
+            Dim lastEnabled As Integer
             ' A step at index 0, or one missing from the list, gets no column choices.
             If globa_index > 0 Then
                 ' Take columns from the nearest earlier enabled step that has output. If none
                 ' qualifies, step 0 is used.
                 For i = globa_index - 1 To 0 Step -1
                     If CurrentObject.parent.Objects(i).IsEnabled And CurrentObject.parent.Objects(i).Info.Final_Columns.Count > 0 Then
-                        ind_disabled = i
+                        lastEnabled = i
                         Exit For
                     End If
                 Next
-                For i As Integer = 0 To CurrentObject.parent.Objects(ind_disabled).Info.Final_Columns.count - 1
-                    var_list.Add(CurrentObject.parent.Objects(ind_disabled).Info.Final_Columns(i))
+                For i As Integer = 0 To CurrentObject.parent.Objects(lastEnabled).Info.Final_Columns.count - 1
+                    var_list.Add(CurrentObject.parent.Objects(lastEnabled).Info.Final_Columns(i))
                 Next
                 cb_variable.ItemsSource = var_list
 
