@@ -403,13 +403,13 @@ Partial Public Class DataClass
                 ' set the result is sides="tr", and the defaults give "bl". When all four are
                 ' cleared the argument is left out, and ggplot2 falls back to its own default,
                 ' which also draws bottom and left.
-                Dim sidenc As String = ""
-                If m_Side_T Then sidenc += "t"
-                If m_Side_R Then sidenc += "r"
-                If m_Side_B Then sidenc += "b"
-                If m_Side_L Then sidenc += "l"
-                If Not sidenc = "" Then
-                    str = str & "sides=""" & sidenc & """, "
+                Dim sides As String = ""
+                If m_Side_T Then sides += "t"
+                If m_Side_R Then sides += "r"
+                If m_Side_B Then sides += "b"
+                If m_Side_L Then sides += "l"
+                If Not sides = "" Then
+                    str = str & "sides=""" & sides & """, "
                 End If
                 If na_rm Then
                     str = str & "na.rm=TRUE, "

@@ -128,17 +128,17 @@ Partial Public Class DataProcClass
                     ' Columns are emitted in ascending ArrangeID order, so ArrangeID sets sort
                     ' priority and the smallest ID (the panel numbers ticked columns from 0)
                     ' becomes the primary key.
-                    Dim qcols = From x In cols Order By x.ArrangeID
-                    For i = 0 To qcols.Count - 1
+                    Dim sortedCols = From x In cols Order By x.ArrangeID
+                    For i = 0 To sortedCols.Count - 1
                         ' Unchecked columns stay in the list but are left out of the sort.
-                        If qcols(i).Checked Then
+                        If sortedCols(i).Checked Then
                             ' desc() reverses the order for that one column only. ArrangeID 0
                             ' "year" descending and ArrangeID 1 "name" ascending give
                             ' "dplyr::desc(year), name".
-                            If qcols(i).Desc Then
-                                tstr &= "dplyr::desc(" & qcols(i).Name & "), "
+                            If sortedCols(i).Desc Then
+                                tstr &= "dplyr::desc(" & sortedCols(i).Name & "), "
                             Else
-                                tstr &= qcols(i).Name & ", "
+                                tstr &= sortedCols(i).Name & ", "
                             End If
 
                         End If

@@ -954,8 +954,8 @@ Class MainWindow
 
                 If (.ShowDialog() <> Forms.DialogResult.OK) Then Return
 
-                Dim jjx As New win_PartialSave
-                With jjx
+                Dim win_Partial As New win_PartialSave
+                With win_Partial
                     .ImportedProject = Nothing
                     .SaveFile = objOpenFileDialog.FileName
                     .ShowDialog()

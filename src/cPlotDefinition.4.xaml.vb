@@ -290,18 +290,18 @@ Partial Public Class cPlotDefinition
     Private Sub ChangePlot(sender As Object, e As RoutedEventArgs)
         Try
             Dim CurrentTitle As String = sender.Tag
-            Dim lostFound As Boolean = False
+            Dim plotFound As Boolean = False
             ' Plots are searched before datasets. If a plot and a dataset share a name, the plot
             ' is loaded. If no name matches, nothing changes.
             For i = 0 To My.Application.lst_Plot.Count - 1
                 If My.Application.lst_Plot(i).Name = CurrentTitle Then
                     LoadPlot(My.Application.lst_Plot(i))
-                    lostFound = True
+                    plotFound = True
                     Exit For
                 End If
             Next
 
-            If lostFound = False Then
+            If plotFound = False Then
                 For i = 0 To My.Application.lst_DataSets.Count - 1
                     If My.Application.lst_DataSets(i).Name = CurrentTitle Then
                         LoadPlot(My.Application.lst_DataSets(i))

@@ -27,7 +27,7 @@ Public Class prop_factor_other
             txt_drop.Text = CurrentObject.drop
             txt_other_level.Text = CurrentObject.other_level
 
-            Dim FactorourCols As New List(Of String)
+            Dim colList As New List(Of String)
             Dim thisIndex As Integer = 0
             Dim FinalOjectIndex As Integer = 0
 
@@ -47,13 +47,13 @@ Public Class prop_factor_other
                 Next
 
                 For i = 0 To CurrentObject.parent.Objects(FinalOjectIndex).Info.Final_Columns.count - 1
-                    FactorourCols.Add(CurrentObject.parent.Objects(FinalOjectIndex).Info.Final_Columns(i))
+                    colList.Add(CurrentObject.parent.Objects(FinalOjectIndex).Info.Final_Columns(i))
                 Next
-                cb_variable.ItemsSource = FactorourCols
+                cb_variable.ItemsSource = colList
 
                 'Check if col is still there 
                 If Not CurrentObject.col = "" Then
-                    If FactorourCols.Contains(CurrentObject.col) Then
+                    If colList.Contains(CurrentObject.col) Then
                         cb_variable.SelectedItem = CurrentObject.col
                     Else
                         ' A saved column no longer produced upstream is cleared, so no selection

@@ -189,8 +189,8 @@ Public Class prop_scale_x_date
     End Sub
     Private Sub MenuItem_Click_13(sender As Object, e As RoutedEventArgs)
         ' Non-modal. It does not change txt_labels.
-        Dim popsl As New win_dateFormats
-        popsl.Show()
+        Dim myWin_dateFormats As New win_dateFormats
+        myWin_dateFormats.Show()
     End Sub
 
     Private Sub MenuItem_Click_14(sender As Object, e As RoutedEventArgs)

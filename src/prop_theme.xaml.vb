@@ -567,8 +567,8 @@ Public Class prop_theme
             If dlg.ShowDialog = Forms.DialogResult.OK Then
                 If File.Exists(dlg.FileName) Then File.Delete(dlg.FileName)
                 Dim s As New FileStream(dlg.FileName, FileMode.CreateNew)
-                Dim fmm As New BinaryFormatter
-                fmm.Serialize(s, CurrentObject)
+                Dim formatter As New BinaryFormatter
+                formatter.Serialize(s, CurrentObject)
                 s.Close()
             End If
 

@@ -73,16 +73,16 @@ Public Class win_ProjectExport
                         Dim line As String = myreader.ReadLine
                         If line Is Nothing Then Exit Do
                         Try
-                        Dim raid() As String = line.Split(vbTab)
+                        Dim fields() As String = line.Split(vbTab)
                         ' "NA" is replaced so CBool gets "FALSE" instead of failing, and
                         ' parameters always have at least "()" to append after the command.
-                        If raid(2) = "NA" Then raid(2) = "()"
-                        If raid(4) = "NA" Then raid(4) = ""
-                        If raid(3) = "NA" Then raid(3) = "FALSE"
+                        If fields(2) = "NA" Then fields(2) = "()"
+                        If fields(4) = "NA" Then fields(4) = ""
+                        If fields(3) = "NA" Then fields(3) = "FALSE"
                         ' Columns are 0 command, 1 library, 2 parameters, 3 flag, 4 description. A
                         ' line with fewer than five tab fields, or a flag CBool cannot read,
                         ' throws here and that line is skipped.
-                        ro = New R_Functions(raid(1), raid(0), raid(2), raid(4), CBool(raid(3)))
+                        ro = New R_Functions(fields(1), fields(0), fields(2), fields(4), CBool(fields(3)))
                         My.Application.R_Func.Add(ro)
                         Catch exLine As Exception
                         End Try
@@ -120,15 +120,15 @@ Public Class win_ProjectExport
                         For i = 0 To My.Application.lst_DataSets(a).Objects.count - 1
                             ' Disabled steps are left out, as in the dataset's own RCode.
                             If My.Application.lst_DataSets(a).Objects(i).IsEnabled = False Then Continue For
-                            Dim themykode As String = ""
-                            themykode = My.Application.lst_DataSets(a).Objects(i).RCode
+                            Dim stepCode As String = ""
+                            stepCode = My.Application.lst_DataSets(a).Objects(i).RCode
                             ' Any run of CR and LF becomes one CRLF, so blank lines inside the
                             ' stored code are dropped. For example, "a\n\nb" becomes "a\r\nb".
-                            themykode = System.Text.RegularExpressions.Regex.Replace(themykode, "[\r\n]+", vbCrLf)
+                            stepCode = System.Text.RegularExpressions.Regex.Replace(stepCode, "[\r\n]+", vbCrLf)
                             ' Each block must end with a line break so the next header starts on
                             ' its own line. Empty code becomes a single blank line.
-                            If themykode.EndsWith(vbCrLf) = False Then themykode = themykode & vbCrLf
-                            myEditor.InsertText(themykode)
+                            If stepCode.EndsWith(vbCrLf) = False Then stepCode = stepCode & vbCrLf
+                            myEditor.InsertText(stepCode)
                             ' The program renames the columns after each step as DataSet2.RCode does,
                             ' and the later steps and the plots use those names, so the script does too.
                             Dim dsName As String = My.Application.lst_DataSets(a).Name
@@ -148,11 +148,11 @@ Public Class win_ProjectExport
                     For a = 0 To My.Application.lst_Plot.Count - 1
                         myEditor.InsertText(vbCrLf & "#>--" & My.Application.lst_Plot(a).Name & "---" & vbCrLf & vbCrLf)
 
-                        Dim themykode As String = ""
-                        themykode = My.Application.lst_Plot(a).RCode
-                        themykode = System.Text.RegularExpressions.Regex.Replace(themykode, "[\r\n]+", vbCrLf)
-                        If themykode.EndsWith(vbCrLf) = False Then themykode = themykode & vbCrLf
-                        myEditor.InsertText(themykode)
+                        Dim plotCode As String = ""
+                        plotCode = My.Application.lst_Plot(a).RCode
+                        plotCode = System.Text.RegularExpressions.Regex.Replace(plotCode, "[\r\n]+", vbCrLf)
+                        If plotCode.EndsWith(vbCrLf) = False Then plotCode = plotCode & vbCrLf
+                        myEditor.InsertText(plotCode)
 
                     Next
                 End If
