@@ -19,21 +19,15 @@ Partial Module Functions
     ''' </summary>
     Function DeepClone(Of T)(ByVal obj As T) As T
         ' If serializing or reading back throws, the exception is passed on to the caller and
-        ' no copy is returned. Callers must be ready for that.
-        Dim objResult As T
-        Try
-            Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
-            Dim ms As New System.IO.MemoryStream()
-            bf.Serialize(ms, obj)
+        ' no copy is returned.
+        Dim bf As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+        Dim ms As New System.IO.MemoryStream()
+        bf.Serialize(ms, obj)
 
-            ' Serialize leaves the stream at its end. Rewinding is needed, or Deserialize would
-            ' start reading past the data.
-            ms.Position = 0
-            objResult = CType(bf.Deserialize(ms), T)
-        Catch ex As Exception
-            Throw
-        End Try
-        Return objResult
+        ' Serialize leaves the stream at its end. Rewinding is needed, or Deserialize would
+        ' start reading past the data.
+        ms.Position = 0
+        Return CType(bf.Deserialize(ms), T)
     End Function
 
     ''' <summary>

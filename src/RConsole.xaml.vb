@@ -57,10 +57,9 @@ Public Class RConsole
                     Do
                         Dim Row As String = R_List.ReadLine
                         If Row Is Nothing Then Exit Do
-                        ' Every row needs at least five fields. A shorter row, or a flag CBool
-                        ' cannot read, throws and that row is skipped.
-                        Try
+                        ' Every row needs at least five fields. A shorter row is skipped.
                         Dim Parts As String() = Row.Split(Chr(9))
+                        If Parts.Length < 5 Then Continue Do
                         ' "NA" values are replaced first because CBool cannot convert "NA" and
                         ' would throw. Missing parameters become "()", so tooltips and F1 still
                         ' show a call form.
@@ -71,8 +70,6 @@ Public Class RConsole
                         ' are swapped here.
                         Dim ToAdd As New R_Functions(Parts(1), Parts(0), Parts(2), Parts(4), CBool(Parts(3)))
                         My.Application.R_Func.Add(ToAdd)
-                        Catch ex As Exception
-                        End Try
                     Loop
                     End Using
                 End If

@@ -20,8 +20,8 @@ Public Class cTable_Grid
     Public Shared Function ConvertCSVtoDataTable(ByVal strFilePath As String) As DataTable
         ' Any failure is thrown to the caller, whose Catch shows it. This includes an empty
         ' file, where the first ReadLine returns Nothing and Split throws.
-            Dim dt As New DataTable
-            Using sr As New IO.StreamReader(strFilePath)
+        Dim dt As New DataTable
+        Using sr As New IO.StreamReader(strFilePath)
             'read the first line and create datatable columns
             Dim line As String = sr.ReadLine
             'support for files that use TAB
@@ -49,14 +49,12 @@ Public Class cTable_Grid
                 Next
                 dt.Rows.Add(dr)
             Loop
-            'close StreamReader
-            sr.Close()
-            End Using
-            ' The preview file is consumed on a successful read. A second call for the same
-            ' dataset finds no file and leaves the grid unchanged. If an exception occurs, the
-            ' file stays on disk and the reader is closed.
-            IO.File.Delete(strFilePath)
-            Return dt
+        End Using
+        ' The preview file is consumed on a successful read. A second call for the same
+        ' dataset finds no file and leaves the grid unchanged. If an exception occurs, the
+        ' file stays on disk and the reader is closed.
+        IO.File.Delete(strFilePath)
+        Return dt
 
     End Function
 

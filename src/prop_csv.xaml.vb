@@ -242,7 +242,7 @@ Public Class prop_csv
         ' If the text is already a non-empty c(...) list, the new class is added before the closing
         ' parenthesis. For example, c("numeric") becomes c("numeric", "character"). Any other text
         ' is replaced by a new one-item list.
-        If txt_col_classes.Text.StartsWith("c(") AndAlso txt_col_classes.Text.EndsWith(")") AndAlso txt_col_classes.Text.Substring(2, txt_col_classes.Text.Length - 3).Trim() <> "" Then
+        If txt_col_classes.Text.StartsWith("c(") And txt_col_classes.Text.EndsWith(")") And txt_col_classes.Text <> "c()" Then
             txt_col_classes.Text = txt_col_classes.Text.Substring(0, txt_col_classes.Text.Length - 1) & ", " & newClass & ")"
         Else
             txt_col_classes.Text = "c(" & newClass & ")"

@@ -91,10 +91,9 @@ Public Class prop_data_filter
 
                             ' Fields are tab-separated: 0 command, 1 package, 2 parameters, 3 a
                             ' TRUE/FALSE flag, 4 description. The constructor takes the package
-                            ' first. A line with fewer than five fields, or a flag CBool cannot
-                            ' read, throws and that line is skipped.
-                            Try
+                            ' first. A line with fewer than five fields is skipped.
                             Dim myargument() As String = str.Split(vbTab)
+                            If myargument.Length < 5 Then Continue Do
 
                             ' "NA" marks a missing value. It is replaced so the parameters always
                             ' have brackets, the description is empty and CBool gets text it can
@@ -105,8 +104,6 @@ Public Class prop_data_filter
 
                             Dim FunctionObject As New R_Functions(myargument(1), myargument(0), myargument(2), myargument(4), CBool(myargument(3)))
                             My.Application.R_Func.Add(FunctionObject)
-                            Catch ex As Exception
-                            End Try
 
                         Loop
                         End Using

@@ -195,9 +195,9 @@ Public Class prop_excel
         val = """" & sender.Tag & """"
 
         ' Appends to an existing c(...) list, otherwise starts a new one. For example,
-        ' c("numeric") plus date gives c("numeric", "date"). Empty or other text is replaced by
-        ' c("date").
-        If txt_col_types.Text.StartsWith("c(") AndAlso txt_col_types.Text.EndsWith(")") AndAlso txt_col_types.Text.Substring(2, txt_col_types.Text.Length - 3).Trim() <> "" Then
+        ' c("numeric") plus date gives c("numeric", "date"). Empty or other text, c() included, is
+        ' replaced by c("date").
+        If txt_col_types.Text.StartsWith("c(") And txt_col_types.Text.EndsWith(")") And txt_col_types.Text <> "c()" Then
             txt_col_types.Text = txt_col_types.Text.Substring(0, txt_col_types.Text.Length - 1) + ", " + val + ")"
         Else
             txt_col_types.Text = "c(" + val + ")"

@@ -62,7 +62,7 @@ Partial Public Class prop_facet_wrap_paginate
                 cb_as_table.IsChecked = False
             End If
 
-            If Trim(CurrentObject.switch) = "" Then
+            If CurrentObject.switch = "" Then
                 cb_switch.SelectedIndex = 0
             ElseIf CurrentObject.switch = "x" Then
                 cb_switch.SelectedIndex = 1

@@ -108,7 +108,7 @@ Public Class prop_string_locate
         Dim curval As String = txt_pattern.Text
         ' The pattern is stored wrapped in quotes. The editor gets it without them, and on apply
         ' they are added back and line breaks become spaces, keeping the pattern on one line.
-        If curval.Length >= 2 AndAlso curval.StartsWith("""") And curval.EndsWith("""") Then
+        If curval.Length > 1 AndAlso curval.StartsWith("""") And curval.EndsWith("""") Then
             curval = curval.Substring(1, curval.Length - 2)
         End If
         mywin.myEditor.Text = curval

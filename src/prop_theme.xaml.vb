@@ -594,13 +594,10 @@ Public Class prop_theme
 
 
                 Dim f As New BinaryFormatter
-                Dim s As New FileStream(odlg.FileName, FileMode.Open)
-                Dim loadedTheme As DataClass.CustomTheme = Nothing
-                Try
+                Dim loadedTheme As DataClass.CustomTheme
+                Using s As New FileStream(odlg.FileName, FileMode.Open)
                     loadedTheme = CType(f.Deserialize(s), DataClass.CustomTheme)
-                Finally
-                    s.Close()
-                End Try
+                End Using
                 If Not IsNothing(loadedTheme) Then
                     ' The plot holds CurrentObject itself, so the loaded settings are copied into it
                     ' (parent is a field and stays as it is).

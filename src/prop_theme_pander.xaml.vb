@@ -17,10 +17,9 @@ Partial Public Class prop_theme_pander
             txt_fc.Mode = "fc"
             txt_fc.txt_T.Text = CurrentObject.fc
 
-            If CurrentObject.nomargin Then chb_nomargin.IsChecked = True Else chb_nomargin.IsChecked = False
-
             ' Setting IsChecked raises Checked or Unchecked, and those handlers ignore it while
             ' firstLoad is True.
+            If CurrentObject.nomargin Then chb_nomargin.IsChecked = True Else chb_nomargin.IsChecked = False
             If CurrentObject.gM_ Then chb_gM_.IsChecked = True Else chb_gM_.IsChecked = False
 
 

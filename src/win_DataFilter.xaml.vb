@@ -72,10 +72,9 @@ Public Class win_DataFilter
                     Dim data As String = sr.ReadLine
                     If data Is Nothing Then Exit Do
                     ' Fields are tab-separated: 0 command, 1 package, 2 parameters, 3 the fifth
-                    ' constructor value, 4 description. A line with fewer than five fields, or a
-                    ' flag that cannot be read as Boolean, throws and that line is skipped.
-                    Try
+                    ' constructor value, 4 description. A line with fewer than five fields is skipped.
                     Dim res() As String = data.Split(vbTab)
+                    If res.Length < 5 Then Continue Do
                     ' "NA" fields get defaults, so a function without a signature shows as
                     ' "name()" in tooltips.
                     If res(2) = "NA" Then res(2) = "()"
@@ -83,8 +82,6 @@ Public Class win_DataFilter
                     If res(3) = "NA" Then res(3) = "FALSE"
                     Dim a As New R_Functions(res(1), res(0), res(2), res(4), res(3))
                     My.Application.R_Func.Add(a)
-                    Catch ex As Exception
-                    End Try
                 Loop
                 End Using
             End If

@@ -550,15 +550,12 @@ Public Class win_DataSetFromODBC
                 Dim binary As BinaryFormatter = New BinaryFormatter
                 ' The binder must be set before Deserialize, or no type check is applied.
                 binary.Binder = New ODCBconnBinder()
-                Dim str As FileStream = New FileStream(fileDialog.FileName, FileMode.Open)
                 ' Deserialize returns Object, which is converted to ODCBconn here; the binder has
                 ' already rejected any other type.
                 Dim ODCBconn As ODCBconn
-                Try
+                Using str As FileStream = New FileStream(fileDialog.FileName, FileMode.Open)
                     ODCBconn = binary.Deserialize(str)
-                Finally
-                    str.Close()
-                End Try
+                End Using
 
                 If Not IsNothing(ODCBconn) Then
                     ' Only fields that are not Nothing overwrite the current text. An empty string

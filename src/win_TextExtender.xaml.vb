@@ -60,10 +60,9 @@ Public Class win_TextExtender
                     While True
                         Dim t As String = tStream.ReadLine
                         If t Is Nothing = True Then Exit While
-                        ' Tab-separated. A line with fewer than five columns, or a flag CBool
-                        ' cannot read, throws here and that line is skipped.
-                        Try
+                        ' Tab-separated. A line with fewer than five columns is skipped.
                         Dim b = t.Split(vbTab)
+                        If b.Length < 5 Then Continue While
                         ' An "NA" parameter list becomes "()", so a tooltip still shows a call
                         ' such as "mean()".
                         If b(2) = "NA" Then b(2) = "()"
@@ -72,8 +71,6 @@ Public Class win_TextExtender
                         If b(3) = "NA" Then b(3) = "FALSE"
                         Dim R_Functions As New R_Functions(b(1), b(0), b(2), b(4), CBool(b(3)))
                         My.Application.R_Func.Add(R_Functions)
-                        Catch ex As Exception
-                        End Try
                     End While
                     End Using
                 End If

@@ -228,7 +228,7 @@ Public Class win_CreateDataSet
     ''' Backslashes are doubled before quotes are escaped, so the backslash added for a quote is not
     ''' doubled again. For example, a"b\c becomes a\"b\\c inside an R string literal.
     ''' </summary>
-    Private Shared Function EscapeR(value As String) As String
+    Friend Shared Function EscapeR(value As String) As String
         Return value.Replace("\", "\\").Replace("""", "\""")
     End Function
 

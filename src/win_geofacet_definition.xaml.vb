@@ -181,9 +181,9 @@ Public Class win_Geofacet_definition
                     If icode <> "" And iname <> "" Then
                         mrow.Add(irow)
                         mcol.Add(icol)
-                        ' Code and name are wrapped in double quotes to form R string literals.
-                        mcode.Add("""" & icode.Replace("\", "\\").Replace("""", "\""") & """")
-                        mname.Add("""" & iname.Replace("\", "\\").Replace("""", "\""") & """")
+                        ' Code and name are escaped and wrapped in double quotes to form R string literals.
+                        mcode.Add("""" & win_CreateDataSet.EscapeR(icode) & """")
+                        mname.Add("""" & win_CreateDataSet.EscapeR(iname) & """")
                     Else
                         ' The message uses the 1-based sheet row.
                         MessageBox.Show("Missing data in row " & (i + 1) & ".", "Error")

@@ -73,17 +73,17 @@ Public Class win_ProjectExport
                         Dim line As String = myreader.ReadLine
                         If line Is Nothing Then Exit Do
                         Try
-                        Dim fields() As String = line.Split(vbTab)
-                        ' "NA" is replaced so CBool gets "FALSE" instead of failing, and
-                        ' parameters always have at least "()" to append after the command.
-                        If fields(2) = "NA" Then fields(2) = "()"
-                        If fields(4) = "NA" Then fields(4) = ""
-                        If fields(3) = "NA" Then fields(3) = "FALSE"
-                        ' Columns are 0 command, 1 library, 2 parameters, 3 flag, 4 description. A
-                        ' line with fewer than five tab fields, or a flag CBool cannot read,
-                        ' throws here and that line is skipped.
-                        ro = New R_Functions(fields(1), fields(0), fields(2), fields(4), CBool(fields(3)))
-                        My.Application.R_Func.Add(ro)
+                            Dim fields() As String = line.Split(vbTab)
+                            ' "NA" is replaced so CBool gets "FALSE" instead of failing, and
+                            ' parameters always have at least "()" to append after the command.
+                            If fields(2) = "NA" Then fields(2) = "()"
+                            If fields(4) = "NA" Then fields(4) = ""
+                            If fields(3) = "NA" Then fields(3) = "FALSE"
+                            ' Columns are 0 command, 1 library, 2 parameters, 3 flag, 4 description. A
+                            ' line with fewer than five tab fields, or a flag CBool cannot read,
+                            ' throws here and that line is skipped.
+                            ro = New R_Functions(fields(1), fields(0), fields(2), fields(4), CBool(fields(3)))
+                            My.Application.R_Func.Add(ro)
                         Catch exLine As Exception
                         End Try
                     Loop
