@@ -487,6 +487,7 @@ Class MainWindow
                 End If
 
                 Dim formatter As New BinaryFormatter()
+                formatter.Binder = New SavedFileBinder()
                 Dim datDet As DataClass.App_Project
                 Using stream As New FileStream(.FileName, FileMode.Open)
                     datDet = CType(formatter.Deserialize(stream), DataClass.App_Project)
@@ -702,6 +703,7 @@ Class MainWindow
                                    "Question", MessageBoxButton.YesNo, MessageBoxImage.Question) <> MessageBoxResult.Yes Then Return
 
                 Dim formatter As New BinaryFormatter()
+                formatter.Binder = New SavedFileBinder()
                 Dim datDet As DataClass.App_Project
                 Using stream As New FileStream(strFn, FileMode.Open)
                     datDet = CType(formatter.Deserialize(stream), DataClass.App_Project)
@@ -983,6 +985,7 @@ Class MainWindow
 
                 If (.ShowDialog() = Forms.DialogResult.OK) Then
                     Dim formatter As New BinaryFormatter()
+                    formatter.Binder = New SavedFileBinder()
                     Dim datDet As DataClass.App_Project
                     Using stream As New FileStream(.FileName, FileMode.Open)
                         datDet = CType(formatter.Deserialize(stream), DataClass.App_Project)

@@ -47,6 +47,7 @@ Public Class prop_Pairs
             If mdiag.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                 Dim readPiece As DataClass._Pairs
                 Dim myBinaryFormatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                myBinaryFormatter.Binder = New SavedFileBinder()
                 Using newPointStream As New System.IO.FileStream(mdiag.FileName, System.IO.FileMode.Open)
                     readPiece = CType(myBinaryFormatter.Deserialize(newPointStream), DataClass._Pairs)
                 End Using

@@ -594,6 +594,7 @@ Public Class prop_theme
 
 
                 Dim f As New BinaryFormatter
+                f.Binder = New SavedFileBinder()
                 Dim loadedTheme As DataClass.CustomTheme
                 Using s As New FileStream(odlg.FileName, FileMode.Open)
                     loadedTheme = CType(f.Deserialize(s), DataClass.CustomTheme)

@@ -7,7 +7,8 @@ Public Class ProgramTests
 
     ''' <summary>
     ''' Save and Open (MainWindow.rb_Save_Click / Open) write and read an App_Project with
-    ''' BinaryFormatter; the reopened dataset and plot write the same R code, which R runs.
+    ''' BinaryFormatter, Open through SavedFileBinder; the reopened dataset and plot write the same
+    ''' R code, which R runs.
     ''' </summary>
     <Fact>
     Public Sub ProjectSavedAndReopened()
@@ -31,7 +32,14 @@ Public Class ProgramTests
         End Using
         Dim datDet As DataClass.App_Project
         Using stream As New FileStream(fn, FileMode.Open)
-            datDet = CType(New BinaryFormatter().Deserialize(stream), DataClass.App_Project)
+            datDet = CType(New BinaryFormatter() With {.Binder = New SavedFileBinder()}.Deserialize(stream), DataClass.App_Project)
+        End Using
+        ' A file holding any type that a saved file does not hold is refused.
+        Using ms As New MemoryStream()
+            Dim bfFormatter As New BinaryFormatter With {.Binder = New SavedFileBinder()}
+            bfFormatter.Serialize(ms, New DirectoryInfo(fn))
+            ms.Position = 0
+            Assert.Throws(Of Runtime.Serialization.SerializationException)(Function() bfFormatter.Deserialize(ms))
         End Using
 
         Assert.Equal(plt.RCode, datDet.Plots(0).RCode)
