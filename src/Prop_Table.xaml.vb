@@ -654,6 +654,7 @@ Public Class prop_Table
 
             If curDialog.ShowDialog = Forms.DialogResult.OK Then
                 curFormatter = New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                curFormatter.Binder = New SavedFileBinder()
                 Using curStream As New System.IO.FileStream(curDialog.FileName, IO.FileMode.Open)
                     curTable = CType(curFormatter.Deserialize(curStream), DataClass.Table)
                 End Using
@@ -827,9 +828,12 @@ Public Class prop_Table
 
                     Dim curContextMenu As ContextMenu = txt_theme_core_fg_params_hjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    ' prop_Table_Loaded trims these menus once; loading a file after it leaves them as they are.
+                    If firstLoad Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_core_fg_params_vjust
 
@@ -839,9 +843,11 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_core_fg_params_vjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    If firstLoad Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_core_fg_params_x
 
@@ -935,9 +941,11 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_colhead_fg_params_hjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    If firstLoad Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_colhead_fg_params_vjust
 
@@ -947,9 +955,11 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_colhead_fg_params_vjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    If firstLoad Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_colhead_fg_params_x
 
@@ -1043,9 +1053,11 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_rowhead_fg_params_hjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    If firstLoad Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_rowhead_fg_params_vjust
 
@@ -1055,9 +1067,11 @@ Public Class prop_Table
 
                     curContextMenu = txt_theme_rowhead_fg_params_vjust.txt_T.ContextMenu
 
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
-                    curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    If firstLoad Then
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                        curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
+                    End If
 
                     ' m_theme_rowhead_fg_params_x
 
