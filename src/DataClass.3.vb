@@ -532,13 +532,13 @@ Partial Public Class DataClass
 
                 ' Visual
                 If Visual <> "" Then
-                    ' Only the emitted name has its spaces removed. The lookup below compares
-                    ' against Visual exactly as typed.
+                    ' As in the grid layout, spaces are removed before the name is looked up
+                    ' and emitted.
                     Dim arg_str As String = Visual.Replace(" ", "")
                     Dim found As Boolean = False
                     Dim call_name As String = ""
                     For y = 0 To My.Application.lst_Plot.Count - 1
-                        If My.Application.lst_Plot(y).Name = Visual Then
+                        If My.Application.lst_Plot(y).Name = arg_str Then
                             Dim class_type As String = My.Application.lst_Plot(y).Text
 
                             ' The type tag of the target picks the wrapper, using the same table
@@ -574,6 +574,8 @@ Partial Public Class DataClass
                     Next
                     If found = True Then
                         R_Code &= call_name & ", "
+                    Else
+                        R_Code &= arg_str & ", "
                     End If
                 End If
 
