@@ -35,8 +35,9 @@ Partial Public Class cPlotDefinition
 
                         If isPlotInteractive = False Then
 
-                            ' With no active tab, a non-interactive run only opens a new tab and
-                            ' makes it ActivePlot. RenderPlot is not called in this branch.
+                            ' With no active tab, a non-interactive run opens a new tab, makes it
+                            ' ActivePlot and runs again once the tab is laid out, so the branch
+                            ' below renders into it at the tab's size.
                             Dim NewTab As New cPlotDocument
                             Dim pnl As New LayoutDocument
                             ' The title uses the counter before it is incremented. For example, a
@@ -49,6 +50,7 @@ Partial Public Class cPlotDefinition
                             pnl.IsSelected = True
 
                             NewTab.pnl = pnl
+                            Dispatcher.BeginInvoke(Windows.Threading.DispatcherPriority.Loaded, New Action(Sub() btn_RunPlot_Click(sender, e)))
                         Else
 
                             ' The plot's R code is sent first so that the object named
@@ -407,6 +409,7 @@ Partial Public Class cPlotDefinition
     End Sub
 
     Private Sub MenuItem_Click_3(sender As Object, e As RoutedEventArgs)
+        If IsNothing(lst_PlotObjects.SelectedItem) Then Exit Sub
         ' Only items whose text starts with "geom_" can be switched to another geometry.
         If lst_PlotObjects.SelectedItem.Text.ToString.StartsWith("geom_") Then
 

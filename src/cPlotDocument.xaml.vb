@@ -254,6 +254,11 @@ Public Class cPlotDocument
             ElseIf Plot.Text = "Image" Then
                 InputStr = InputStr & "qplot(1: 10, 1:10, geom = ""blank"") + theme_void() + theme(line = element_blank(), text = element_blank()) +annotation_custom(" & Plot.Name & ", xmin=0, xmax=10,ymin=0,ymax=10)" & vbCrLf
             ElseIf Plot.Text = "Text" Then
+                If Plot.label = "" Then
+                    Me.Cursor = Cursors.Arrow
+                    MessageBox.Show("Set required label property.", "Error", MessageBoxButton.OK, MessageBoxImage.Error)
+                    Return
+                End If
                 InputStr = InputStr & "qplot(1: 10, 1:10, geom = ""blank"") + theme_void() + theme(line = element_blank(), text = element_blank()) +annotation_custom(" & Plot.Name & ", xmin=0, xmax=10,ymin=0,ymax=10)" & vbCrLf
             ElseIf Plot.Text = "Pairs" Or Plot.Text = "Annotation" Then
                 InputStr = InputStr & Plot.Name & vbCrLf

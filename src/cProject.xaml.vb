@@ -819,8 +819,8 @@ Public Class cProject
     Private Sub img_show_MouseDown(sender As Object, e As MouseButtonEventArgs)
         Try
             ' With no ActivePlot, a new plot document is created, added to documentArea and made
-            ' ActivePlot. The selected item is rendered only on a later click, through the Else
-            ' path.
+            ' ActivePlot. Once it is laid out the click runs again and renders the selected item
+            ' through the Else path.
             If IsNothing(ActivePlot) Then
                 Dim nplt As New cPlotDocument
                 Dim nlcLayoutDocument As New LayoutDocument
@@ -834,6 +834,7 @@ Public Class cProject
                 nlcLayoutDocument.IsSelected = True
                 ' pnl links the plot control back to the LayoutDocument that hosts it.
                 nplt.pnl = nlcLayoutDocument
+                Dispatcher.BeginInvoke(DispatcherPriority.Loaded, New Action(Sub() img_show_MouseDown(sender, e)))
             Else
                 ActivePlot.Plot = myPlotsList.SelectedItem
                 ' The previous visuals are cleared before the selected item is rendered into the
