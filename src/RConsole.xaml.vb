@@ -66,6 +66,7 @@ Public Class RConsole
                         If Parts(2) = "NA" Then Parts(2) = "()"
                         If Parts(4) = "NA" Then Parts(4) = ""
                         If Parts(3) = "NA" Then Parts(3) = "FALSE"
+                        If Not Boolean.TryParse(Parts(3), Nothing) Then Continue Do
                         ' The constructor takes the package before the command, so columns 1 and 0
                         ' are swapped here.
                         Dim ToAdd As New R_Functions(Parts(1), Parts(0), Parts(2), Parts(4), CBool(Parts(3)))

@@ -71,8 +71,9 @@ Public Class prop_data_filter
 
     Private Sub prop_data_filter_Loaded(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) _
         Handles MyBase.Loaded
-        ' Any exception below ends the whole load silently, Load_Editor included. FirstLoad then
-        ' stays True, so the next Loaded runs everything again.
+        ' Any exception below ends the rest of the load silently. FirstLoad is cleared as soon as
+        ' the editor shows conds, so from then on edits are stored and a later Loaded does not
+        ' fill the menu again.
         Try
             If FirstLoad = True Then
 
@@ -97,10 +98,11 @@ Public Class prop_data_filter
 
                             ' "NA" marks a missing value. It is replaced so the parameters always
                             ' have brackets, the description is empty and CBool gets text it can
-                            ' convert.
+                            ' convert. A line whose flag is still not TRUE or FALSE is skipped.
                             If myargument(2) = "NA" Then myargument(2) = "()"
                             If myargument(4) = "NA" Then myargument(4) = ""
                             If myargument(3) = "NA" Then myargument(3) = "FALSE"
+                            If Not Boolean.TryParse(myargument(3), Nothing) Then Continue Do
 
                             Dim FunctionObject As New R_Functions(myargument(1), myargument(0), myargument(2), myargument(4), CBool(myargument(3)))
                             My.Application.R_Func.Add(FunctionObject)
@@ -115,6 +117,7 @@ Public Class prop_data_filter
                 ' This is set while FirstLoad is still True, so the TextChanged it raises does not
                 ' write back into conds.
                 myEditor.Text = CurrentObject.conds
+                FirstLoad = False
 
 
                 Dim index As Integer = 0
@@ -150,7 +153,6 @@ Public Class prop_data_filter
 
                 Load_Editor()
 
-                FirstLoad = False
             End If
 
         Catch ex As Exception

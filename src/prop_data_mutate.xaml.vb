@@ -90,18 +90,19 @@ Public Class prop_data_mutate
                         ' Each line is tab-separated. Field 1 goes to the first constructor
                         ' argument (Library, as the F1 handler shows), field 0 to the second
                         ' (Command), field 2 to Parameters, field 3 is a flag, and field 4 is a
-                        ' text. A line with fewer than five fields throws, and nothing in this
-                        ' handler catches it.
+                        ' text. A line with fewer than five fields is skipped.
                         splt = line.Split(vbTab)
+                        If splt.Length < 5 Then Continue Do
                         ' "NA" marks a missing value. The substitutes keep the later
                         ' concatenations and the Boolean conversion working: parameters become
                         ' "()", field 4 becomes empty, and the flag becomes FALSE.
                         If splt(2) = "NA" Then splt(2) = "()"
                         If splt(4) = "NA" Then splt(4) = ""
                         If splt(3) = "NA" Then splt(3) = "FALSE"
+                        If Not Boolean.TryParse(splt(3), Nothing) Then Continue Do
 
                         ' CType accepts only a Boolean-convertible string such as TRUE or FALSE;
-                        ' any other value in field 3 throws.
+                        ' a line with any other value in field 3 is skipped above.
                         Dim fc As New R_Functions(splt(1), splt(0), splt(2), splt(4), CType(splt(3), Boolean))
 
                         My.Application.R_Func.Add(fc)

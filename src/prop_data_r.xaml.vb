@@ -53,11 +53,11 @@ Partial Public Class prop_data_r
                             sp(4) = ""
                         End If
                         ' CBool needs Boolean or numeric text, so a missing flag becomes "FALSE".
-                        ' Any other value throws, and the Catch ends the whole read before
-                        ' FirstConsoleStart is cleared, leaving the entries added so far in R_Func.
+                        ' A line with any other flag is skipped.
                         If sp(3) = "NA" Then
                             sp(3) = "FALSE"
                         End If
+                        If Not Boolean.TryParse(sp(3), Nothing) Then Continue While
                         Dim showParamData As New R_Functions(sp(1), sp(0), sp(2), sp(4), CBool(sp(3)))
                         My.Application.R_Func.Add(showParamData)
                     End While

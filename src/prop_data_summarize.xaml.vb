@@ -54,10 +54,12 @@ Public Class prop_data_summarize
                         'Parse line
                         Dim Vals() As String
                         Vals = Cline.Split(vbTab)
+                        If Vals.Length < 5 Then Continue Do
                         'Loop through vales
                         If Vals(2) = "NA" Then Vals(2) = "()"
                         If Vals(4) = "NA" Then Vals(4) = ""
                         If Vals(3) = "NA" Then Vals(3) = "FALSE"
+                        If Not Boolean.TryParse(Vals(3), Nothing) Then Continue Do
 
                         Dim addFun As R_Functions
                         addFun = New R_Functions(Vals(1), Vals(0), Vals(2), Vals(4), CBool(Vals(3)))

@@ -118,6 +118,7 @@ Public Class prop_factor_collapse
                             ' and 4 the description. "NA" is replaced by "()", "FALSE" or "" so
                             ' that CBool and the tooltips get usable text.
                             Dim word() As String = lineText.Split(vbTab)
+                            If word.Length < 5 Then Continue Do
                             If word(2) = "NA" Then
                                 word(2) = "()"
                             End If
@@ -128,6 +129,7 @@ Public Class prop_factor_collapse
                                 word(3) = "FALSE"
 
                             End If
+                            If Not Boolean.TryParse(word(3), Nothing) Then Continue Do
                             Dim v As New R_Functions(word(1), word(0), word(2), word(4), CBool(word(3)))
                             My.Application.R_Func.Add(v)
 

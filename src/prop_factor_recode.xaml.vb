@@ -88,14 +88,15 @@ Partial Public Class prop_factor_recode
                             Dim line As String = sr.ReadLine()
                             If line Is Nothing Then Exit Do
                             ' Tab-separated columns are command, package, parameters, flag and
-                            ' description. Every row needs at least five fields, or the indexing
-                            ' throws out of this handler.
+                            ' description. A row with fewer than five fields is skipped.
                             Dim arr() As String = line.Split(vbTab)
+                            If arr.Length < 5 Then Continue Do
                             ' "NA" placeholders become "()", "" and "FALSE", so CBool and the
                             ' tooltip text always get usable values.
                             If arr(2) = "NA" Then arr(2) = "()"
                             If arr(4) = "NA" Then arr(4) = ""
                             If arr(3) = "NA" Then arr(3) = "FALSE"
+                            If Not Boolean.TryParse(arr(3), Nothing) Then Continue Do
                             Dim rfun As New R_Functions(arr(1), arr(0), arr(2), arr(4), CBool(arr(3)))
                             My.Application.R_Func.Add(rfun)
                         Loop

@@ -80,6 +80,7 @@ Public Class win_DataFilter
                     If res(2) = "NA" Then res(2) = "()"
                     If res(4) = "NA" Then res(4) = ""
                     If res(3) = "NA" Then res(3) = "FALSE"
+                    If Not Boolean.TryParse(res(3), Nothing) Then Continue Do
                     Dim a As New R_Functions(res(1), res(0), res(2), res(4), res(3))
                     My.Application.R_Func.Add(a)
                 Loop

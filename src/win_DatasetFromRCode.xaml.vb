@@ -94,6 +94,7 @@ Public Class win_DatasetFromRCode
                         If Subs(2) = "NA" Then Subs(2) = "()"
                         If Subs(4) = "NA" Then Subs(4) = ""
                         If Subs(3) = "NA" Then Subs(3) = "FALSE"
+                        If Not Boolean.TryParse(Subs(3), Nothing) Then Continue Do
                         Dim acfun As New R_Functions(Subs(1), Subs(0), Subs(2), Subs(4), Subs(3))
                         My.Application.R_Func.Add(acfun)
                     Loop

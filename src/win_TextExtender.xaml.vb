@@ -69,6 +69,7 @@ Public Class win_TextExtender
                         If b(4) = "NA" Then b(4) = ""
                         ' "NA" becomes "FALSE" so that CBool can parse the column.
                         If b(3) = "NA" Then b(3) = "FALSE"
+                        If Not Boolean.TryParse(b(3), Nothing) Then Continue While
                         Dim R_Functions As New R_Functions(b(1), b(0), b(2), b(4), CBool(b(3)))
                         My.Application.R_Func.Add(R_Functions)
                     End While
