@@ -12,6 +12,8 @@ Imports System.Runtime.Serialization
 Public Class SavedFileBinder
     Inherits SerializationBinder
 
+    Private Shared ReadOnly OwnAssembly As Assembly = GetType(SavedFileBinder).Assembly
+
     Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
         Dim found As Type = Type.GetType(typeName & ", " & assemblyName, AddressOf FindAssembly, Nothing, False)
         If found Is Nothing OrElse Not IsAllowed(found) Then Throw New SerializationException("The file holds the type " & typeName & ", which no Norvetix file holds.")
@@ -19,7 +21,7 @@ Public Class SavedFileBinder
     End Function
 
     Private Shared Function FindAssembly(name As AssemblyName) As Assembly
-        If name.Name = GetType(SavedFileBinder).Assembly.GetName().Name Then Return GetType(SavedFileBinder).Assembly
+        If name.Name = OwnAssembly.GetName().Name Then Return OwnAssembly
         If name.Name = GetType(Object).Assembly.GetName().Name Then Return GetType(Object).Assembly
         Return Nothing
     End Function
@@ -28,9 +30,9 @@ Public Class SavedFileBinder
         If t.IsArray Then Return IsAllowed(t.GetElementType())
         If t.IsGenericType Then
             Dim definition As Type = t.GetGenericTypeDefinition()
-            If definition IsNot GetType(List(Of )) AndAlso definition.Assembly IsNot GetType(SavedFileBinder).Assembly Then Return False
+            If definition IsNot GetType(List(Of )) AndAlso definition.Assembly IsNot OwnAssembly Then Return False
             Return t.GetGenericArguments().All(AddressOf IsAllowed)
         End If
-        Return t.Assembly Is GetType(SavedFileBinder).Assembly OrElse t.IsPrimitive OrElse t Is GetType(String) OrElse t Is GetType(Object)
+        Return t.Assembly Is OwnAssembly OrElse t.IsPrimitive OrElse t Is GetType(String) OrElse t Is GetType(Object)
     End Function
 End Class
