@@ -1065,6 +1065,7 @@ Partial Public Class DataProcClass
             End Get
             Set(value As String)
                 m_CustomSum = value
+                parent.Updated = True
             End Set
         End Property
 

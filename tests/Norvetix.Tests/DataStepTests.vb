@@ -94,6 +94,10 @@ Public Class DataStepTests
         Assert.Equal("48", Prw(b)("m"))
         Assert.Equal({"3 6 g|x|y", "3 4 g|x|y", "3 2 g|x|y", "1 1 n"}, Steps(s))
         Assert.Equal("2", Prw(s)("n"))
+        ' Editing summarize's custom expression marks its dataset for a rerun.
+        s.Updated = False
+        s.Objects(3).CustomSum = "n=n()"
+        Assert.True(s.Updated)
         ' By g, then by x descending within each g.
         Assert.Equal("2|1|4|3|6|5", Prw(o)("x"))
     End Sub
