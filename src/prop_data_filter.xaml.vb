@@ -429,13 +429,13 @@ Public Class prop_data_filter
                 Dim startword As Integer = 0
                 Dim stword As String
                 Dim stop_find As Boolean = False
-                ' Walks left from the caret while the character is one of those listed below and
-                ' stops at the first one that is not. startword ends as the 1-based column of the
-                ' leftmost character of that run, or 0 when the run is empty.
+                ' Walks left from the caret while the character is not one of the delimiters listed
+                ' below and stops at the first one that is. startword ends as the 1-based column of
+                ' the word's first character, or 0 when the caret follows a delimiter.
                 For k = cur_character To 1 Step -1
 
                     stword = ss.Substring(k - 1, 1)
-                    stop_find = False
+                    stop_find = True
 
                     Select Case stword
                         Case " "
@@ -457,7 +457,7 @@ Public Class prop_data_filter
                         Case "~"
                         Case "^"
                         Case Else
-                            stop_find = True
+                            stop_find = False
                     End Select
 
                     If stop_find = True Then Exit For
@@ -466,8 +466,8 @@ Public Class prop_data_filter
 
                 Next
 
-                ' Example: in "x (" with the caret at 3, the run is " (" with startword 2, so
-                ' Substring(1, 3 - 2 + 1) gives " (".
+                ' Example: in "x > mean" with the caret at 8, startword is 5, so
+                ' Substring(4, 8 - 5 + 1) gives "mean".
                 If startword > 0 Then myword = ss.Substring(startword - 1, cur_character - startword + 1)
 
                 Dim myfunc_temp As New List(Of R_Functions)
@@ -599,16 +599,16 @@ Public Class prop_data_filter
 
                 Dim ss As String = myEditor.GetLine(cur_pos).Text.ToString
 
-                Dim startword As Integer = -1
+                Dim startword As Integer = cur_character + 1
                 Dim endword As Integer = -1
                 Dim stword As String
                 Dim stop_find As Boolean = False
-                ' This is the same left scan as for F1, but startword stays -1 when the run is
-                ' empty.
+                ' This is the same left scan as for F1, but startword stays at the hovered character
+                ' when the one before it is a delimiter.
                 For k = cur_character To 1 Step -1
 
                     stword = ss.Substring(k - 1, 1)
-                    stop_find = False
+                    stop_find = True
 
                     Select Case stword
                         Case " "
@@ -630,7 +630,7 @@ Public Class prop_data_filter
                         Case "~"
                         Case "^"
                         Case Else
-                            stop_find = True
+                            stop_find = False
                     End Select
 
                     If stop_find = True Then Exit For
@@ -642,10 +642,10 @@ Public Class prop_data_filter
                 stop_find = False
 
                 ' Continues right from the hovered index under the same rule. endword is the
-                ' 0-based index of the run's last character.
+                ' 0-based index of the word's last character, or -1 when a delimiter is hovered.
                 For k = cur_character To ss.Length - 1
                     stword = ss.Substring(k, 1)
-                    stop_find = False
+                    stop_find = True
 
                     Select Case stword
                         Case " "
@@ -667,7 +667,7 @@ Public Class prop_data_filter
                         Case "~"
                         Case "^"
                         Case Else
-                            stop_find = True
+                            stop_find = False
                     End Select
 
                     If stop_find = True Then Exit For
@@ -677,9 +677,9 @@ Public Class prop_data_filter
 
                 Dim myword As String = ""
                 If endword > -1 And startword > -1 Then
-                    ' The run spans startword - 1 through endword, hence the +2. Example: for "a
-                    ' (b" hovered at 2, startword and endword are both 2, and Substring(1, 2)
-                    ' gives " (".
+                    ' The word spans startword - 1 through endword, hence the +2. Example: for
+                    ' "x(mean)" hovered at 3, startword is 3 and endword 5, and Substring(2, 4)
+                    ' gives "mean".
                     myword = ss.Substring(startword - 1, endword - startword + 2)
                     ' The loop does not stop at a match, so the last entry with this command
                     ' supplies the tooltip. F1 takes the first instead.
