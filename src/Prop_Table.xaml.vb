@@ -828,7 +828,8 @@ Public Class prop_Table
 
                     Dim curContextMenu As ContextMenu = txt_theme_core_fg_params_hjust.txt_T.ContextMenu
 
-                    ' prop_Table_Loaded trims these menus once; loading a file after it leaves them as they are.
+                    ' prop_Table_Loaded trims these menus once; loading a file after it leaves them
+                    ' as they are.
                     If firstLoad Then
                         curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)
                         curContextMenu.Items.RemoveAt(curContextMenu.Items.Count - 1)

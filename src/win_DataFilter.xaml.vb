@@ -72,7 +72,8 @@ Public Class win_DataFilter
                     Dim data As String = sr.ReadLine
                     If data Is Nothing Then Exit Do
                     ' Fields are tab-separated: 0 command, 1 package, 2 parameters, 3 the fifth
-                    ' constructor value, 4 description. A line with fewer than five fields is skipped.
+                    ' constructor value, 4 description. A line with fewer than five fields is
+                    ' skipped.
                     Dim res() As String = data.Split(vbTab)
                     If res.Length < 5 Then Continue Do
                     ' "NA" fields get defaults, so a function without a signature shows as

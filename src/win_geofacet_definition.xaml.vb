@@ -181,7 +181,8 @@ Public Class win_Geofacet_definition
                     If icode <> "" And iname <> "" Then
                         mrow.Add(irow)
                         mcol.Add(icol)
-                        ' Code and name are escaped and wrapped in double quotes to form R string literals.
+                        ' Code and name are escaped and wrapped in double quotes to form R string
+                        ' literals.
                         mcode.Add("""" & win_CreateDataSet.EscapeR(icode) & """")
                         mname.Add("""" & win_CreateDataSet.EscapeR(iname) & """")
                     Else
